@@ -1,0 +1,100 @@
+using System;
+using System.Linq;
+using Destiny.Data;
+using System.Xml.Serialization;
+using ra.BasicOperations;
+
+namespace Risikoaggregation.Data
+{
+    /// <summary>
+    /// One quantile of a distribution at level alpha, together with its VaR.
+    /// </summary>
+    public class Quantil
+    {
+        [XmlAttribute]
+        public float alpha { get; set; }
+        [XmlAttribute]
+        public float quantil { get; set; }
+        [XmlAttribute]
+        public float VaR { get; set; }
+        public static Quantil Empty { get { return m_empty; } }
+
+
+        public Quantil()
+        {
+        }
+        public Quantil(float alpha, float quantil, float var)
+        {
+            this.alpha = alpha;
+            this.quantil = quantil;
+            this.VaR = var;
+        }
+        /// <summary>
+        /// Empty carries alpha 0 and NaN values, so any arithmetic on it stays NaN.
+        /// </summary>
+        protected static Quantil m_empty = new Quantil(0f, float.NaN, float.NaN);
+    }
+    public class simulergebnisse
+    {
+        public ergebnis Einnahmen { get; set; }
+        public ergebnis Ausgaben { get; set; }
+
+        public ergebnis GewinnVorSteuern { get; set; }
+        public ergebnis GewinnNachSteuern { get; set; }
+        public ergebnis EBIT { get; set; }
+        public ergebnis Rendite { get; set; }
+
+        public ergebnis EKQ { get; set; }
+        public ergebnis ROCE { get; set; }
+
+        public double verlustwahrscheinlickeit { get; set; }
+        public double EKVerlustWkt { get; set; }
+        public double Bestandsgefährdung { get; set; }
+
+        public verteilung VEinnahmen { get; set; }
+        public verteilung VAusgaben { get; set; }
+        public verteilung VGewinn { get; set; }
+        public verteilung VRendite { get; set; }
+        public simulergebnisse()
+        {
+
+        }
+        /// <summary>
+        /// Capital at risk at the given alpha, never negative. With UseDVar it is the distance from
+        /// the mean down to the quantile (mean 50, quantile -30 gives 80); without it, only the
+        /// loss below zero (quantile -30 gives 30, quantile 10 gives 0). NaN when no quantile
+        /// exists for alpha.
+        /// </summary>
+        public double RAC(double alpha, bool UseDVar)
+        {
+            // The indexer is looked up with alpha cast to float, so the float must match a stored
+            // quantile.
+            if (GewinnNachSteuern[(float)alpha] != null)
+            {
+                if (UseDVar)
+                    return Math.Max(0,GewinnNachSteuern.mw - GewinnNachSteuern[(float)alpha].quantil);
+                else
+                    return Math.Max(0, -GewinnNachSteuern[(float)alpha].quantil);
+            }
+            else
+                return double.NaN;
+        }
+        /// <summary>
+        /// Mean profit after tax divided by RAC. A RAC of 0 yields infinity or NaN, and a missing
+        /// quantile yields NaN.
+        /// </summary>
+        public double RORAC(float alpha, bool USeDVar)
+        {
+            return GewinnNachSteuern.mw / RAC(alpha, USeDVar);
+        }
+
+    }
+
+    public class Total
+    {
+        public double Mittelwert { get; set; }
+        public double Standardabweichung { get; set; }
+        public double Quantil { get; set; }
+
+    }
+}

@@ -1,0 +1,14 @@
+namespace Risikoaggregation
+{
+    /// <summary>
+    /// Exposes an occurrence probability through EintrittsWkt.
+    /// </summary>
+    public interface IBinonmial
+    {
+        /// <summary>
+        /// Occurrence probability of the event.
+        /// </summary>
+        double EintrittsWkt { get; }
+    }
+
+}

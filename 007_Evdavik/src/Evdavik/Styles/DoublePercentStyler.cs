@@ -1,0 +1,54 @@
+using System.Windows.Forms;
+using System.Windows;
+using Evdavik.GlobalRes;
+
+namespace Evdavik.Styles
+{
+    public class DoublePercentStyler : NumberStyler
+    {
+        public DoublePercentStyler(Control owner)
+            : base(owner)
+        {
+
+        }
+
+        protected override void SetData(object value)
+        {
+            // The stored value is a fraction and shows as a percentage: 0.25 shows as 25.
+            value = (double)value * 100;
+
+            if (m_format != null)
+                m_owner.Text = ((double)value).ToString(m_format);
+            else
+                m_owner.Text = value.ToString();
+        }
+
+        protected override void GetData(ref bool Cancel)
+        {
+            //haben wir eine Kommazahl
+            double number;
+            if (double.TryParse(m_owner.Text, out number))
+            {
+                // Back to a fraction: the text 25 is stored as 0.25.
+                number /= 100;
+
+                // Only a changed fraction is written, so an inherited value stays inherited.
+                if ((double)m_data.Value != number)
+                {
+                    m_data.Value = number;
+                    UpdateFont();
+                }
+                Cancel = false;
+            }
+            else
+            {
+                System.Windows.Forms.MessageBox.Show("Kein gültiger Eingabe Wert! Bitte geben Sie eine Kommazahl ein."
+                    , "Ungültige Eingabe!", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Warning);
+                Cancel = true;
+            }
+            // Runs on every validation, including invalid input, so the font follows the current
+            // inherited state.
+            UpdateFont();
+        }
+    }
+}
