@@ -29,12 +29,12 @@ Public Class CurrentDocument
         m_Instance = Me
     End Sub
 
-    Public ReadOnly Property FileInfo() As FileInfo
+    Public ReadOnly Property FileInfo() As FileInfo Implements BaseData.IDocumentInformation.FileInfo
         Get
             Return m_CurrentFileInfo
         End Get
     End Property
-    Public ReadOnly Property FileType() As BaseData.IFileType
+    Public ReadOnly Property FileType() As BaseData.IFileType Implements BaseData.IDocumentInformation.FileType
 
         Get
             Return m_CurrentFileType

@@ -591,8 +591,8 @@ Public MustInherit Class DocumentStreamer
         Dim doc As IDocument = CreateDocument()
         Dim x As XMLBasedDocument = CType(doc, XMLBasedDocument)
         ' No resolver, so external DTDs and entities are not fetched while loading.
-        x.XmlDocument.XmlResolver = Nothing
-        x.XmlDocument.Load(str)
+        x.Load(str, crn.FileName)
+        x.LoadData()
         Return doc
     End Function
 End Class

@@ -28,7 +28,7 @@ Public MustInherit class FileType
 	End Property
 
 	Protected m_bReadonly as Boolean
-	Public ReadOnly Property IsReadOnly() As Boolean
+	Public ReadOnly Property IsReadOnly() As Boolean Implements IFileType.IsReadOnly
 		Get
 			Return m_bReadonly
 		End Get
@@ -45,6 +45,6 @@ Public MustInherit class FileType
 		m_bReadonly = bReadonly
 	End Sub
 
-	Public MustOverride Overloads Function CreateStream (Filename As String, OpenReadOnly As Boolean, mode As System.IO.FileMode) As IBaseStream Implements IFileType.CreateStream	'overloads
+	Public MustOverride Overloads Function CreateStream (Filename As String, OpenReadOnly As Boolean, mode As System.IO.FileMode) As IBaseStream	'overloads
 
 End Class
