@@ -88,7 +88,7 @@ namespace Evdavik.BaseData
                 return res;
             // for complex structures we need to document the extensioname/path as for internal extension members
             List<string> actargs = new List<string>(path.Length);
-            for (int i = 0; i < path.Length; i++)
+            for (int i = 1; i < path.Length; i++)
                 actargs.Add(path[i]);
             // Each PathResolve call removes the segments it used; a null result stops the walk.
             while (res != null && actargs.Count > 0)

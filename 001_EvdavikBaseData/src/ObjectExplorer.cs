@@ -27,7 +27,7 @@ namespace Evdavik.BaseData
 			return new T();
 		}
 		
-		public static object PathResolve(object r, IList<string> args, BindingFlags Flags = BindingFlags.Default)
+		public static object PathResolve(object r, IList<string> args, BindingFlags Flags = BindingFlags.Public | BindingFlags.Instance)
 		{
 
 			// first try fields or properties

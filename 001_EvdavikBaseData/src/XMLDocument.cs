@@ -142,7 +142,7 @@ namespace Evdavik.BaseData
                 throw new InvalidOperationException("No XMLDocument attached");
             // Items must exist before this call; extensions run only after every item has bound
             // its element.
-            foreach (var c in m_chunks)
+            foreach (var c in Chunks)
                 c.Load(this);
             foreach (var e in m_extensions)
                 e.AfterLoad();
@@ -159,13 +159,13 @@ namespace Evdavik.BaseData
             // of reusing their bound ones.
             if ((m_backup == null || m_backup.Count == 0))
             { // regular save
-                foreach (var c in m_chunks)
+                foreach (var c in Chunks)
                     if (!string.IsNullOrEmpty(c.Name) && !c.Specification.IsReadonly)
                         c.Save(m_doc);
             }
             else
             { // save into a separate xml document as used for copys
-                foreach (var c in m_chunks)
+                foreach (var c in Chunks)
                     if (!string.IsNullOrEmpty(c.Name) && !c.Specification.IsReadonly)
                         c.SaveCopy(m_doc);
             }
@@ -474,7 +474,7 @@ namespace Evdavik.BaseData
         static public object XMLToObject(string xml, Type ElementType)
         {
             if (ElementType == typeof(string))
-                return xml;
+                return XMLRootToObject("<s>" + xml + "</s>", ElementType);
             else if (ElementType.IsValueType)
             {
                 var cnv = System.ComponentModel.TypeDescriptor.GetConverter(ElementType);
@@ -501,7 +501,7 @@ namespace Evdavik.BaseData
         static public object XMLRootToObject(string xml, Type ElementType)
         {
             if (ElementType == typeof(string))
-                return xml;
+                return new XmlDocument { InnerXml = xml }.DocumentElement.InnerText;
             else if (ElementType.IsValueType)
             {
                 var cnv = System.ComponentModel.TypeDescriptor.GetConverter(ElementType);
