@@ -11,6 +11,12 @@ namespace DDT
 		System.Drawing.Color DTBackColor { get; set; }
 		System.Drawing.Rectangle DTBounds { get; }
 	}
+	/// <summary>
+	/// Marks an element that can be dragged and dropped.
+	/// </summary>
+	public interface IDragData
+	{
+	}
 	public interface IDragSource:IDragDropNode
 	{
 		System.Windows.Forms.IDataObject CreateDragData();

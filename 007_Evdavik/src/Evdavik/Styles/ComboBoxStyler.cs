@@ -92,7 +92,7 @@ namespace Evdavik.Styles
     {
         public event PaintEventHandler InternalPaint;
 
-        protected override void WndProc(ref Message m) {
+        protected override void WndProc(ref System.Windows.Forms.Message m) {
             if(!DesignMode) {
                 //WM_PAINT oder WM_NCPAINT oder WM_ERASEBKGND
                 if(m.Msg == 0x0F || m.Msg == 0x85 || m.Msg == 0x0014) {
