@@ -26,7 +26,7 @@ namespace DDT
 
         public bool CanDrop(IDataObject data)
         {
-            return (Array.IndexOf(data.GetFormats(), "appnode") >= 0);
+            return (Array.IndexOf(data.GetFormats(), "graph.risiko.xml") >= 0);
         }
 
         public void DropInside(DropData drop)
@@ -37,7 +37,7 @@ namespace DDT
  
         public IDragData FromDragData(IDataObject data)
         {
-            return (IDragData)(data.GetData("appnode"));
+            return (IDragData)(data.GetData("graph.risiko.xml"));
         }   
         protected virtual IDragData FromDragObject(IDataObject d)
         {
@@ -58,6 +58,7 @@ namespace DDT
         /// </summary>
         protected override void OnDragDrop(DragEventArgs drgevent)
         {
+            base.OnDragDrop(drgevent);
             drgevent.Effect = DragDropEffects.None;
             // Holding Shift or Ctrl at release turns the drop into a copy; otherwise it is a move.
             DragDropEffects action = (DragDropEffects)(Interaction.IIf((Control.ModifierKeys & (Keys.Shift | Keys.Control)) != 0, DragDropEffects.Copy, DragDropEffects.Move));
@@ -102,6 +103,7 @@ namespace DDT
         }
         protected override void OnDragLeave(EventArgs e)
         {
+            base.OnDragLeave(e);
             this.SetDropTarget(null, DragDropTreeView.dropaction.none);
         }
         protected override void OnDragOver(DragEventArgs drgevent)

@@ -70,28 +70,28 @@ namespace Evdavik {
         /// </summary>
         public System.Drawing.Drawing2D.GraphicsPath Path(System.Drawing.RectangleF Rect) {
             // The local r caps the radius below half the width or height (a 20x10 rectangle allows
-            // at most 10/2.2, about 4.5), but the arcs and lines below use Radius, not r.
+            // at most 10/2.2, about 4.5); the arcs and lines below use r.
             float r = Math.Min(Rect.Width / 2.2f, Math.Min(m_radius, Rect.Height / 2.2f));
             System.Drawing.Drawing2D.GraphicsPath path = new System.Drawing.Drawing2D.GraphicsPath(System.Drawing.Drawing2D.FillMode.Winding);
 
-            // Each arc spans 2*Radius square boxes; straight sides are shortened by Radius at
+            // Each arc spans 2*r square boxes; straight sides are shortened by r at
             // rounded corners so they meet the arc ends.
             if ((Rounds & Round.LeftTop) != 0)
-                path.AddArc(Rect.Left, Rect.Top, Radius * 2, Radius * 2, 180, 90);
+                path.AddArc(Rect.Left, Rect.Top, r * 2, r * 2, 180, 90);
             if ((Edges & Edge.Top) != 0)
-                path.AddLine(Rect.Left + ((Rounds & Round.LeftTop) != 0 ? Radius : 0), Rect.Top, Rect.Right - ((Rounds & Round.RightTop) != 0 ? Radius : 0), Rect.Top);
+                path.AddLine(Rect.Left + ((Rounds & Round.LeftTop) != 0 ? r : 0), Rect.Top, Rect.Right - ((Rounds & Round.RightTop) != 0 ? r : 0), Rect.Top);
             if ((Rounds & Round.RightTop) != 0)
-                path.AddArc(Rect.Right - 0 - 2 * Radius, Rect.Top, Radius * 2, Radius * 2, 270, 90);
+                path.AddArc(Rect.Right - 0 - 2 * r, Rect.Top, r * 2, r * 2, 270, 90);
             if ((Edges & Edge.Right) != 0)
-                path.AddLine(Rect.Right - 0, Rect.Top + ((Rounds & Round.RightTop) != 0 ? Radius : 0), Rect.Right - 0, Rect.Bottom - ((Rounds & Round.RightBottom) != 0 ? Radius : 0));
+                path.AddLine(Rect.Right - 0, Rect.Top + ((Rounds & Round.RightTop) != 0 ? r : 0), Rect.Right - 0, Rect.Bottom - ((Rounds & Round.RightBottom) != 0 ? r : 0));
             if ((Rounds & Round.RightBottom) != 0)
-                path.AddArc(Rect.Right - 0 - 2 * Radius, Rect.Bottom - 0 - 2 * Radius, Radius * 2, Radius * 2, 0, 90);
+                path.AddArc(Rect.Right - 0 - 2 * r, Rect.Bottom - 0 - 2 * r, r * 2, r * 2, 0, 90);
             if ((Edges & Edge.Bottom) != 0)
-                path.AddLine(Rect.Right - ((Rounds & Round.RightBottom) != 0 ? Radius : 0), Rect.Bottom - 0, Rect.Left + ((Rounds & Round.LeftBottom) != 0 ? Radius : 0), Rect.Bottom - 0);
+                path.AddLine(Rect.Right - ((Rounds & Round.RightBottom) != 0 ? r : 0), Rect.Bottom - 0, Rect.Left + ((Rounds & Round.LeftBottom) != 0 ? r : 0), Rect.Bottom - 0);
             if ((Rounds & Round.LeftBottom) != 0)
-                path.AddArc(Rect.Left, Rect.Bottom - 0 - 2 * Radius, Radius * 2, Radius * 2, 90, 90);
+                path.AddArc(Rect.Left, Rect.Bottom - 0 - 2 * r, r * 2, r * 2, 90, 90);
             if ((Edges & Edge.Left) != 0)
-                path.AddLine(Rect.Left, Rect.Bottom - ((Rounds & Round.LeftBottom) != 0 ? Radius : 0), Rect.Left, Rect.Top + ((Rounds & Round.LeftTop) != 0 ? Radius : 0));
+                path.AddLine(Rect.Left, Rect.Bottom - ((Rounds & Round.LeftBottom) != 0 ? r : 0), Rect.Left, Rect.Top + ((Rounds & Round.LeftTop) != 0 ? r : 0));
 
             return path;
         }

@@ -468,13 +468,14 @@ namespace WQCtrl
         protected int m_RemarkLines;
         public string Remark
         {
-            // m_Remark exists only after InitChoices ran with RemarkLines above zero.
-            get { return m_Remark.Text; }
-            set { m_Remark.Text = value; }
+            // m_Remark exists only after InitChoices ran with RemarkLines above zero; without it
+            // the remark is null and setting it does nothing.
+            get { return m_Remark?.Text; }
+            set { if (m_Remark != null) m_Remark.Text = value; }
         }
         public string RemarkLabel
         {
-            get { return m_RemarkLabel.Text; }
+            get { return m_RemarkLabel?.Text; }
             set
             {
                 if (m_RemarkLabel == null)

@@ -96,7 +96,7 @@ namespace WQCtrl
         }
 
         /// <summary>
-        /// A question without a remark box cannot be read here, because Remark needs m_Remark.
+        /// A question without a remark box has the remark null.
         /// </summary>
         public string get_remark(string nr)
         {

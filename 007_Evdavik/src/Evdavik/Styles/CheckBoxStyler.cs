@@ -16,6 +16,7 @@ namespace Evdavik.Styles
             if(!(owner is CheckBox))
                 throw new InvalidOperationException("owner of CheckBoxStyler is no Checkbox");
             owner.Paint += OnPaint;
+            owner.Validating += delegate { bool cancel = false; GetData(ref cancel); };
         }
 
         protected override Region InfoRegion
@@ -64,7 +65,8 @@ namespace Evdavik.Styles
                 (m_owner as CheckBox).Checked = !(m_owner as CheckBox).Checked;
                 ContextMenu m = MyContextMenu;
                 m.MenuItems["SetDefaultValue"].Enabled = !m_data.stylevalue.inherited;
-                m.MenuItems["DefaultSettings"].Visible = m_data.stylevalue.inherited;
+                if (m.MenuItems.ContainsKey("DefaultSettings"))
+                    m.MenuItems["DefaultSettings"].Visible = !m_data.stylevalue.inherited;
                 m.Show(m_owner, MenuLocation);
             }
         }

@@ -53,8 +53,7 @@ namespace Evdavik.Styles
             {
                 foreach (RadioButton item in m_owner.Buttons)
                     item.Checked = item.Equals(sender);
-                if (m_data.stylevalue.inherited)
-                    m_data.stylevalue.inherited = false;
+                m_data.Value = m_owner.check;
                 UpdateFont();
             }
         }

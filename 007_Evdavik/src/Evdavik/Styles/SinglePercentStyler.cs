@@ -30,13 +30,11 @@ namespace Evdavik.Styles
             if (double.TryParse(m_owner.Text, out number))
             {
                 // The text is turned back into a fraction, 50 becoming 0.5, and is stored as a
-                // double.
+                // float.
                 number /= 100;
-                // The boxed value is cast to double here but to float in SetData, so the stored
-                // type must be one that both casts accept.
-                if ((double)m_data.Value != number)
+                if ((float)m_data.Value != (float)number)
                 {
-                    m_data.Value = number;
+                    m_data.Value = (float)number;
                     UpdateFont();
                 }
                 Cancel = false;

@@ -24,15 +24,12 @@ namespace Evdavik.Styles
         {
             //haben wir eine Kommazahl
             double number;
-            // The text is parsed as a double and stored as a double, even though SetData casts the
-            // value to float.
+            // The text is parsed as a double and stored as a float, as SetData reads it.
             if (double.TryParse(m_owner.Text, out number))
             {
-                // The float is widened to double for the compare, so a value like 0.1 that float
-                // cannot hold exactly can differ from the parsed text.
-                if ((float)m_data.Value != number)
+                if ((float)m_data.Value != (float)number)
                 {
-                    m_data.Value = number;
+                    m_data.Value = (float)number;
                     UpdateFont();
                 }
                 Cancel = false;

@@ -121,7 +121,7 @@ namespace Evdavik.TGV {
                 if (IsCollapsable(r.Index)) i = ShowGroupLines(r.Index, bShow && !IsCollapsed(r.Index));
             }
             // Reached only when the group runs to the end of the grid.
-            return grouprow;
+            return Rows.Count - 1;
         }
 
         protected void CollapseGroup(int index, bool collapse) {
