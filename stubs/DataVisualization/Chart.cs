@@ -115,10 +115,5 @@ namespace System.Windows.Forms.DataVisualization.Charting
 			base.OnPaint(e);
 		}
 
-		internal void PaintChart(Graphics g, Rectangle bounds)
-		{
-			using (var b = new SolidBrush(BackColor))
-				g.FillRectangle(b, bounds);
-		}
 	}
 }
