@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Text;
 using Evdavik.Matrix;
-using Evdavik.DataSource;
 using System.Diagnostics;
 using System.CodeDom.Compiler;
 using System.IO;
@@ -81,7 +80,8 @@ namespace Evdavik.Destiny
 		public int RegisterA(IAllocator schaden, Drawing drawing, AllocationType sampling, string name)
 		{
 			// Names are compared ignoring case (see m_names), so a name that differs only in case
-			// is also rejected. The Dispenser constructor rejects an empty name.
+			// is also rejected. A nameless registration is named by its index, e.g. "#3".
+			if (string.IsNullOrEmpty(name)) name = "#" + m_rn.Count;
 			if (!string.IsNullOrEmpty(name))
 				if (Find(name) >= 0)
 					throw new InvalidOperationException(string.Format("Randomnumber-Name {0} already in use", name));
@@ -539,7 +539,7 @@ namespace Evdavik.Destiny
 			}
 
 			#region Index
-			private int m_index;
+			private int m_index = -1;
 			/// <summary>
 			/// Setting the index also passes it to every provider already held.
 			/// </summary>

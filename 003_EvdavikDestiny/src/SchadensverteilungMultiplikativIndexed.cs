@@ -12,9 +12,9 @@ namespace Evdavik.Destiny
 		/// </summary>
 		protected readonly int m_schaden1;
 		protected readonly int m_schaden2;
-		protected readonly Dispenser m_v1;
-		protected readonly Dispenser m_v2;
-		public SchadensverteilungMultiplikativIndexed(Dispenser v1,Dispenser v2)
+		protected readonly Destiny.Dispenser m_v1;
+		protected readonly Destiny.Dispenser m_v2;
+		public SchadensverteilungMultiplikativIndexed(Destiny.Dispenser v1,Destiny.Dispenser v2)
 		{
 			// A null dispenser is rejected, and so is one without an assigned slot (negative
 			// Index).

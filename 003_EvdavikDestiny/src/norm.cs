@@ -420,9 +420,8 @@ namespace Evdavik.Destiny
                 else if (r > 1e-300)
                 {
                     double xden, xnum;
-                    // Uses p, not r, so in the upper tail the logarithm is of p near 1 rather than
-                    // of the tail mass r.
-                    r = -2 * Math.Log(p);
+                    // Logarithm of the tail mass r, the smaller of p and 1-p.
+                    r = -2 * Math.Log(r);
                     xnum = Math.Log(2 * Math.PI * r);
                     xden = xnum / r + (2.0 - xnum) / (r * r) + (-14 + 6 * xnum - xnum * xnum) / (2 * r * r * r);
                     x = Math.Sqrt(r * (1 - xden));
