@@ -1,0 +1,136 @@
+// Stand-in for Excel, written for this project: Excel is a host program reached through COM by
+// CreateObject("Excel.Application"), and there is no COM under Mono. Mono's
+// Interaction.CreateObject makes the class whose ProgId fits from the assemblies beside the program,
+// so this plain class plugs in. It keeps the cells it is given; late-bound callers use Workbooks.Add(),
+// ActiveSheet, Worksheets(i), Cells(row, column).Value and Visible.
+using System.Collections.Generic;
+using System.Runtime.InteropServices;
+
+namespace Excel
+{
+	[ProgId("Excel.Application")]
+	public class Application
+	{
+		public Application()
+		{
+			Workbooks = new Workbooks(this);
+		}
+
+		public Workbooks Workbooks { get; }
+
+		/// <summary>The workbook added last (none before Workbooks.Add()).</summary>
+		public Workbook ActiveWorkbook { get; internal set; }
+
+		public Worksheet ActiveSheet => ActiveWorkbook?.ActiveSheet;
+
+		public Sheets Worksheets => ActiveWorkbook?.Worksheets;
+
+		/// <summary>Nothing is shown here; the flag is kept.</summary>
+		public bool Visible { get; set; }
+	}
+
+	public class Workbooks
+	{
+		private readonly Application m_application;
+		private readonly List<Workbook> m_books = new List<Workbook>();
+
+		internal Workbooks(Application application)
+		{
+			m_application = application;
+		}
+
+		/// <summary>A new workbook with one empty sheet; it becomes the active one.</summary>
+		public Workbook Add()
+		{
+			var book = new Workbook();
+			m_books.Add(book);
+			m_application.ActiveWorkbook = book;
+			return book;
+		}
+
+		public int Count => m_books.Count;
+
+		/// <summary>1-based, as in Excel.</summary>
+		public Workbook this[int index] => m_books[index - 1];
+	}
+
+	public class Workbook
+	{
+		public Workbook()
+		{
+			Worksheets = new Sheets();
+			ActiveSheet = Worksheets.Add();
+		}
+
+		public Sheets Worksheets { get; }
+
+		public Worksheet ActiveSheet { get; }
+	}
+
+	public class Sheets
+	{
+		private readonly List<Worksheet> m_sheets = new List<Worksheet>();
+
+		public Worksheet Add()
+		{
+			var sheet = new Worksheet { Name = "Sheet" + (m_sheets.Count + 1) };
+			m_sheets.Add(sheet);
+			return sheet;
+		}
+
+		public int Count => m_sheets.Count;
+
+		/// <summary>1-based, as in Excel.</summary>
+		public Worksheet this[int index] => m_sheets[index - 1];
+	}
+
+	public class Worksheet
+	{
+		private readonly Dictionary<long, object> m_values = new Dictionary<long, object>();
+
+		public string Name { get; set; }
+
+		/// <summary>The cell at a 1-based row and column.</summary>
+		public Range Cells(int row, int column)
+		{
+			if (row < 1 || column < 1) throw new System.ArgumentOutOfRangeException(row < 1 ? "row" : "column");
+			return new Range(this, row, column);
+		}
+
+		internal object Get(int row, int column)
+		{
+			object v;
+			return m_values.TryGetValue(((long)row << 32) | (uint)column, out v) ? v : null;
+		}
+
+		internal void Set(int row, int column, object value)
+		{
+			long key = ((long)row << 32) | (uint)column;
+			if (value == null) m_values.Remove(key);
+			else m_values[key] = value;
+		}
+	}
+
+	/// <summary>One cell of a sheet.</summary>
+	public class Range
+	{
+		private readonly Worksheet m_sheet;
+
+		internal Range(Worksheet sheet, int row, int column)
+		{
+			m_sheet = sheet;
+			Row = row;
+			Column = column;
+		}
+
+		public int Row { get; }
+
+		public int Column { get; }
+
+		public object Value
+		{
+			get { return m_sheet.Get(Row, Column); }
+			set { m_sheet.Set(Row, Column, value); }
+		}
+	}
+}
