@@ -52,7 +52,7 @@ Public Class DocumentHandler
             ' attached exactly once.
             If m_filehandling Is Nothing Then
                 m_filehandling = CType(Evdavik.GlobalRes.My.Settings.Item(FileHandlingOptions.DefaultSettingsName), FileHandlingOptions)
-                If m_filehandling Is Nothing Then m_filehandling = New FileHandlingOptions
+                If m_filehandling Is Nothing Then m_filehandling = New FileHandlingOptions : Evdavik.GlobalRes.My.Settings.Item(FileHandlingOptions.DefaultSettingsName) = m_filehandling
                 AddHandler m_filehandling.FileAutoSave, AddressOf Me.OnFileAutoSave
             End If
             Return m_filehandling
@@ -547,7 +547,7 @@ Public Class DocumentHandler
                 Dim o As Object
                 o = Evdavik.GlobalRes.My.Settings.Item("MRU")
                 m_recentfiles = CType(o, RecentFileList)
-                If m_recentfiles Is Nothing Then m_recentfiles = New RecentFileList
+                If m_recentfiles Is Nothing Then m_recentfiles = New RecentFileList : Evdavik.GlobalRes.My.Settings.Item(RecentFileList.DefaultSettingsName) = m_recentfiles
                 AddHandler m_recentfiles.FileClick, AddressOf Me.OnMRUClick
             End If
             Return m_recentfiles

@@ -33,8 +33,8 @@ Public Partial Class FileOpenPage
            ' With False, fh and rf stay Nothing until FHO and RFL are set. OnApply uses both, so
            ' they must be assigned first.
            If LoadDefault Then
-               RFL = CType(My.Settings.Item("MRU"), RecentFileList)
-               FHO = CType(My.Settings.Item("FileHandling"), FileHandlingOptions)
+               RFL = CType(Evdavik.GlobalRes.My.Settings.Item("MRU"), RecentFileList)
+               FHO = CType(Evdavik.GlobalRes.My.Settings.Item("FileHandling"), FileHandlingOptions)
            End If
        End Sub
 

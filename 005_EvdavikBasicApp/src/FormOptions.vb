@@ -70,13 +70,13 @@ Partial Public Class FormOptions
         End Get
     End Property
 
-    Public ReadOnly Property OKButton() As System.Windows.Forms.Button
+    Public ReadOnly Property OKButton() As System.Windows.Forms.Button Implements IFormOptions.OKButton
         Get
             Return Me.OK
         End Get
     End Property
 
-    Public ReadOnly Property HelpButton() As System.Windows.Forms.Button
+    Public ReadOnly Property HelpButton() As System.Windows.Forms.Button Implements IFormOptions.HelpButton
         Get
             Return Me.Help
         End Get

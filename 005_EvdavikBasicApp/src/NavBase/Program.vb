@@ -61,6 +61,15 @@ Namespace Global.NavBase
             m_commands.SetCommand("FilePageSetup", AddressOf m_printmanager.CmdPageSetup)
             m_commands.SetCommand("ExcelExport", AddressOf Evdavik.BasicApp.Export.CmdExcelExport)
             m_commands.SetCommand("EditCopy", AddressOf CmdEditCopy)
+            m_commands.SetCommand("FileNew", Sub() DocumentHandler.CmdFileNew())
+            m_commands.SetCommand("FileOpen", Sub() DocumentHandler.CmdFileOpen())
+            m_commands.SetCommand("FileSave", Sub() DocumentHandler.CmdFileSave())
+            m_commands.SetCommand("FileSaveAs", Sub() DocumentHandler.CmdFileSaveAs())
+            m_commands.SetCommand("FileExit", AddressOf CmdRequestExit)
+            m_commands.SetCommand("Refresh", AddressOf CmdRefresh)
+            m_commands.SetCommand("HelpAbout", AddressOf CmdHelpAbout)
+            m_commands.SetCommand("EditOptions", Sub() OptionsPageManager.CmdOptions(CurrentDocument, {"ToolPage"}))
+            AddHandler OptionsPageManager.AddOptions, AddressOf OnAddOptions
             ' Assigned through the property so the Modified and BeforeModified handlers are
             ' attached.
             Navigator = New HistNav.NavigatorStack
@@ -73,7 +82,7 @@ Namespace Global.NavBase
 #Region "Properties"
         Public Shared ReadOnly Property CurrentDocument As IDocument
             Get
-                Return Instance.m_currentDocument.Document
+                Return CType(Instance.m_currentDocument.Document, IDocument)
             End Get
         End Property
 
@@ -114,6 +123,9 @@ Namespace Global.NavBase
                 Evdavik.BasicApp.BaseMainWindow.Window = newmw
                 StartWindow()
                 CType(m_mainwindow, PagedFrameC.PagedFrameWindow).SetDetails(navigationright, details)
+                CType(m_mainwindow, PagedFrameC.PagedFrameWindow).Navigator = Navigator
+                CType(m_mainwindow, PagedFrameC.PagedFrameWindow).Commands = Commands
+                AddHandler m_mainwindow.Load, AddressOf OnMainWindowLoad
                 AddHandler m_mainwindow.Closing, AddressOf OnClosing
 
                 AddHandler m_mainwindow.HelpRequested, AddressOf Help.OnTreeViewHelpRequested
@@ -344,7 +356,7 @@ Namespace Global.NavBase
 
         End Sub
 
-        Overridable Sub HideSplash()
+        Overridable Sub HideSplash() Implements Evdavik.BasicApp.IMainWindow.HideSplash
             EndSplash()
         End Sub
 
@@ -370,7 +382,7 @@ Namespace Global.NavBase
         ''' ignored, so the count never goes negative.
         ''' </summary>
         Private m_wait As Integer
-        Sub BeginWaitCursor()
+        Sub BeginWaitCursor() Implements Evdavik.BasicApp.IMainWindow.BeginWaitCursor
             m_wait += 1
             If m_wait = 1 Then
                 MainWindow.Cursor = Cursors.WaitCursor
@@ -378,7 +390,7 @@ Namespace Global.NavBase
         End Sub
 
 
-        Sub EndWaitCursor()
+        Sub EndWaitCursor() Implements Evdavik.BasicApp.IMainWindow.EndWaitCursor
             If m_wait > 0 Then
                 m_wait -= 1
                 If m_wait = 0 Then
@@ -519,6 +531,12 @@ Namespace Global.NavBase
             CurrentNode.Refresh()
         End Sub
 
+        Overridable Sub CmdHelpAbout()
+            Using f As New Evdavik.BasicApp.FormAbout(New Label With {.Text = Appname, .Size = New Size(418, 326), .TextAlign = ContentAlignment.MiddleCenter})
+                f.ShowDialog(MainWindow)
+            End Using
+        End Sub
+
         ''' <summary>
         ''' The outer Finally restores the cursor count even if error reporting itself throws.
         ''' </summary>
@@ -542,6 +560,7 @@ Namespace Global.NavBase
 #End Region
 
         Protected Overridable Sub InitOptionsPages()
+            OptionsPageManager.AddPage(New Evdavik.BasicApp.ToolPageDefinition)
         End Sub
 
         Overridable Sub prepareprintdocument(pd As Evdavik.Render.HeadedPrintDocument)

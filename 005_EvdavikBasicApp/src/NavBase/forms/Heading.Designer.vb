@@ -28,7 +28,7 @@ Namespace Global.NavBase.forms
             Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
             Me.Strip = New Evdavik.BasicApp.HeaderStrip()
             Me.HomeBox = New System.Windows.Forms.PictureBox()
-            Me.PathControl1 = New NavBase.forms.PathControl()
+            Me.PathControl1 = New Evdavik.BasicApp.PathControl()
             Me.TableLayoutPanel1.SuspendLayout()
             CType(Me.HomeBox, System.ComponentModel.ISupportInitialize).BeginInit()
             Me.SuspendLayout()
@@ -123,6 +123,6 @@ Namespace Global.NavBase.forms
 
         End Sub
         Friend WithEvents hinweistext As System.Windows.Forms.Label
-        Friend WithEvents PathControl1 As NavBase.forms.PathControl
+        Friend WithEvents PathControl1 As Evdavik.BasicApp.PathControl
     End Class
 End Namespace
