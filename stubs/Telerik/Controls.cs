@@ -1,0 +1,210 @@
+// Stand-in for Telerik UI for WinForms, written for this project: the simple controls (label, text
+// boxes, button), each a RadControl around one element.
+using System;
+using System.ComponentModel;
+using System.Drawing;
+using System.Windows.Forms;
+
+namespace Telerik.WinControls.UI
+{
+    /// <summary>A label; with AutoSize (the default) it takes the size of its text.</summary>
+    public class RadLabel : RadControl
+    {
+        RadLabelElement element;
+
+        public RadLabel()
+        {
+            AutoSize = true;
+            BackColor = Color.Transparent;
+        }
+
+        public RadLabelElement LabelElement => element;
+
+        protected override void CreateChildItems(RadElement parent)
+        {
+            element = new RadLabelElement { StretchHorizontally = true, StretchVertically = true };
+            parent.Children.Add(element);
+        }
+
+        [DefaultValue(true)]
+        public override bool AutoSize
+        {
+            get => base.AutoSize;
+            set { base.AutoSize = value; AdjustSize(); }
+        }
+
+        public ContentAlignment TextAlignment
+        {
+            get => element.TextAlignment;
+            set => element.TextAlignment = value;
+        }
+
+        protected override void OnTextChanged(EventArgs e)
+        {
+            element.Text = Text;
+            AdjustSize();
+            base.OnTextChanged(e);
+            Invalidate();
+        }
+
+        protected override void OnFontChanged(EventArgs e)
+        {
+            base.OnFontChanged(e);
+            AdjustSize();
+        }
+
+        public override Size GetPreferredSize(Size proposedSize)
+        {
+            SizeF s = VisualElement.MeasureText(string.IsNullOrEmpty(Text) ? " " : Text, Font);
+            return new Size((int)Math.Ceiling(s.Width) + Padding.Horizontal, (int)Math.Ceiling(s.Height) + Padding.Vertical);
+        }
+
+        void AdjustSize()
+        {
+            if (AutoSize && Dock == DockStyle.None && element != null)
+                Size = GetPreferredSize(Size.Empty);
+        }
+    }
+
+    /// <summary>A single-line text box; Text and TextChanged are those of the box inside.</summary>
+    public class RadTextBox : RadControl
+    {
+        RadTextBoxElement element;
+
+        public RadTextBox()
+        {
+            BackColor = SystemColors.Window;
+        }
+
+        public RadTextBoxElement TextBoxElement => element;
+
+        protected override void CreateChildItems(RadElement parent)
+        {
+            element = new RadTextBoxElement { StretchVertically = true };
+            element.TextChanged += (s, e) => OnTextChanged(e);
+            parent.Children.Add(element);
+        }
+
+        public override string Text
+        {
+            get => element == null ? base.Text : element.Text;
+            set { if (element == null) base.Text = value; else element.Text = value; }
+        }
+
+        public HorizontalAlignment TextAlign
+        {
+            get => element.TextAlign;
+            set => element.TextAlign = value;
+        }
+
+        protected override void OnBackColorChanged(EventArgs e)
+        {
+            base.OnBackColorChanged(e);
+            element.BackColor = BackColor;
+            element.TextBoxItem.HostedControl.BackColor = BackColor.A == 255 ? BackColor : SystemColors.Window;
+        }
+
+        protected override void OnGotFocus(EventArgs e)
+        {
+            base.OnGotFocus(e);
+            element.TextBoxItem.HostedControl.Focus();
+        }
+    }
+
+    /// <summary>A text box control; same behaviour as RadTextBox over a RadTextBoxControlElement.</summary>
+    public class RadTextBoxControl : RadControl
+    {
+        RadTextBoxControlElement element;
+
+        public RadTextBoxControl()
+        {
+            BackColor = SystemColors.Window;
+        }
+
+        public RadTextBoxControlElement TextBoxElement => element;
+
+        protected override void CreateChildItems(RadElement parent)
+        {
+            element = new RadTextBoxControlElement { StretchVertically = true };
+            element.TextChanged += (s, e) => OnTextChanged(e);
+            parent.Children.Add(element);
+        }
+
+        public override string Text
+        {
+            get => element == null ? base.Text : element.Text;
+            set { if (element == null) base.Text = value; else element.Text = value; }
+        }
+
+        public HorizontalAlignment TextAlign
+        {
+            get => element.TextAlign;
+            set => element.TextAlign = value;
+        }
+
+        protected override void OnBackColorChanged(EventArgs e)
+        {
+            base.OnBackColorChanged(e);
+            element.BackColor = BackColor;
+            element.TextBoxItem.HostedControl.BackColor = BackColor.A == 255 ? BackColor : SystemColors.Window;
+        }
+
+        protected override void OnGotFocus(EventArgs e)
+        {
+            base.OnGotFocus(e);
+            element.TextBoxItem.HostedControl.Focus();
+        }
+    }
+
+    /// <summary>The face of a button: fill, frame and centred text, lit while hot or pressed.</summary>
+    public class RadButtonElement : LightVisualElement
+    {
+        internal bool Hot, Pressed;
+
+        public RadButtonElement()
+        {
+            TextAlignment = ContentAlignment.MiddleCenter;
+            Padding = new Padding(4, 2, 4, 2);
+        }
+
+        protected override void PaintElement(Telerik.WinControls.Paint.IGraphics graphics, Rectangle rectangle)
+        {
+            Color face = Pressed ? SystemColors.ControlDark : Hot ? SystemColors.ControlLight : SystemColors.Control;
+            graphics.FillRectangle(Bounds, face);
+            graphics.DrawRectangle(Bounds, SystemColors.ControlDarkDark);
+            PaintText(graphics, rectangle);
+        }
+    }
+
+    public class RadButton : RadControl
+    {
+        RadButtonElement element;
+
+        public RadButtonElement ButtonElement => element;
+
+        protected override void CreateChildItems(RadElement parent)
+        {
+            element = new RadButtonElement();
+            parent.Children.Add(element);
+        }
+
+        protected override void OnTextChanged(EventArgs e)
+        {
+            element.Text = Text;
+            base.OnTextChanged(e);
+        }
+
+        protected override void OnMouseEnter(EventArgs e) { element.Hot = true; Invalidate(); base.OnMouseEnter(e); }
+        protected override void OnMouseLeave(EventArgs e) { element.Hot = element.Pressed = false; Invalidate(); base.OnMouseLeave(e); }
+        protected override void OnMouseDown(MouseEventArgs e) { element.Pressed = true; Invalidate(); base.OnMouseDown(e); }
+        protected override void OnMouseUp(MouseEventArgs e) { element.Pressed = false; Invalidate(); base.OnMouseUp(e); }
+
+        protected override void OnKeyUp(KeyEventArgs e)
+        {
+            base.OnKeyUp(e);
+            if (e.KeyCode == Keys.Space || e.KeyCode == Keys.Return) OnClick(EventArgs.Empty);
+        }
+
+        public void PerformClick() => OnClick(EventArgs.Empty);
+    }
+}

@@ -1,0 +1,176 @@
+// Stand-in for Telerik UI for WinForms, written for this project: grid editors.
+//
+// Base class for an editor: BaseGridEditor. Override CreateEditorElement() (called once, on the
+// first EditorElement read) and Value; the grid calls Initialize(grid, value), BeginEdit(),
+// and at the end EndEdit() and reads Value. OnKeyDown: Return ends the edit, Escape cancels it.
+// OnValueChanging raises ValueChanging (the grid passes it on as its own ValueChanging).
+using System;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Linq;
+using System.Windows.Forms;
+
+namespace Telerik.WinControls.UI
+{
+    public interface IInputEditor
+    {
+        object Value { get; set; }
+        RadElement EditorElement { get; }
+        void BeginEdit();
+        bool EndEdit();
+    }
+
+    public abstract class BaseGridEditor : IInputEditor
+    {
+        RadElement editorElement;
+        object value;
+
+        /// <summary>The element shown over the cell while editing.</summary>
+        public virtual RadElement EditorElement => editorElement ?? (editorElement = CreateEditorElement());
+
+        protected abstract RadElement CreateEditorElement();
+
+        public virtual object Value
+        {
+            get => value;
+            set => this.value = value;
+        }
+
+        /// <summary>The grid that runs the edit.</summary>
+        public RadGridView OwnerGrid { get; private set; }
+
+        public bool IsInBeginEditMode { get; private set; }
+
+        public virtual Type DataType => typeof(object);
+
+        public event ValueChangingEventHandler ValueChanging;
+        public event EventHandler ValueChanged;
+
+        public virtual void Initialize(object owner, object value)
+        {
+            OwnerGrid = owner as RadGridView;
+            Value = value;
+        }
+
+        public virtual void BeginEdit()
+        {
+            IsInBeginEditMode = true;
+        }
+
+        public virtual bool EndEdit()
+        {
+            IsInBeginEditMode = false;
+            return true;
+        }
+
+        public virtual void OnKeyDown(KeyEventArgs e)
+        {
+            if (OwnerGrid == null) return;
+            if (e.KeyCode == Keys.Return)
+            {
+                OwnerGrid.EndEdit();
+                e.Handled = true;
+            }
+            else if (e.KeyCode == Keys.Escape)
+            {
+                OwnerGrid.CancelEdit();
+                e.Handled = true;
+            }
+        }
+
+        protected virtual void OnValueChanging(ValueChangingEventArgs e) => ValueChanging?.Invoke(this, e);
+
+        protected virtual void OnValueChanged() => ValueChanged?.Invoke(this, EventArgs.Empty);
+    }
+
+    /// <summary>Edits the cell's text; Value is the text (the grid converts it to the item's type).</summary>
+    public class RadTextBoxEditor : BaseGridEditor
+    {
+        protected override RadElement CreateEditorElement() => new RadTextBoxElement { StretchVertically = true };
+
+        RadTextBoxElement Box => (RadTextBoxElement)EditorElement;
+
+        public override void Initialize(object owner, object value)
+        {
+            base.Initialize(owner, value);
+            GridViewDataColumn c = OwnerGrid?.CurrentColumn;
+            Box.TextAlign = c != null && c.TextAlignment.ToString().EndsWith("Right") ? HorizontalAlignment.Right : HorizontalAlignment.Left;
+        }
+
+        public override object Value
+        {
+            get => Box.Text;
+            set => Box.Text = Convert.ToString(value, System.Globalization.CultureInfo.CurrentCulture);
+        }
+    }
+
+    /// <summary>A drop-down list of a combo box column's items.</summary>
+    public class RadDropDownListEditorElement : LightVisualElement, IControlHostElement
+    {
+        readonly ComboBox combo = new ComboBox { DropDownStyle = ComboBoxStyle.DropDownList, Visible = false, DisplayMember = "Value" };
+
+        public RadDropDownListEditorElement()
+        {
+            combo.KeyDown += (s, e) =>
+            {
+                OnKeyDown(e);
+                if (!e.Handled && !combo.DroppedDown) ElementTree?.OnUnhandledKeyDown(e);
+            };
+        }
+
+        Control IControlHostElement.HostedControl => combo;
+
+        public ComboBox HostedControl => combo;
+
+        internal void SetItems(IEnumerable<KeyValuePair<object, string>> items)
+        {
+            combo.Items.Clear();
+            foreach (var item in items) combo.Items.Add(item);
+        }
+
+        public object SelectedValue
+        {
+            get => combo.SelectedItem is KeyValuePair<object, string> p ? p.Key : null;
+            set
+            {
+                for (int i = 0; i < combo.Items.Count; i++)
+                    if (Equals(((KeyValuePair<object, string>)combo.Items[i]).Key, value)) { combo.SelectedIndex = i; return; }
+                combo.SelectedIndex = -1;
+            }
+        }
+
+        protected override SizeF MeasureOverride(SizeF availableSize) => new SizeF(80, combo.PreferredHeight);
+
+        protected override void OnElementTreeChanged(RadControl oldTree, RadControl newTree)
+        {
+            if (oldTree != null && combo.Parent == oldTree) oldTree.Controls.Remove(combo);
+            if (newTree != null) newTree.Controls.Add(combo);
+        }
+
+        protected override void DisposeManagedResources()
+        {
+            combo.Dispose();
+            base.DisposeManagedResources();
+        }
+    }
+
+    public class RadDropDownListEditor : BaseGridEditor
+    {
+        protected override RadElement CreateEditorElement() => new RadDropDownListEditorElement();
+
+        RadDropDownListEditorElement List => (RadDropDownListEditorElement)EditorElement;
+
+        public override void Initialize(object owner, object value)
+        {
+            var grid = owner as RadGridView;
+            List.SetItems((grid?.CurrentColumn as GridViewComboBoxColumn)?.GetItems() ?? Enumerable.Empty<KeyValuePair<object, string>>());
+            base.Initialize(owner, value);
+        }
+
+        public override object Value
+        {
+            get => List.SelectedValue;
+            set => List.SelectedValue = value;
+        }
+    }
+}

@@ -1,0 +1,124 @@
+// Stand-in for Telerik UI for WinForms, written for this project: layout panels. GridLayout places
+// each child in the cell named by its GridLayout.ColumnIndexProperty/RowIndexProperty values;
+// auto-sized columns and rows take their largest child, fixed ones their size, proportional ones
+// share what is left by weight (with none proportional, the last column takes the rest of the width).
+using System;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Linq;
+using System.Windows.Forms;
+
+namespace Telerik.WinControls.Layouts
+{
+    /// <summary>An element that only arranges its children.</summary>
+    public class LayoutPanel : RadElement
+    {
+    }
+
+    public enum GridLayoutSizingType
+    {
+        AutoSize,
+        Proportional,
+        Fixed
+    }
+
+    public class GridLayoutColumn
+    {
+        public GridLayoutSizingType SizingType { get; set; } = GridLayoutSizingType.Proportional;
+        public float FixedWidth { get; set; }
+        public float ProportionalWidthWeight { get; set; } = 1f;
+    }
+
+    public class GridLayoutRow
+    {
+        public GridLayoutSizingType SizingType { get; set; } = GridLayoutSizingType.Proportional;
+        public float FixedHeight { get; set; }
+        public float ProportionalHeightWeight { get; set; } = 1f;
+    }
+
+    public class GridLayout : LayoutPanel
+    {
+        public static readonly RadProperty ColumnIndexProperty = RadProperty.Register("ColumnIndex", typeof(int), typeof(GridLayout), 0);
+        public static readonly RadProperty RowIndexProperty = RadProperty.Register("RowIndex", typeof(int), typeof(GridLayout), 0);
+
+        public GridLayout()
+            : this(1, 1)
+        {
+        }
+
+        public GridLayout(int columns, int rows)
+        {
+            for (int i = 0; i < columns; i++) Columns.Add(new GridLayoutColumn());
+            for (int i = 0; i < rows; i++) Rows.Add(new GridLayoutRow());
+        }
+
+        public List<GridLayoutColumn> Columns { get; } = new List<GridLayoutColumn>();
+
+        public List<GridLayoutRow> Rows { get; } = new List<GridLayoutRow>();
+
+        float[] desiredWidths = new float[0], desiredHeights = new float[0];
+
+        int Col(RadElement e) => Math.Max(0, Math.Min(Columns.Count - 1, (int)e.GetValue(ColumnIndexProperty)));
+        int Row(RadElement e) => Math.Max(0, Math.Min(Rows.Count - 1, (int)e.GetValue(RowIndexProperty)));
+
+        protected override SizeF MeasureOverride(SizeF availableSize)
+        {
+            desiredWidths = new float[Columns.Count];
+            desiredHeights = new float[Rows.Count];
+            var big = new SizeF(float.MaxValue / 4, float.MaxValue / 4);
+            foreach (RadElement child in Children)
+            {
+                child.Measure(big);
+                if (Columns.Count == 0 || Rows.Count == 0) continue;
+                int c = Col(child), r = Row(child);
+                desiredWidths[c] = Math.Max(desiredWidths[c], child.DesiredSize.Width);
+                desiredHeights[r] = Math.Max(desiredHeights[r], child.DesiredSize.Height);
+            }
+            for (int i = 0; i < Columns.Count; i++)
+                if (Columns[i].SizingType == GridLayoutSizingType.Fixed) desiredWidths[i] = Columns[i].FixedWidth;
+            for (int i = 0; i < Rows.Count; i++)
+                if (Rows[i].SizingType == GridLayoutSizingType.Fixed) desiredHeights[i] = Rows[i].FixedHeight;
+            Padding p = Padding;
+            return new SizeF(desiredWidths.Sum() + p.Horizontal, desiredHeights.Sum() + p.Vertical);
+        }
+
+        static float[] Sizes<T>(IList<T> items, float[] desired, float total, Func<T, GridLayoutSizingType> type, Func<T, float> weight, bool fillLast)
+        {
+            var sizes = new float[items.Count];
+            float used = 0, weights = 0;
+            for (int i = 0; i < items.Count; i++)
+            {
+                if (type(items[i]) == GridLayoutSizingType.Proportional) weights += weight(items[i]);
+                else { sizes[i] = i < desired.Length ? desired[i] : 0; used += sizes[i]; }
+            }
+            float rest = Math.Max(0, total - used);
+            if (weights > 0)
+            {
+                for (int i = 0; i < items.Count; i++)
+                    if (type(items[i]) == GridLayoutSizingType.Proportional) sizes[i] = rest * weight(items[i]) / weights;
+            }
+            else if (fillLast && items.Count > 0)
+            {
+                sizes[items.Count - 1] += rest;
+            }
+            return sizes;
+        }
+
+        protected override SizeF ArrangeOverride(SizeF finalSize)
+        {
+            Padding p = Padding;
+            float[] widths = Sizes(Columns, desiredWidths, finalSize.Width - p.Horizontal, c => c.SizingType, c => c.ProportionalWidthWeight, true);
+            float[] heights = Sizes(Rows, desiredHeights, finalSize.Height - p.Vertical, r => r.SizingType, r => r.ProportionalHeightWeight, false);
+            foreach (RadElement child in Children)
+            {
+                if (Columns.Count == 0 || Rows.Count == 0) { child.Arrange(RectangleF.Empty); continue; }
+                int c = Col(child), r = Row(child);
+                float x = p.Left, y = p.Top;
+                for (int i = 0; i < c; i++) x += widths[i];
+                for (int i = 0; i < r; i++) y += heights[i];
+                child.Arrange(new RectangleF(x, y, widths[c], heights[r]));
+            }
+            return finalSize;
+        }
+    }
+}

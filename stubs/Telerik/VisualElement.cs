@@ -1,0 +1,133 @@
+// Stand-in for Telerik UI for WinForms, written for this project: elements that draw a fill, a
+// border and a line of text (VisualElement, LightVisualElement, RadLabelElement).
+using System;
+using System.Drawing;
+using Telerik.WinControls.Paint;
+
+namespace Telerik.WinControls
+{
+    public class VisualElement : RadElement
+    {
+        static readonly Graphics measureGraphics = Graphics.FromImage(new Bitmap(1, 1));
+        Font font;
+        string text = string.Empty;
+        Color foreColor = Color.Empty;
+        ContentAlignment textAlignment = ContentAlignment.MiddleLeft;
+
+        public Color BackColor { get; set; } = Color.Empty;
+
+        /// <summary>Own colour, else the parent's, else the host control's.</summary>
+        public Color ForeColor
+        {
+            get
+            {
+                if (!foreColor.IsEmpty) return foreColor;
+                for (RadElement p = Parent; p != null; p = p.Parent)
+                    if (p is VisualElement v && !v.foreColor.IsEmpty) return v.foreColor;
+                return ElementTree?.ForeColor ?? SystemColors.ControlText;
+            }
+            set { foreColor = value; Invalidate(); }
+        }
+
+        /// <summary>Own font, else the parent's, else the host control's.</summary>
+        public Font Font
+        {
+            get
+            {
+                if (font != null) return font;
+                for (RadElement p = Parent; p != null; p = p.Parent)
+                    if (p is VisualElement v && v.font != null) return v.font;
+                return ElementTree?.Font ?? System.Windows.Forms.Control.DefaultFont;
+            }
+            set { font = value; InvalidateLayout(); }
+        }
+
+        public bool DrawFill { get; set; }
+
+        public bool DrawBorder { get; set; }
+
+        public Color BorderColor { get; set; } = SystemColors.ControlDark;
+
+        public event EventHandler TextChanged;
+
+        public virtual string Text
+        {
+            get => text;
+            set
+            {
+                value = value ?? string.Empty;
+                if (text == value) return;
+                text = value;
+                OnTextChanged(EventArgs.Empty);
+                InvalidateLayout();
+            }
+        }
+
+        public ContentAlignment TextAlignment
+        {
+            get => textAlignment;
+            set { textAlignment = value; Invalidate(); }
+        }
+
+        protected virtual void OnTextChanged(EventArgs e) => TextChanged?.Invoke(this, e);
+
+        protected override SizeF MeasureContent(SizeF availableSize)
+        {
+            if (string.IsNullOrEmpty(Text)) return SizeF.Empty;
+            return MeasureText(Text, Font);
+        }
+
+        internal static SizeF MeasureText(string text, Font font)
+        {
+            lock (measureGraphics)
+            {
+                SizeF s = measureGraphics.MeasureString(text, font, PointF.Empty, StringFormat.GenericTypographic);
+                return new SizeF((float)Math.Ceiling(s.Width) + 4, (float)Math.Ceiling(Math.Max(s.Height, font.GetHeight())) + 2);
+            }
+        }
+
+        internal static StringFormat FormatFor(ContentAlignment a)
+        {
+            var f = new StringFormat(StringFormatFlags.NoWrap) { Trimming = StringTrimming.EllipsisCharacter };
+            if ((a & (ContentAlignment.TopCenter | ContentAlignment.MiddleCenter | ContentAlignment.BottomCenter)) != 0) f.Alignment = StringAlignment.Center;
+            else if ((a & (ContentAlignment.TopRight | ContentAlignment.MiddleRight | ContentAlignment.BottomRight)) != 0) f.Alignment = StringAlignment.Far;
+            if ((a & (ContentAlignment.MiddleLeft | ContentAlignment.MiddleCenter | ContentAlignment.MiddleRight)) != 0) f.LineAlignment = StringAlignment.Center;
+            else if ((a & (ContentAlignment.BottomLeft | ContentAlignment.BottomCenter | ContentAlignment.BottomRight)) != 0) f.LineAlignment = StringAlignment.Far;
+            return f;
+        }
+
+        protected override void PaintElement(IGraphics graphics, Rectangle rectangle)
+        {
+            if (DrawFill && !BackColor.IsEmpty) graphics.FillRectangle(Bounds, BackColor);
+            if (DrawBorder) graphics.DrawRectangle(Bounds, BorderColor);
+            PaintText(graphics, rectangle);
+        }
+
+        /// <summary>Draws Text into the rectangle less the padding.</summary>
+        protected virtual void PaintText(IGraphics graphics, Rectangle rectangle)
+        {
+            if (string.IsNullOrEmpty(Text)) return;
+            System.Windows.Forms.Padding p = Padding;
+            Rectangle r = new Rectangle(rectangle.X + p.Left, rectangle.Y + p.Top, rectangle.Width - p.Horizontal, rectangle.Height - p.Vertical);
+            using (StringFormat f = FormatFor(TextAlignment))
+                graphics.DrawString(Text, r, Font, ForeColor, f);
+        }
+    }
+
+    public class LightVisualElement : VisualElement
+    {
+    }
+}
+
+namespace Telerik.WinControls.UI
+{
+    /// <summary>A line of text.</summary>
+    public class RadLabelElement : LightVisualElement
+    {
+        public RadLabelElement()
+        {
+            StretchHorizontally = false;
+            StretchVertically = false;
+        }
+    }
+}
