@@ -1,0 +1,339 @@
+using System;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Diagnostics;
+using System.Drawing;
+using System.IO;
+using System.Reflection;
+using System.Threading;
+using System.Windows.Forms;
+using DDT;
+using IDropTarget = DDT.IDropTarget;
+using Evdavik.BaseCtrl;
+using Evdavik.Styles;
+using Evdavik.TGV;
+using WQCtrl;
+using Xunit;
+
+namespace Evdavik.Tests
+{
+    public class Part007Tests
+    {
+        static T Field<T>(object o, string name)
+        {
+            return (T)o.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(o);
+        }
+
+        static IEnumerable<object> Elemente(System.Collections.IEnumerable e)
+        {
+            foreach (object o in e)
+                yield return o;
+        }
+
+        static void Call(object o, string method, params object[] args)
+        {
+            Type t = o.GetType();
+            MethodInfo m = null;
+            for (; m == null; t = t.BaseType)
+                m = t.GetMethod(method, BindingFlags.NonPublic | BindingFlags.Public | BindingFlags.Instance | BindingFlags.DeclaredOnly);
+            m.Invoke(o, args);
+        }
+
+        // E11
+        [Fact]
+        public void BaseControlPaintsTheGradientOfBaseColors()
+        {
+            BaseColors.LighterBackground = Color.Red;
+            BaseColors.LightestBackground = Color.Red;
+            BaseColors.ApplyDefaultColors();
+            using (BaseControl c = new BaseControl { Size = new Size(50, 50) })
+            using (Bitmap bmp = new Bitmap(50, 50))
+            {
+                c.DrawToBitmap(bmp, new Rectangle(0, 0, 50, 50));
+                Assert.Equal(Color.Red.ToArgb(), bmp.GetPixel(25, 25).ToArgb());
+            }
+        }
+
+        [Fact]
+        public void GenericJABoxStacksLinesAndSeparatorsAndHidesByTag()
+        {
+            GenericJABox box = new GenericJABox();
+            Label a = new Label { Tag = "a" }, b = new Label { Tag = "b" };
+            box.AddLine(a, 22);
+            box.AddSeparator("Titel");
+            box.AddLine(b, 30);
+            Assert.Equal(14 + 22 + 22, b.Top);
+            box.HiddenLines = new[] { "a" };
+            Assert.False(a.Visible);
+            Assert.Equal(14 + 22, b.Top);
+            Assert.Equal(14 + 22 + 30 + 4, box.Height);
+        }
+
+        [Fact]
+        public void RadioCollectionSelectsByValue()
+        {
+            RadioCollection<int> rc = new RadioCollection<int>();
+            RadioButton r1 = new RadioButton(), r2 = new RadioButton();
+            rc.add(r1, 1);
+            rc.add(r2, 2);
+            rc.check = 2;
+            Assert.True(r2.Checked);
+            Assert.Equal(2, rc.check);
+            rc.check = 5;
+            Assert.False(r2.Checked);
+        }
+
+        [Fact]
+        public void CollapseBoxCollapsesAndExpands()
+        {
+            Panel parent = new Panel();
+            CollapseBox box = new CollapseBox { Width = 156 };
+            parent.Controls.Add(box);
+            Panel child = new Panel { Height = 40 };
+            box.ChildControl = child;
+            box.Collapse(false);
+            Assert.Contains(child, Elemente(box.Controls));
+            Assert.Equal(144, child.Width);
+            box.Toggle();
+            Assert.True(box.Collapsed);
+            Assert.DoesNotContain(child, Elemente(box.Controls));
+            Assert.Equal(26, box.Height);
+        }
+
+        [Fact]
+        public void KatalogFindsByNameIgnoringCaseAndSafeMainRefusesMissing()
+        {
+            Katalog k = new Katalog();
+            k.Add("Vorlage", 42);
+            Assert.Equal(42, k["VORLAGE"]);
+            Assert.Null(k["fehlt"]);
+            IKatalog safe = new SafeMain(k);
+            Assert.Throws<InvalidOperationException>(() => safe["fehlt"]);
+        }
+
+        [Fact]
+        public void DocumentLinkItemHandlerOpensTheLink()
+        {
+            string dir = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString());
+            Directory.CreateDirectory(dir);
+            string link = Path.Combine(dir, "link.sh"), marker = Path.Combine(dir, "geoeffnet");
+            File.WriteAllText(link, "#!/bin/sh\ntouch " + marker + "\n");
+            Process.Start("chmod", "+x " + link).WaitForExit();
+            ToolStripMenuItem item = new ToolStripMenuItem();
+            new DocumentLinkItemHandler(item, link);
+            item.PerformClick();
+            for (int i = 0; i < 50 && !File.Exists(marker); i++)
+                Thread.Sleep(100);
+            Assert.True(File.Exists(marker));
+        }
+
+        [Fact]
+        public void RoundRectangleCapsTheRadiusToTheRectangle()
+        {
+            RoundRectangle rr = new RoundRectangle { Radius = 10 };
+            // The first arc starts on the left edge one radius down: 10 / 2.2 in a 10 high rectangle.
+            Assert.InRange(rr.Path(new RectangleF(0, 0, 40, 10)).PathPoints[0].Y, 4.5f, 4.6f);
+        }
+
+        // E12
+        class Knoten : IStyledObject
+        {
+            public StyleClass Style;
+            public List<IStyledObject> Kinder = new List<IStyledObject>();
+            public IEnumerable<IStyledObject> GetChilds() { return Kinder; }
+            public StyleClass GetStyle() { return Style; }
+        }
+
+        static Style farbe = new Style("Farbe");
+
+        static Knoten Baum(out Knoten kind)
+        {
+            Knoten wurzel = new Knoten();
+            wurzel.Style = new StyleClass("Wurzel", wurzel, null);
+            wurzel.Style[farbe] = "blau";
+            kind = new Knoten();
+            kind.Style = new StyleClass("Kind", kind, wurzel.Style);
+            wurzel.Kinder.Add(kind);
+            return wurzel;
+        }
+
+        [Fact]
+        public void TextStylerShowsInheritedValueStoresEditAndResets()
+        {
+            Knoten kind;
+            Knoten wurzel = Baum(out kind);
+            StyledTextBox box = new StyledTextBox();
+            TextStyler styler = new TextStyler(box);
+            styler.SetStyle(new StyleData(kind.Style, farbe));
+            Assert.Equal("blau", box.Text);
+            Assert.True(box.Font.Italic);
+
+            box.Text = "rot";
+            Call(box, "OnValidating", new CancelEventArgs());
+            Assert.Equal("rot", kind.Style[farbe]);
+            Assert.False(box.Font.Italic);
+            wurzel.Style[farbe] = "gelb";
+            Assert.Equal("rot", box.Text);
+
+            ContextMenu menu = (ContextMenu)typeof(ControlStyler).GetProperty("MyContextMenu", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(styler);
+            menu.MenuItems["SetDefaultValue"].PerformClick();
+            Assert.Null(kind.Style[farbe]);
+            Assert.Equal("gelb", box.Text);
+            Assert.True(box.Font.Italic);
+        }
+
+        [Fact]
+        public void CheckBoxRadioAndSingleStylersStoreTheirEdits()
+        {
+            Knoten kind;
+            Knoten wurzel = Baum(out kind);
+            Style an = new Style("An"), wert = new Style("Wert"), wahl = new Style("Wahl");
+            wurzel.Style[an] = false;
+            wurzel.Style[wert] = 0.5f;
+            wurzel.Style[wahl] = 1;
+
+            CheckBox cb = new CheckBox();
+            new CheckBoxStyler(cb).SetStyle(new StyleData(kind.Style, an));
+            cb.Checked = true;
+            Call(cb, "OnValidating", new CancelEventArgs());
+            Assert.Equal(true, kind.Style[an]);
+
+            RadioCollection<int> rc = new RadioCollection<int>();
+            RadioButton r1 = new RadioButton(), r2 = new RadioButton();
+            rc.add(r1, 1);
+            rc.add(r2, 2);
+            new RadioCollectionStyler<int>(rc).SetStyle(new StyleData(kind.Style, wahl));
+            Call(r2, "OnMouseClick", new MouseEventArgs(MouseButtons.Left, 1, 1, 10, 0));
+            Assert.Equal(2, kind.Style[wahl]);
+
+            StyledTextBox tb = new StyledTextBox();
+            new SinglePercentStyler(tb).SetStyle(new StyleData(kind.Style, wert));
+            Assert.Equal("50", tb.Text);
+            tb.Text = "25";
+            Call(tb, "OnValidating", new CancelEventArgs());
+            Assert.Equal(0.25f, kind.Style[wert]);
+            Call(tb, "OnValidating", new CancelEventArgs());
+            Assert.Equal("25", tb.Text);
+        }
+
+        // E13
+        [Fact]
+        public void TreeGridViewCollapsesAndExpandsGroupsWithTheirRows()
+        {
+            TreeGridView g = new TreeGridView { GroupTitleColumn = "Titel", AllowUserToAddRows = false };
+            g.Columns.Add("Titel", "Titel");
+            g.Columns.Add("Name", "Name");
+            g.InitializeGroups(false);
+            object[][] rows = { new object[] { "A", "", 1 }, new object[] { "B", "", 2 }, new object[] { null, "x", 3 }, new object[] { null, "y", 3 } };
+            foreach (object[] r in rows)
+                g.Rows[g.Rows.Add(r[0], r[1])].Cells["_GroupLevel_"].Value = r[2];
+            g.CollapseGroup(1);
+            g.CollapseGroup(0);
+            Assert.False(g.Rows[1].Visible);
+            g.ExpandGroup(0);
+            Assert.True(g.Rows[1].Visible);
+            Assert.False(g.Rows[2].Visible || g.Rows[3].Visible);
+            g.ExpandGroup(1);
+            Assert.True(g.Rows[3].Visible);
+        }
+
+        // E14
+        [Fact]
+        public void RTFEditorFormatsTheSelectionAndGivesItsRtf()
+        {
+            RTFEditor.RTFEditor ed = new RTFEditor.RTFEditor();
+            RichTextBox rtb = Field<RichTextBox>(ed, "TextBox");
+            ed.Text = "Hallo Welt";
+            rtb.Select(0, 5);
+            Field<ToolStripButton>(ed, "m_Bold").PerformClick();
+            Field<ToolStripButton>(ed, "m_Italic").PerformClick();
+            Field<ToolStripSplitButton>(ed, "m_ForeColor").PerformButtonClick();
+            Field<ToolStripButton>(ed, "m_CenterAlign").PerformClick();
+            Assert.True(rtb.SelectionFont.Bold && rtb.SelectionFont.Italic);
+            Assert.Equal(Color.Red.ToArgb(), rtb.SelectionColor.ToArgb());
+            Assert.Equal(HorizontalAlignment.Center, rtb.SelectionAlignment);
+            Assert.Contains("\\b", ed.Rtf);
+            Assert.Equal("Schriftart", Field<ToolStripComboBox>(ed, "m_FontName").ToolTipText);
+        }
+
+        // E15
+        [Fact]
+        public void WQFormLaysOutQuestionsStoresAnswersAndRemarksAndMovesOn()
+        {
+            WQForm form = new WQForm { Width = 400 };
+            WQControl q1 = new WQControl("q1", "1", "Ist das so?");
+            q1.AddChoice(0, "ja", "Ja");
+            q1.AddChoice(1, "nein", "Nein");
+            q1.RemarkLines = 1;
+            q1.InitChoices();
+            WQControl q2 = new WQControl("q2", "2", "Und das?");
+            q2.AddChoice(0, 1, "Eins");
+            q2.InitChoices();
+            form.Controls.Add(q2);
+            form.Controls.Add(q1);
+            form.PerformLayout();
+            Assert.True(q2.Top >= q1.Bottom);
+
+            form.set_antwort("q1", "nein");
+            form.set_remark("q1", "Notiz 1");
+            Assert.Equal("nein", form.get_antwort("q1"));
+            Assert.Equal("Notiz 1", form.get_remark("q1"));
+            Assert.Null(form.get_remark("q2"));
+            form.set_remark("q2", "x");
+
+            TreeView tv = new TreeView();
+            TreeNode next = tv.Nodes.Add("weiter");
+            form.NextNode = next;
+            Assert.Equal("Weiter", form.ProceedText);
+            form.ProceedButton.PerformClick();
+            Assert.Same(next, tv.SelectedNode);
+        }
+
+        // E16
+        class Baumknoten : TreeNode, IDragData, IDropTargetSibling, IDropTarget
+        {
+            public Baumknoten(string t) : base(t) { }
+            public Color DTBackColor { get; set; }
+            public Rectangle DTBounds { get { return Bounds; } }
+            public bool HasDragDropParent() { return Parent == null; }
+            public IDropTarget DragDropParent() { return (IDropTarget)TreeView; }
+            public bool CanDrop(IDataObject d) { return true; }
+            public IDragData FromDragData(IDataObject d) { return (IDragData)d.GetData("graph.risiko.xml"); }
+            public void DropInside(DropData d) { ((TreeNode)d.element).Remove(); d.SourceDeleted = true; Nodes.Add((TreeNode)d.element); }
+            public void ParentInsertChildAfter(DropData d) { }
+            public void ParentInsertChildBefore(DropData d) { }
+        }
+
+        class Baumansicht : DragDropTreeView
+        {
+            public void Ziehe(TreeNode n, TreeNode ziel, int y)
+            {
+                Point p = PointToScreen(new Point(ziel.Bounds.Left + 5, y));
+                DragEventArgs e = new DragEventArgs(new DataObject("graph.risiko.xml", n), 0, p.X, p.Y, DragDropEffects.Move, DragDropEffects.None);
+                OnDragOver(e);
+                OnDragDrop(e);
+                Assert.Equal(DragDropEffects.Move, e.Effect);
+            }
+        }
+
+        [Fact]
+        public void DragDropTreeViewMovesBeforeAfterAndInside()
+        {
+            using (Form f = new Form())
+            {
+                Baumansicht tv = new Baumansicht { Dock = DockStyle.Fill };
+                f.Controls.Add(tv);
+                Baumknoten a = new Baumknoten("a"), b = new Baumknoten("b"), c = new Baumknoten("c");
+                tv.Nodes.AddRange(new TreeNode[] { a, b, c });
+                f.Show();
+                tv.Ziehe(c, a, a.Bounds.Top + 1);
+                Assert.Equal(new[] { c, a, b }, Elemente(tv.Nodes));
+                tv.Ziehe(c, b, b.Bounds.Bottom - 1);
+                Assert.Equal(new[] { a, b, c }, Elemente(tv.Nodes));
+                tv.Ziehe(a, b, b.Bounds.Top + b.Bounds.Height / 2);
+                Assert.Same(b, a.Parent);
+                Assert.Equal(new[] { b, c }, Elemente(tv.Nodes));
+            }
+        }
+    }
+}
