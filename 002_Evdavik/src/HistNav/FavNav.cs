@@ -9,8 +9,9 @@ using Evdavik.Commands;
 
 using System.Xml.Serialization;
 using System.Xml;
-using Evdavik.Serialization;
+using Evdavik.BaseData;
 using DDT;
+using IDropTarget = DDT.IDropTarget;
 
 
 using Evdavik;
@@ -327,7 +328,7 @@ namespace HistNav
             get
             {
                 if (string.IsNullOrEmpty(m_customname))
-                    return m_target.FullName;
+                    return m_target != null ? m_target.FullName : m_id;
                 else
                     return m_customname;
             }

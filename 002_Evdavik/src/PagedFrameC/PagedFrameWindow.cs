@@ -7,6 +7,7 @@ using Evdavik.Commands;
 using Evdavik.GlobalRes;
 using HistNav;
 using DDT;
+using Menu = Evdavik.Commands.Menu;
 
 namespace PagedFrameC {
   public class PagedFrameWindow: Form {
@@ -69,13 +70,22 @@ namespace PagedFrameC {
     public ToolStripMenuItem PageSetupMenu;
     private ToolStripButton ExportExcelTool;
     public ToolStripDropDownButton FavouritesTool;
+    private ZoomAgent zoom;
 
     public PagedFrameWindow() {
       InitializeComponent();
 
-      ZoomAgent zoom = new ZoomAgent();     // sorgt für Management und Eventhandling Zoom
+      zoom = new ZoomAgent();     // sorgt für Management und Eventhandling Zoom
       zoom.ZoomButton = toolZoomMenu;
       zoom.ZoomCustom = toolZoomCustom;
+      // the zoom items carry the names of the agent's commands: toolZoom200 runs "Zoom200"
+      foreach (ToolStripMenuItem mi in new ToolStripMenuItem[] { toolZoomIn2, toolZoomOut2, toolZoom400, toolZoom300, toolZoom200, toolZoom150, toolZoom100, toolZoom75, toolZoom50, toolZoom25 })
+        CommandAgent.Main[mi.Name.Substring(4)].AddItem(mi);
+      ToolStripStatusLabel statuslabel = new ToolStripStatusLabel();
+      ToolStripProgressBar statusbar = new ToolStripProgressBar();
+      statusbar.Visible = false;
+      StatusStrip1.Items.AddRange(new ToolStripItem[] { statuslabel, statusbar });
+      Evdavik.BaseData.StatusMessages.RegisterStatusStrip(statuslabel, statusbar);
 
       // TranslateMenu is virtual, so an override runs here before the derived class's constructor
       // body. It can rely on its field initializers but not on anything that body sets.
@@ -130,6 +140,7 @@ namespace PagedFrameC {
         SplitContainer1.SplitterDistance = TreeView1.Width;
       }
       Details.Dock = DockStyle.Fill;
+      zoom.ZoomTarget = Details as IZoomable;
     }
 
     private void TreeView1_AfterSelect(object sender, TreeViewEventArgs e) {
@@ -151,6 +162,7 @@ namespace PagedFrameC {
         if (m_Navigator != null)
           throw new InvalidOperationException("Can set Navigator only once");
         m_Navigator = value;
+        if (fn != null) fn.Navigator = value;
       }
     }
     public FavoriteFolder Favourites {
@@ -160,8 +172,8 @@ namespace PagedFrameC {
           throw new InvalidOperationException("Can set Navigator only once");
         m_Favorites = value;
 				fn = new FavNavAgent ();
-				// The agent takes the navigator as it is at this moment, so Navigator must be
-				// assigned before Favourites. A navigator assigned later never reaches this agent.
+				// The agent takes the navigator as it is at this moment; a navigator assigned
+				// later is passed on by the Navigator setter.
 				fn.Navigator = m_Navigator;
 				fn.Initialize(BackwardTool, ForwardTool, FavouritesTool, TreeView1);
 				fn.SetFavourites(value);

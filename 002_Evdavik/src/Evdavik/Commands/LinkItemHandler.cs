@@ -15,9 +15,9 @@ namespace Evdavik.Commands
         }
 
         /// <summary>
-        /// Set by the host application. While it is null, link clicks do nothing.
+        /// Opens the link in its associated program; the host application may replace it.
         /// </summary>
-        public static OpenLinkDelegate OpenLink;
+        public static OpenLinkDelegate OpenLink = Evdavik.BaseCtrl.DocumentLinkItemHandler.OpenDocument;
         public delegate void OpenLinkDelegate(string link);
 
         public void OnClick(object sender, EventArgs e)
