@@ -1,6 +1,6 @@
 using System;
 
-using rmce.common;
+using teldarel.common;
 using System.Windows.Forms;
 using System.ComponentModel;
 using Evdavik.DynXML;
@@ -11,8 +11,6 @@ using Evdavik.Basics;
 using Evdavik.BaseData;
 using System.Diagnostics;
 using System.Drawing.Drawing2D;
-using ChartControl;
-using dbtec.comdef;
 
 
 namespace Evdavik.Distribution
@@ -129,7 +127,8 @@ namespace Evdavik.Distribution
         bool m_DropImmediatly = false;
         public override void InitializeEditingControl( int rowIndex, object initialFormattedValue, DataGridViewCellStyle dataGridViewCellStyle )
         {
-            base.InitializeEditingControl( rowIndex, initialFormattedValue, dataGridViewCellStyle );
+            // Mono's text box cell swaps in its own text box here, so its base is skipped there.
+            if (Type.GetType( "Mono.Runtime" ) == null) base.InitializeEditingControl( rowIndex, initialFormattedValue, dataGridViewCellStyle );
             CabinetTextGridControl ctrl = this.DataGridView.EditingControl as CabinetTextGridControl;
             ctrl.NFC = m_nfc;
             ctrl.DropImmediatly( m_DropImmediatly );
@@ -269,9 +268,8 @@ namespace Evdavik.Distribution
             }
             set
             {
-                // IsAssignableFrom runs from the value's type toward CabinetCell, so only
-                // CabinetCell or one of its base types gets through.
-                if (value != null && !value.GetType().IsAssignableFrom( typeof( CabinetCell ) ))
+                // Only a CabinetCell or a cell derived from it gets through.
+                if (value != null && !typeof( CabinetCell ).IsAssignableFrom( value.GetType() ))
                 {
                     throw new InvalidCastException( "Must be a CustomCell" );
                 }

@@ -102,11 +102,8 @@ namespace Evdavik.Distribution
                 else
                     return new Constant(normal.ew);
             else
-                return new NormalAllocation(new NormalDistribution()
-                {
-                    Mu = normal.ew,
-                    Sigma = normal.GetDevAbsolute()
-                }, normal.ew,normal.GetDevAbsolute());
+                return new NormalAllocation(NormalDistribution.Create(normal.ew, normal.GetDevAbsolute()) as NormalDistribution,
+                    normal.ew,normal.GetDevAbsolute());
         }
         /// <summary>
         /// Same branching as CreateAllocator, but the NormalDistribution is returned directly.
@@ -120,11 +117,7 @@ namespace Evdavik.Distribution
                 else
                     return new Constant(normal.ew);
             else
-                return new NormalDistribution()
-                       {
-                           Mu = normal.ew,
-                           Sigma = normal.GetDevAbsolute()
-                       };
+                return NormalDistribution.Create(normal.ew, normal.GetDevAbsolute());
         }
 
         public override Series SchemeChart(Illustration parameter)
@@ -270,14 +263,14 @@ namespace Evdavik.Distribution
         }
 
         /// <summary>
-        /// The illustration must be an IllustrateLogNormal here. Empty parameters give
-        /// Constant.Zero.
+        /// Empty parameters give Constant.Zero; otherwise ew and DevAbsolute are each turned into
+        /// a distribution, as in the meta normal.
         /// </summary>
         public override IDistribution CreateDistribution(Illustration fd)
         {
-            IllustrateLogNormal normal = (IllustrateLogNormal)fd;
+            VerteilungMetaLogNormal normal = (VerteilungMetaLogNormal)fd;
             if (normal.IsEmpty()) return Constant.Zero;
-            return new LogNormalDistribution(normal.ew, normal.DevAbsolute);
+            return new MetaLogNormalDistribution(normal.ew.CreateDistribution(), normal.DevAbsolute.CreateDistribution());
         }
 
         public override Series SchemeChart(Illustration parameter)

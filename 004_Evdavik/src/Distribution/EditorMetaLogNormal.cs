@@ -1,7 +1,7 @@
 #region
 
 using System.Windows.Forms;
-using rmce.common;
+using teldarel.common;
 using Evdavik.BaseCtrl;
 using Evdavik.Controls;
 using Evdavik.GlobalRes;

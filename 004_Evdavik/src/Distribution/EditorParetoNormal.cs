@@ -1,6 +1,6 @@
 using System;
 using Evdavik.GlobalRes;
-using rmce.common;
+using teldarel.common;
 
 namespace Evdavik.Distribution
 {
@@ -13,22 +13,22 @@ namespace Evdavik.Distribution
             // default texts.
             OnCultureChanged();
 
-            m_binder = new rmce.common.FormattedBinder(typeof(IllustrateNormalPareto));
+            m_binder = new teldarel.common.FormattedBinder(typeof(IllustrateNormalPareto));
             m_binder.AddBinding(
                 hoehe, "ew",
                 cur1, "currency");
             m_binder.AddBinding(
-                StdAbwRelative, "DevAbsolute",
+                StdAbwAbsolute, "DevAbsolute",
                 cur2, "currency");
             m_binder.AddBinding(
-                StdAbwAbsolute, "DevRelative",
+                StdAbwRelative, "DevRelative",
                 percent1, "percent");
             m_binder.AddBinding(
                 QuantilBox, "grenze",
                 percent2, "percent");
             m_binder.AddBinding(
                 PotenzBox, "potenz",
-                percent1, "percent");
+                null, null);
         }
         protected override void OnCultureChanged()
         {

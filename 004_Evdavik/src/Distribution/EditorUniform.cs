@@ -2,7 +2,7 @@ using System;
 using System.Windows.Forms;
 using Evdavik.BaseCtrl;
 using Evdavik.GlobalRes;
-using rmce.common;
+using teldarel.common;
 
 namespace Evdavik.Distribution
 {

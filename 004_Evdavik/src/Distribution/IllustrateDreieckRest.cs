@@ -9,7 +9,7 @@ namespace Evdavik.Distribution
 	{
 		private double m_Rest = 0;
 
-		public override string Description(rmce.common.currency currency)
+		public override string Description(teldarel.common.currency currency)
 		{
 			// Rest is printed as a percentage, e.g. 0.25 gives "25%".
 			return String.Format("{0} {1}={2:0.#%}", base.Description(currency), GlobalRes.Localized.Strings["Szenario.Dreieck.Rest"], Rest);

@@ -1,7 +1,7 @@
 using System;
 using System.Xml;
 using System.Xml.Serialization;
-using destiny.format;
+using teldarel.common;
 using System.Globalization;
 
 namespace Evdavik.Distribution
@@ -18,7 +18,7 @@ namespace Evdavik.Distribution
 		private double m_DevRelative = 0;
 		private double m_ew = 0;
 
-		public override string Description(rmce.common.currency currency)
+		public override string Description(teldarel.common.currency currency)
 		{
 			string s = GlobalRes.Localized.Strings["Szenario.Normal"];
 			if (Absolute)

@@ -524,8 +524,8 @@ namespace Evdavik.Distribution
 
     public class VerteilungMetaParetoNormal : VerteilungMetaNormal
     {
-        private Cabinet m_grenze;
-        private Cabinet m_potenz;
+        private Cabinet m_grenze = new Cabinet();
+        private Cabinet m_potenz = new Cabinet();
         #region "implementierte Methoden"
         public override string Description(currency currency)
         {

@@ -9,7 +9,7 @@ namespace Evdavik.Distribution
 		{
 		}
 
-		public override string Description(rmce.common.currency currency)
+		public override string Description(teldarel.common.currency currency)
 		{
 			return String.Empty;
 		}
@@ -34,7 +34,7 @@ namespace Evdavik.Distribution
 				return false;
 		}
 
-		private Cabinet m_DevAbsolute = null;
+		private Cabinet m_DevAbsolute = new Cabinet();
 		public Cabinet DevAbsolute
 		{
 			get { return m_DevAbsolute; }
@@ -46,7 +46,7 @@ namespace Evdavik.Distribution
 			}
 		}
 		
-		private Cabinet m_ew = null;
+		private Cabinet m_ew = new Cabinet();
 		public Cabinet ew
 		{
 			get { return m_ew; }
