@@ -204,9 +204,9 @@ namespace Evdavik.Tests
             form.FavoriteInventar = inventar;
             form.NavigateTarget = main;
             form.UpdateTarget();
-            ToolStrip tools = form.Controls.OfType<ToolStrip>().Single();
-            tools.Items[1].PerformClick();
-            tools.Items[0].PerformClick();
+            Button[] buttons = form.Controls.OfType<FlowLayoutPanel>().Single().Controls.OfType<Button>().ToArray();
+            buttons[1].PerformClick();
+            buttons[0].PerformClick();
 
             FavoriteFolder folder = Assert.IsType<FavoriteFolder>(Assert.Single(inventar.Favourites));
             Assert.Equal("Bilanz", Assert.IsType<Favorite>(Assert.Single(folder.Favourites)).ID);

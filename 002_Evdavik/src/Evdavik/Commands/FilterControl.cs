@@ -23,5 +23,13 @@ namespace Evdavik.Commands
             Controls.Add(columnsBox);
             Size = new System.Drawing.Size(160, 44);
         }
+
+        /// <summary>
+        /// The drop-down that hosts this control takes its preferred size, which is the size set.
+        /// </summary>
+        public override System.Drawing.Size GetPreferredSize(System.Drawing.Size proposedSize)
+        {
+            return Size;
+        }
     }
 }

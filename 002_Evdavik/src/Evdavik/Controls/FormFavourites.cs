@@ -18,7 +18,7 @@ namespace Evdavik.Controls
         public event NavigatedToHandler NavigatedTo;
 
         private DragDropTreeView m_tree;
-        private ToolStripButton m_add;
+        private Button m_add;
         private FavoriteFolder m_inventar;
         private TreeView m_target;
 
@@ -37,12 +37,29 @@ namespace Evdavik.Controls
             m_tree.AfterExpand += OnExpandCollapse;
             m_tree.AfterCollapse += OnExpandCollapse;
 
-            m_add = new ToolStripButton("Hinzufügen", null, OnAdd);
-            ToolStrip tools = new ToolStrip(m_add, new ToolStripButton("Neuer Ordner", null, OnNewFolder));
-            tools.GripStyle = ToolStripGripStyle.Hidden;
+            m_add = new Button();
+            m_add.Text = "Hinzufügen";
+            m_add.AutoSize = true;
+            m_add.Click += OnAdd;
+            Button folder = new Button();
+            folder.Text = "Neuer Ordner";
+            folder.AutoSize = true;
+            folder.Click += OnNewFolder;
+            FlowLayoutPanel buttons = new FlowLayoutPanel();
+            buttons.Dock = DockStyle.Top;
+            buttons.AutoSize = true;
+            buttons.Controls.AddRange(new Control[] { m_add, folder });
 
             Controls.Add(m_tree);
-            Controls.Add(tools);
+            Controls.Add(buttons);
+        }
+
+        /// <summary>
+        /// The drop-down that hosts this control takes its preferred size, which is the size set.
+        /// </summary>
+        public override System.Drawing.Size GetPreferredSize(System.Drawing.Size proposedSize)
+        {
+            return Size;
         }
 
         public FavoriteFolder FavoriteInventar
