@@ -67,12 +67,44 @@ namespace BrineVel
             // nothing left over from an earlier edit.
             base.BeginEdit();
             CabinetDropDownElement element = this.EditorElement as CabinetDropDownElement;
+            // The boxes follow the picked distribution, so only its own properties are edited.
+            element.Parameter = Layout(Cabinet.PickedIllustration);
             element.PopupContentElement.Reset();
             element.PopupContentElement.InitializeWithData(Cabinet);
             // Subscribed on every BeginEdit and removed in EndEdit, so each edit session has
             // exactly one handler.
             element.CalculatorValueChanging += editorElement_CalculatorValueChanging;
             element.EditorContentElement.Focus();
+        }
+
+        /// <summary>
+        /// One box per parameter of the illustration's type, and the occurrence probability in
+        /// percent for a binomial one.
+        /// </summary>
+        static ParameterLayout Layout(Illustration ill)
+        {
+            var par = new ParameterLayout(ill.GetType());
+            if (ill is IllustrateDreieck)
+            {
+                par.Add(Resources.distMinimum, "Min");
+                par.Add(Resources.distPlanwert, "Mod");
+                par.Add(Resources.distMaximum, "Max");
+            }
+            else if (ill is IllustrateUniform)
+            {
+                par.Add(Resources.distMinimum, "Min");
+                par.Add(Resources.distMaximum, "Max");
+            }
+            else if (ill is IllustrateNormal)
+            {
+                par.Add(Resources.distPlanwert, "ew");
+                par.Add(Resources.distStreuung, "DevRelative").Faktor = 100;
+            }
+            else
+                par.Add(Resources.distPlanwert, "hoehe");
+            if (ill is Risikoaggregation.IBinonmial)
+                par.Add(Resources.distEintrittsWkt, "EintrittsWkt").Faktor = 100;
+            return par;
         }
 
         public override bool EndEdit()

@@ -2,7 +2,6 @@ using System.Collections.Generic;
 using System.Drawing;
 using System.Linq;
 using System.Windows.Forms;
-using CabinetDemo;
 using Evdavik.Distribution;
 using Telerik.WinControls;
 using Telerik.WinControls.Layouts;

@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Windows.Forms;
 using System.Threading;
 using Evdavik.Distribution;
-using Evdavik.Basics.Plot;
 using Risikoaggregation.Data;
 using System.Globalization;
 

@@ -68,4 +68,14 @@ namespace Risikoaggregation.Annotations {
     /// </summary>
     WithMembers = Itself | Members
   }
+
+  [AttributeUsage(AttributeTargets.Method | AttributeTargets.Parameter | AttributeTargets.Property |
+                  AttributeTargets.Delegate | AttributeTargets.Field)]
+  public sealed class NotNullAttribute : Attribute { }
+
+  [AttributeUsage(AttributeTargets.All)]
+  public sealed class UsedImplicitlyAttribute : Attribute { }
+
+  [AttributeUsage(AttributeTargets.Method)]
+  public sealed class NotifyPropertyChangedInvocatorAttribute : Attribute { }
 }

@@ -9,7 +9,6 @@ using Evdavik.BasicApp;
 using Evdavik.Commands;
 using Evdavik.Destiny;
 using Evdavik.Distribution;
-using Definitions = Evdavik.Destiny.Definitions;
 
 
 namespace Risikoaggregation.Data
@@ -26,8 +25,6 @@ namespace Risikoaggregation.Data
             [System.Diagnostics.DebuggerStepThrough]
             get
             {
-                // Only the lazily created instance is subscribed here. An inventar assigned
-                // through the setter is not subscribed, so its changes do not raise "Ausgaben".
                 if (m_ausgaben == null)
                 {
                     m_ausgaben = new Zahlungsinventar();
@@ -35,7 +32,12 @@ namespace Risikoaggregation.Data
                 }
                 return m_ausgaben;
             }
-            set => m_ausgaben = value;
+            set
+            {
+                // An inventar set by the XmlSerializer is subscribed like the lazily created one.
+                m_ausgaben = value;
+                m_ausgaben.PropertyChanged += M_ausgaben_PropertyChanged;
+            }
         }
 
         private void M_ausgaben_PropertyChanged(object sender, PropertyChangedEventArgs e)
@@ -55,7 +57,11 @@ namespace Risikoaggregation.Data
                 }
                 return m_einnahmen;
             }
-            set => m_einnahmen = value;
+            set
+            {
+                m_einnahmen = value;
+                m_einnahmen.PropertyChanged += M_einnahmen_PropertyChanged;
+            }
         }
 
         private void M_einnahmen_PropertyChanged(object sender, PropertyChangedEventArgs e)

@@ -80,8 +80,14 @@ namespace Risikoaggregation.Data
 		public Cabinet Distribution
 		{
 			// Created on first access, so this getter never returns null.
-			get => m_distribution ?? (m_distribution = new Cabinet());
-            set => m_distribution = value;
+			get => m_distribution ?? (Distribution = new Cabinet());
+            set
+            {
+                if (value == m_distribution) return;
+                m_distribution = value;
+                // Edits of the Cabinet in place are announced as a change of Distribution.
+                if (value != null) value.PropertyChanged += (s, e) => OnPropertyChanged(nameof(Distribution));
+            }
         }
 
 		/// <summary>

@@ -1,4 +1,3 @@
-using Destiny.Data;
 
 namespace Risikoaggregation.Data
 {

@@ -1,8 +1,6 @@
 using System;
 using System.Linq;
-using Destiny.Data;
 using System.Xml.Serialization;
-using ra.BasicOperations;
 
 namespace Risikoaggregation.Data
 {
@@ -33,6 +31,51 @@ namespace Risikoaggregation.Data
         /// Empty carries alpha 0 and NaN values, so any arithmetic on it stays NaN.
         /// </summary>
         protected static Quantil m_empty = new Quantil(0f, float.NaN, float.NaN);
+    }
+    /// <summary>
+    /// Mean, standard deviation and quantiles of one simulated vector. The vector is copied for
+    /// sorting and not kept.
+    /// </summary>
+    public class ergebnis
+    {
+        public static double[] Quantile = { 0.01, 0.05, 0.95, 0.99 };
+        public static double DefaultQuantil = 0.05;
+
+        public double mw { get; set; }
+        public double mwabw { get; set; }
+        [XmlElement("Quantil")]
+        public Quantil[] Quantils { get; set; }
+
+        public ergebnis()
+        {
+        }
+        public ergebnis(double[] werte)
+        {
+            double[] sortiert = (double[])werte.Clone();
+            Array.Sort(sortiert);
+            int n = sortiert.Length;
+            mw = n > 0 ? sortiert.Average() : double.NaN;
+            mwabw = n > 0 ? Math.Sqrt(sortiert.Sum(x => (x - mw) * (x - mw)) / n) : double.NaN;
+            Quantils = Quantile.Select(alpha =>
+            {
+                double q = double.NaN;
+                if (n > 0)
+                {
+                    // lineare Interpolation zwischen den benachbarten Werten
+                    double pos = alpha * (n - 1);
+                    int i = (int)Math.Floor(pos);
+                    q = i + 1 < n ? sortiert[i] + (pos - i) * (sortiert[i + 1] - sortiert[i]) : sortiert[n - 1];
+                }
+                return new Quantil((float)alpha, (float)q, (float)(mw - q));
+            }).ToArray();
+        }
+        /// <summary>
+        /// The quantile of the level alpha, or null when none was computed for it.
+        /// </summary>
+        public Quantil this[float alpha]
+        {
+            get { return Quantils?.FirstOrDefault(x => Math.Abs(x.alpha - alpha) < 1e-5f); }
+        }
     }
     public class simulergebnisse
     {
