@@ -262,6 +262,7 @@ namespace Evdavik.Tests
             status.Say("Rechne");
             Assert.Equal("Rechne", ((StatusStrip)panels.BottomToolStripPanel.Controls[0]).Items[0].Text);
             w.Close();
+            StatusMessages.RegisterStatusStrip(null, null);
         }
 
         [Fact]
