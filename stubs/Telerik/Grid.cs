@@ -216,7 +216,9 @@ namespace Telerik.WinControls.UI
     {
         GridTableElement table;
         readonly VScrollBar scroll = new VScrollBar { Visible = false };
-        readonly ElementHostControl editorHost = new ElementHostControl { Visible = false };
+        readonly ElementHostControl editorHost = new ElementHostControl { Bounds = Hidden };
+        // Mono paints a child shown late only on demand, so the editor host stays visible and is moved out of sight.
+        static readonly Rectangle Hidden = new Rectangle(-200, -200, 10, 10);
         readonly Dictionary<GridViewRowInfo, GridRowElement> rowElements = new Dictionary<GridViewRowInfo, GridRowElement>();
         readonly Dictionary<Type, BaseGridEditor> editors = new Dictionary<Type, BaseGridEditor>();
         GridViewRowInfo currentRow;
@@ -549,7 +551,6 @@ namespace Telerik.WinControls.UI
                 editorHost.RootElement.Children.Add(element);
             }
             PlaceEditor();
-            editorHost.Visible = true;
             editorHost.BringToFront();
             editorHost.DoElementLayout();
             editor.BeginEdit();
@@ -601,7 +602,7 @@ namespace Telerik.WinControls.UI
                 object value = editor.Value;
                 editor.ValueChanging -= Editor_ValueChanging;
                 ActiveEditor = null;
-                editorHost.Visible = false;
+                editorHost.Bounds = Hidden;
                 editorHost.RootElement.Children.Clear();
                 if (CanFocus) Focus();
                 if (commit && Rows.Contains(editRow))

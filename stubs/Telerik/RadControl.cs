@@ -126,6 +126,32 @@ namespace Telerik.WinControls
             if (layoutPending && initCount == 0) DoElementLayout();
         }
 
+        bool updateQueued, painting;
+
+        /// <summary>
+        /// Mono leaves some invalidated child controls unpainted (an editor shown over a grid
+        /// cell); a queued Update paints them.
+        /// </summary>
+        protected override void OnInvalidated(InvalidateEventArgs e)
+        {
+            base.OnInvalidated(e);
+            if (updateQueued || painting || !IsHandleCreated) return;
+            updateQueued = true;
+            BeginInvoke((MethodInvoker)delegate
+            {
+                updateQueued = false;
+                if (!IsDisposed) Update();
+            });
+        }
+
+        /// <summary>A control shown after its handle exists is painted once it is on screen.</summary>
+        protected override void OnVisibleChanged(EventArgs e)
+        {
+            base.OnVisibleChanged(e);
+            if (Visible && IsHandleCreated)
+                BeginInvoke((MethodInvoker)delegate { if (!IsDisposed) Invalidate(true); });
+        }
+
         protected override void OnFontChanged(EventArgs e)
         {
             base.OnFontChanged(e);
@@ -137,8 +163,16 @@ namespace Telerik.WinControls
             if (layoutPending && initCount == 0) DoElementLayout();
             base.OnPaint(e);
             var g = new RadGdiGraphics(e.Graphics);
-            foreach (RadElement child in RootElement.Children)
-                child.Paint(g);
+            painting = true;
+            try
+            {
+                foreach (RadElement child in RootElement.Children)
+                    child.Paint(g);
+            }
+            finally
+            {
+                painting = false;
+            }
         }
 
         #region focus and keys

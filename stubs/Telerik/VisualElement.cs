@@ -26,7 +26,7 @@ namespace Telerik.WinControls
                     if (p is VisualElement v && !v.foreColor.IsEmpty) return v.foreColor;
                 return ElementTree?.ForeColor ?? SystemColors.ControlText;
             }
-            set { foreColor = value; Invalidate(); }
+            set { if (foreColor == value) return; foreColor = value; Invalidate(); }
         }
 
         /// <summary>Own font, else the parent's, else the host control's.</summary>
@@ -39,7 +39,7 @@ namespace Telerik.WinControls
                     if (p is VisualElement v && v.font != null) return v.font;
                 return ElementTree?.Font ?? System.Windows.Forms.Control.DefaultFont;
             }
-            set { font = value; InvalidateLayout(); }
+            set { if (Equals(font, value)) return; font = value; InvalidateLayout(); }
         }
 
         public bool DrawFill { get; set; }
@@ -66,7 +66,7 @@ namespace Telerik.WinControls
         public ContentAlignment TextAlignment
         {
             get => textAlignment;
-            set { textAlignment = value; Invalidate(); }
+            set { if (textAlignment == value) return; textAlignment = value; Invalidate(); }
         }
 
         protected virtual void OnTextChanged(EventArgs e) => TextChanged?.Invoke(this, e);
@@ -81,8 +81,8 @@ namespace Telerik.WinControls
         {
             lock (measureGraphics)
             {
-                SizeF s = measureGraphics.MeasureString(text, font, PointF.Empty, StringFormat.GenericTypographic);
-                return new SizeF((float)Math.Ceiling(s.Width) + 4, (float)Math.Ceiling(Math.Max(s.Height, font.GetHeight())) + 2);
+                SizeF s = measureGraphics.MeasureString(text, font);
+                return new SizeF((float)Math.Ceiling(s.Width) + 6, (float)Math.Ceiling(Math.Max(s.Height, font.GetHeight())) + 2);
             }
         }
 
