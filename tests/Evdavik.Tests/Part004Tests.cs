@@ -224,6 +224,7 @@ namespace Evdavik.Tests
                 var list = All(c).OfType<ListBox>().First();
                 list.SelectedItem = "dreieck";
                 Type(Box(All(c).OfType<EditorDreieck>().First(), "Max"), "9");
+                Assert.Equal(3, All(c).OfType<System.Windows.Forms.DataVisualization.Charting.Chart>().First().Series[0].Points.Count);
             }
         }
 
