@@ -81,11 +81,11 @@ namespace Risikoaggregation
             Controls.Add(menu);
             MainMenuStrip = menu;
             FormClosing += (s, e) => e.Cancel = !handler.CanDiscard();
-            FormClosed += (s, e) =>
+            FormClosed += (s, e) => handler.OnExit();
+            Disposed += (s, e) =>
             {
                 current.DocumentChanged -= DocumentChanged;
                 current.DocumentInfoChanged -= DocumentInfoChanged;
-                handler.OnExit();
             };
 
             handler.ProcessCommandline(args);
@@ -157,7 +157,11 @@ namespace Risikoaggregation
             int i = Zeile(grid);
             if (i < 0 || i + richtung < 0 || i + richtung >= grid.Rows.Count)
                 return;
+            // The grid is detached while the list holds one line twice between the two steps.
+            object quelle = grid.DataSource;
+            grid.DataSource = null;
             Inventar(grid).SwapLines(i, i + richtung);
+            grid.DataSource = quelle;
             grid.CurrentRow = grid.Rows[i + richtung];
         }
 
