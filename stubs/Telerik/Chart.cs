@@ -213,6 +213,13 @@ namespace Telerik.WinControls.UI
             Range x = Nice(xmin, xmax, 8);
             float widest = Math.Max(g.MeasureString(Label(x.Min, x.Step), font).Width, g.MeasureString(Label(x.Max, x.Step), font).Width) + 12;
             x = Nice(xmin, xmax, Math.Max(1, (int)((right - left) / widest)));
+            if (hLabels)
+            {
+                // the outer tick labels are centred on their ticks, so the plot leaves room for their halves
+                left = Math.Max(left, area.X + g.MeasureString(Label(x.Min, x.Step), font).Width / 2 + 2);
+                right = Math.Min(right, area.Right - g.MeasureString(Label(x.Max, x.Step), font).Width / 2 - 2);
+                if (right - left < 10) return;
+            }
 
             bool grid = view.ShowGrid;
             using (var axisPen = new Pen(Color.FromArgb(140, 140, 140)))
@@ -289,6 +296,8 @@ namespace Telerik.WinControls.UI
         }
 
         public RadChartElement ChartElement => chartElement;
+
+        protected override Size DefaultSize => new Size(350, 250);
 
         public ChartArea AreaDesign
         {

@@ -78,6 +78,8 @@ namespace Telerik.WinControls.UI
 
         public RadTextBoxElement TextBoxElement => element;
 
+        protected override Size DefaultSize => new Size(100, 20);
+
         protected override void CreateChildItems(RadElement parent)
         {
             element = new RadTextBoxElement { StretchVertically = true };
@@ -101,13 +103,13 @@ namespace Telerik.WinControls.UI
         {
             base.OnBackColorChanged(e);
             element.BackColor = BackColor;
-            element.TextBoxItem.HostedControl.BackColor = BackColor.A == 255 ? BackColor : SystemColors.Window;
+            element.TextBoxItem.BackColor = BackColor.A == 255 ? BackColor : SystemColors.Window;
         }
 
         protected override void OnGotFocus(EventArgs e)
         {
             base.OnGotFocus(e);
-            element.TextBoxItem.HostedControl.Focus();
+            element.TextBoxItem.Focus(false);
         }
     }
 
@@ -122,6 +124,8 @@ namespace Telerik.WinControls.UI
         }
 
         public RadTextBoxControlElement TextBoxElement => element;
+
+        protected override Size DefaultSize => new Size(125, 20);
 
         protected override void CreateChildItems(RadElement parent)
         {
@@ -146,13 +150,13 @@ namespace Telerik.WinControls.UI
         {
             base.OnBackColorChanged(e);
             element.BackColor = BackColor;
-            element.TextBoxItem.HostedControl.BackColor = BackColor.A == 255 ? BackColor : SystemColors.Window;
+            element.TextBoxItem.BackColor = BackColor.A == 255 ? BackColor : SystemColors.Window;
         }
 
         protected override void OnGotFocus(EventArgs e)
         {
             base.OnGotFocus(e);
-            element.TextBoxItem.HostedControl.Focus();
+            element.TextBoxItem.Focus(false);
         }
     }
 
@@ -181,6 +185,8 @@ namespace Telerik.WinControls.UI
         RadButtonElement element;
 
         public RadButtonElement ButtonElement => element;
+
+        protected override Size DefaultSize => new Size(110, 24);
 
         protected override void CreateChildItems(RadElement parent)
         {

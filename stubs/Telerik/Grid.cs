@@ -249,6 +249,8 @@ namespace Telerik.WinControls.UI
 
         public GridTableElement TableElement => table;
 
+        protected override Size DefaultSize => new Size(240, 150);
+
         public GridViewColumnCollection Columns => MasterTemplate.Columns;
 
         public GridViewRowCollection Rows => MasterTemplate.Rows;
@@ -561,7 +563,7 @@ namespace Telerik.WinControls.UI
         void FocusEditor(RadElement element)
         {
             foreach (RadElement e in Flatten(element))
-                if (e is RadTextBoxItem t) { t.HostedControl.Focus(); t.HostedControl.SelectAll(); return; }
+                if (e is RadTextBoxItem t) { t.Focus(true); return; }
                 else if (e is RadDropDownListEditorElement d) { d.HostedControl.Focus(); return; }
             if (!editorHost.Focused) editorHost.FocusElement(element);
         }

@@ -29,22 +29,33 @@ namespace Telerik.WinControls
 
 namespace Telerik.WinControls.UI
 {
+    /// <summary>
+    /// A text box; its WinForms TextBox exists while the item is in a host control (made when it
+    /// goes in, disposed when it comes out; text and alignment are kept).
+    /// </summary>
     public class RadTextBoxItem : RadElement, IControlHostElement
     {
-        readonly TextBox textBox;
-        string lastText = string.Empty;
+        TextBox textBox;
+        string text = string.Empty;
+        HorizontalAlignment textAlign;
+        Color backColor = SystemColors.Window;
         bool reverting;
 
         public RadTextBoxItem()
         {
-            textBox = new TextBox { BorderStyle = BorderStyle.None, Visible = false };
-            textBox.TextChanged += TextBox_TextChanged;
-            textBox.KeyDown += (s, e) => Route(e, t => t.CallKeyDown(e), true);
-            textBox.KeyPress += (s, e) => { KeyTarget.CallKeyPress(e); };
-            textBox.KeyUp += (s, e) => KeyTarget.CallKeyUp(e);
-            textBox.GotFocus += (s, e) => ElementTree?.FocusElementOnly(KeyTarget);
             StretchVertically = false;
             Alignment = ContentAlignment.MiddleLeft;
+        }
+
+        TextBox Create()
+        {
+            var box = new TextBox { BorderStyle = BorderStyle.None, Visible = false, Text = text, TextAlign = textAlign, BackColor = backColor };
+            box.TextChanged += TextBox_TextChanged;
+            box.KeyDown += (s, e) => Route(e);
+            box.KeyPress += (s, e) => KeyTarget.CallKeyPress(e);
+            box.KeyUp += (s, e) => KeyTarget.CallKeyUp(e);
+            box.GotFocus += (s, e) => ElementTree?.FocusElementOnly(KeyTarget);
+            return box;
         }
 
         /// <summary>The element whose key handlers see this box's keys.</summary>
@@ -52,6 +63,7 @@ namespace Telerik.WinControls.UI
 
         Control IControlHostElement.HostedControl => textBox;
 
+        /// <summary>The TextBox shown while the item is in a host control, else null.</summary>
         public TextBox HostedControl => textBox;
 
         public event TextChangingEventHandler TextChanging;
@@ -59,52 +71,88 @@ namespace Telerik.WinControls.UI
 
         public string Text
         {
-            get => textBox.Text;
-            set => textBox.Text = value ?? string.Empty;
+            get => textBox?.Text ?? text;
+            set
+            {
+                value = value ?? string.Empty;
+                if (textBox != null)
+                {
+                    textBox.Text = value;
+                    return;
+                }
+                if (value == text || !Changing(value)) return;
+                text = value;
+                TextChanged?.Invoke(this, EventArgs.Empty);
+            }
         }
 
         public HorizontalAlignment TextAlign
         {
-            get => textBox.TextAlign;
-            set => textBox.TextAlign = value;
+            get => textAlign;
+            set { textAlign = value; if (textBox != null) textBox.TextAlign = value; }
         }
 
-        void Route(KeyEventArgs e, Action<RadElement> call, bool bubble)
+        public Color BackColor
         {
-            call(KeyTarget);
-            if (!e.Handled && bubble) ElementTree?.OnUnhandledKeyDown(e);
+            get => backColor;
+            set { backColor = value; if (textBox != null) textBox.BackColor = value; }
+        }
+
+        public void Focus(bool selectAll)
+        {
+            if (textBox == null) return;
+            textBox.Focus();
+            if (selectAll) textBox.SelectAll();
+        }
+
+        void Route(KeyEventArgs e)
+        {
+            KeyTarget.CallKeyDown(e);
+            if (!e.Handled) ElementTree?.OnUnhandledKeyDown(e);
             if (e.Handled) e.SuppressKeyPress = true;
+        }
+
+        bool Changing(string newText)
+        {
+            var args = new TextChangingEventArgs(text, newText);
+            TextChanging?.Invoke(this, args);
+            return !args.Cancel;
         }
 
         void TextBox_TextChanged(object sender, EventArgs e)
         {
             if (reverting) return;
-            var args = new TextChangingEventArgs(lastText, textBox.Text);
-            TextChanging?.Invoke(this, args);
-            if (args.Cancel)
+            if (!Changing(textBox.Text))
             {
                 reverting = true;
                 int caret = Math.Max(0, textBox.SelectionStart - 1);
-                textBox.Text = lastText;
-                textBox.SelectionStart = Math.Min(caret, lastText.Length);
+                textBox.Text = text;
+                textBox.SelectionStart = Math.Min(caret, text.Length);
                 reverting = false;
                 return;
             }
-            lastText = textBox.Text;
+            text = textBox.Text;
             TextChanged?.Invoke(this, EventArgs.Empty);
         }
 
         protected override SizeF MeasureOverride(SizeF availableSize)
         {
-            SizeF t = VisualElement.MeasureText(textBox.Text.Length > 0 ? textBox.Text : "0", textBox.Font);
-            return new SizeF(Math.Max(60, t.Width), textBox.PreferredHeight);
+            Font font = ElementTree?.Font ?? Control.DefaultFont;
+            SizeF t = VisualElement.MeasureText(Text.Length > 0 ? Text : "0", font);
+            return new SizeF(Math.Max(60, t.Width), textBox?.PreferredHeight ?? (int)Math.Ceiling(font.GetHeight()) + 3);
         }
 
         protected override void OnElementTreeChanged(RadControl oldTree, RadControl newTree)
         {
-            if (oldTree != null && textBox.Parent == oldTree) oldTree.Controls.Remove(textBox);
+            if (textBox != null)
+            {
+                text = textBox.Text;
+                textBox.Dispose();
+                textBox = null;
+            }
             if (newTree != null)
             {
+                textBox = Create();
                 textBox.Font = newTree.Font;
                 newTree.Controls.Add(textBox);
                 newTree.RequestLayout();
@@ -113,7 +161,7 @@ namespace Telerik.WinControls.UI
 
         protected override void DisposeManagedResources()
         {
-            textBox.Dispose();
+            textBox?.Dispose();
             base.DisposeManagedResources();
         }
     }
