@@ -43,7 +43,8 @@ namespace Risikoaggregation
             datei.DropDownItems.Add(Resources.menuSpeichern, null, (s, e) => handler.CmdFileSave());
             datei.DropDownItems.Add(Resources.menuSpeichernUnter, null, (s, e) => handler.CmdFileSaveAs());
             datei.DropDownItems.Add(new ToolStripSeparator());
-            datei.DropDownItems.Add(Resources.menuBeenden, null, (s, e) => Close());
+            var beenden = (ToolStripMenuItem)datei.DropDownItems.Add(Resources.menuBeenden, null, (s, e) => Close());
+            handler.recentfiles.initmenu(datei, beenden);
             var menu = new MenuStrip();
             menu.Items.Add(datei);
             menu.Items.Add(Resources.menuSimulieren, null, (s, e) => Simulieren());
@@ -81,7 +82,11 @@ namespace Risikoaggregation
             Controls.Add(menu);
             MainMenuStrip = menu;
             FormClosing += (s, e) => e.Cancel = !handler.CanDiscard();
-            FormClosed += (s, e) => handler.OnExit();
+            FormClosed += (s, e) =>
+            {
+                handler.OnExit();
+                Evdavik.GlobalRes.My.Settings.Save();
+            };
             Disposed += (s, e) =>
             {
                 current.DocumentChanged -= DocumentChanged;
