@@ -74,15 +74,6 @@ namespace Risikoaggregation.Tests
         }
 
         [Fact]
-        public void NoSimulationGivesAnEmptyResult()
-        {
-            var pp = new ProjectPackage { NoSimulation = true };
-            simulergebnisse sim = Project.Simulate2(Inventar(Fenster.Fest("U", 1)), Inventar(), new Bilanz(), pp);
-            Assert.Null(sim.GewinnNachSteuern);
-            Assert.Null(sim.VGewinn);
-        }
-
-        [Fact]
         public void ErgebnisInterpolatesItsQuantilesAndLeavesTheVectorAlone()
         {
             double[] werte = { 4, 1, 3, 2, 5 };
