@@ -21,6 +21,7 @@ Public Class BasicAppTests
         Assert.Equal("Testapp", app.MW.Text)
         GotoTable()
         Assert.Equal("Tabelle", app.CurrentNode.Text)
+        Assert.True(CType(app.MW.Controls.Find("MainToolStrip", True)(0), ToolStrip).Items("BackwardTool").Enabled)
         Assert.Same(app.CurrentNode.control(), app.CurrentNode.control().Parent.Controls(app.CurrentNode.control().Parent.Controls.Count - 1))
         Assert.True(app.Navigator.Step(-1))
         Assert.Equal("Start", app.CurrentNode.Text)

@@ -125,6 +125,7 @@ Namespace Global.NavBase
                 CType(m_mainwindow, PagedFrameC.PagedFrameWindow).SetDetails(navigationright, details)
                 CType(m_mainwindow, PagedFrameC.PagedFrameWindow).Navigator = Navigator
                 CType(m_mainwindow, PagedFrameC.PagedFrameWindow).Commands = Commands
+                CType(m_mainwindow, PagedFrameC.PagedFrameWindow).Favourites = New HistNav.FavoriteFolder("Lesezeichen")
                 AddHandler m_mainwindow.Load, AddressOf OnMainWindowLoad
                 AddHandler m_mainwindow.Closing, AddressOf OnClosing
 
