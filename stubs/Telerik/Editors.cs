@@ -97,6 +97,20 @@ namespace Telerik.WinControls.UI
             Box.TextAlign = c != null && c.TextAlignment.ToString().EndsWith("Right") ? HorizontalAlignment.Right : HorizontalAlignment.Left;
         }
 
+        /// <summary>Up and Down end the edit and move to the row above or below.</summary>
+        public override void OnKeyDown(KeyEventArgs e)
+        {
+            if ((e.KeyCode == Keys.Up || e.KeyCode == Keys.Down) && OwnerGrid != null)
+            {
+                RadGridView grid = OwnerGrid;
+                grid.EndEdit();
+                grid.MoveCurrentRow(e.KeyCode == Keys.Up ? -1 : 1);
+                e.Handled = true;
+                return;
+            }
+            base.OnKeyDown(e);
+        }
+
         public override object Value
         {
             get => Box.Text;

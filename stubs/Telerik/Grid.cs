@@ -216,7 +216,7 @@ namespace Telerik.WinControls.UI
     {
         GridTableElement table;
         readonly VScrollBar scroll = new VScrollBar { Visible = false };
-        readonly ElementHostControl editorHost = new ElementHostControl { Bounds = Hidden };
+        readonly ElementHostControl editorHost = new ElementHostControl { Bounds = Hidden, TabStop = false };
         // Mono paints a child shown late only on demand, so the editor host stays visible and is moved out of sight.
         static readonly Rectangle Hidden = new Rectangle(-200, -200, 10, 10);
         readonly Dictionary<GridViewRowInfo, GridRowElement> rowElements = new Dictionary<GridViewRowInfo, GridRowElement>();
@@ -427,6 +427,12 @@ namespace Telerik.WinControls.UI
             Invalidate();
         }
 
+        internal void MoveCurrentRow(int delta)
+        {
+            int r = (currentRow?.Index ?? -1) + delta;
+            if (r >= 0 && r < Rows.Count) SetCurrent(Rows[r], currentColumn);
+        }
+
         void EnsureVisible(GridViewRowInfo row)
         {
             if (row == null || !scroll.Visible) return;
@@ -487,8 +493,8 @@ namespace Telerik.WinControls.UI
             int r = currentRow?.Index ?? -1, c = currentColumn == null ? -1 : cols.IndexOf(currentColumn);
             switch (e.KeyCode)
             {
-                case Keys.Up: if (r > 0) SetCurrent(Rows[r - 1], currentColumn); break;
-                case Keys.Down: if (r < Rows.Count - 1) SetCurrent(Rows[r + 1], currentColumn); break;
+                case Keys.Up: MoveCurrentRow(-1); break;
+                case Keys.Down: MoveCurrentRow(1); break;
                 case Keys.Left: if (c > 0) SetCurrent(currentRow, cols[c - 1]); break;
                 case Keys.Right: if (c < cols.Count - 1) SetCurrent(currentRow, cols[c + 1]); break;
                 case Keys.F2:

@@ -70,12 +70,16 @@ namespace Telerik.WinControls.Data
 
         public object GetValue(object item, string name) => Find(item, name)?.GetValue(item);
 
-        /// <summary>Converts the value to the property's type (strings in the current culture) and sets it; false when it does not convert.</summary>
+        /// <summary>
+        /// Converts the value to the property's type (strings in the current culture) and sets it;
+        /// false when it does not convert or equals the value the property has.
+        /// </summary>
         public bool SetValue(object item, string name, object value)
         {
             PropertyDescriptor pd = Find(item, name);
             if (pd == null || pd.IsReadOnly) return false;
             if (!TryConvert(value, pd.PropertyType, out object converted)) return false;
+            if (Equals(pd.GetValue(item), converted)) return false;
             pd.SetValue(item, converted);
             return true;
         }

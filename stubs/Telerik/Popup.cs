@@ -8,7 +8,8 @@
 // - The popup is at least MinPopupWidth x MinPopupHeight and at least as wide as the element; it
 //   grows to what the content and its children measure.
 // - In the popup, Return goes on to the element's own host (a grid editor ends the edit), Escape
-//   closes the popup; the popup closes when another window is activated.
+//   closes the popup; the popup closes when another window is activated or a mouse button goes
+//   down outside it and outside the element.
 // - ValueChangingEventArgs/ValueChangingEventHandler serve value-changing events.
 using System;
 using System.ComponentModel;
@@ -66,6 +67,30 @@ namespace Telerik.WinControls.UI
     public class PopupEditorBaseElement : LightVisualElement
     {
         FloatingWindow popup;
+        OutsideClick outside;
+
+        /// <summary>Closes the popup when a mouse button goes down outside it and outside the element's host.</summary>
+        sealed class OutsideClick : IMessageFilter
+        {
+            readonly PopupEditorBaseElement owner;
+
+            public OutsideClick(PopupEditorBaseElement owner)
+            {
+                this.owner = owner;
+            }
+
+            public bool PreFilterMessage(ref Message m)
+            {
+                const int WM_LBUTTONDOWN = 0x201, WM_RBUTTONDOWN = 0x204, WM_MBUTTONDOWN = 0x207, WM_NCLBUTTONDOWN = 0xA1;
+                if (m.Msg != WM_LBUTTONDOWN && m.Msg != WM_RBUTTONDOWN && m.Msg != WM_MBUTTONDOWN && m.Msg != WM_NCLBUTTONDOWN) return false;
+                Control target = Control.FromChildHandle(m.HWnd);
+                RadControl host = owner.ElementTree;
+                bool inside = target != null && (target.FindForm() == owner.popup || target == host || (host != null && host.Contains(target)));
+                // closed after the filters ran: the filter list must not change while they run
+                if (!inside && host != null && host.IsHandleCreated) host.BeginInvoke((MethodInvoker)owner.ClosePopup);
+                return false;
+            }
+        }
 
         public PopupEditorBaseElement()
         {
@@ -112,11 +137,14 @@ namespace Telerik.WinControls.UI
             popup.Bounds = new Rectangle(at, size);
             popup.Show(host.FindForm());
             popup.Host.DoElementLayout();
+            if (outside == null) outside = new OutsideClick(this);
+            Application.AddMessageFilter(outside);
             OnPopupOpened(EventArgs.Empty);
         }
 
         public virtual void ClosePopup()
         {
+            if (outside != null) Application.RemoveMessageFilter(outside);
             if (!IsPopupOpen) return;
             popup.Hide();
             OnPopupClosed(EventArgs.Empty);
