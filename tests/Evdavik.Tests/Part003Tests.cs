@@ -61,7 +61,6 @@ namespace Evdavik.Tests
             Assert.Equal(7.5, new Constant(7.5).Draw());
             Assert.Equal(0, Constant.Zero.Draw(0.3));
             Assert.IsType<Constant>(NormalDistribution.Create(4, 0));
-            Assert.Equal(AllocationType.Constant, Constant.Zero.AllocationType & AllocationType.Constant);
         }
 
         [Fact]

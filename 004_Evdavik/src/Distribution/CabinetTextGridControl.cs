@@ -74,7 +74,7 @@ namespace Evdavik.Distribution
                 m_drop = false;
                 BeginInvoke((MethodInvoker)delegate
                 {
-                    if (Cabinet != null) _CheckBox.Checked = true;
+                    if (Cabinet != null) _CheckBox.CheckState = CheckState.Checked;
                 });
             }
         }
