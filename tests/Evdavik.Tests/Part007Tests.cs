@@ -235,6 +235,14 @@ namespace Evdavik.Tests
             Assert.False(g.Rows[2].Visible || g.Rows[3].Visible);
             g.ExpandGroup(1);
             Assert.True(g.Rows[3].Visible);
+            // the group header paints its blue band across the visible columns
+            g.Size = new Size(200, 100);
+            using (Bitmap bmp = new Bitmap(200, 100))
+            {
+                g.DrawToBitmap(bmp, new Rectangle(0, 0, 200, 100));
+                Color c = bmp.GetPixel(g.RowHeadersWidth + 60, g.ColumnHeadersHeight + 3);
+                Assert.True(c.B > c.R + 50);
+            }
         }
 
         // E14

@@ -376,6 +376,8 @@ namespace PagedFrameC {
       // 
       ToolStripContainer1.TopToolStripPanel.Controls.Add(MainMenuStrip);
       ToolStripContainer1.TopToolStripPanel.Controls.Add(MainToolStrip);
+      // Mono sizes the panel for one row of strips; it must hold the menu and the tool bar row.
+      ToolStripContainer1.TopToolStripPanel.MinimumSize = new System.Drawing.Size(0, 49);
       // 
       // SplitContainer1
       // 

@@ -221,6 +221,7 @@ namespace Evdavik.TGV {
                     base.OnRowPostPaint(e);
                 } else {
                     int indent = RowGroupLevel(e.RowIndex);
+                    if (e.InheritedRowStyle.Font == null) e.InheritedRowStyle.ApplyStyle(DefaultCellStyle); // Mono hands an empty row style
                     if (IsCollapsable(e.RowIndex)) {
                         System.Drawing.Image collapsIcon = IsCollapsed(e.RowIndex) ? Evdavik.BaseCtrl.Properties.Resources.CollapsePlus : Evdavik.BaseCtrl.Properties.Resources.CollapseMinus;
                         System.Drawing.Region oldRegion = e.Graphics.Clip;
@@ -231,7 +232,7 @@ namespace Evdavik.TGV {
                     }
                     if (GroupTitleSpan) {
                         //gesamter Rectangle der Gruppe
-                        System.Drawing.Rectangle rowBounds = new Rectangle(RowHeadersWidth, e.RowBounds.Top, Columns.GetColumnsWidth(DataGridViewElementStates.Visible) - HorizontalScrollingOffset + 1, e.RowBounds.Height);
+                        System.Drawing.Rectangle rowBounds = new Rectangle(RowHeadersWidth, e.RowBounds.Top, System.Linq.Enumerable.Sum(System.Linq.Enumerable.Where(System.Linq.Enumerable.Cast<DataGridViewColumn>(Columns), c => c.Visible), c => c.Width) - HorizontalScrollingOffset + 1, e.RowBounds.Height);
 
                         //rowbounds darstellung ausgabebereich Header (überschrift) der Gruppe
                         System.Drawing.Rectangle textArea = rowBounds;
