@@ -11,7 +11,7 @@ using HistNav;
 namespace Beispiel
 {
     /// <summary>
-    /// Zeigt die Steuerelemente der Evdavik-Bibliothek (E11-E16) auf je einer Seite.
+    /// Zeigt die Steuerelemente der Evdavik-Bibliothek (E11-E16) und einen Lauf der Simulation (E8) auf je einer Seite.
     /// </summary>
     public class Steuerelemente : Form
     {
@@ -125,6 +125,27 @@ namespace Beispiel
             fragen.Controls.Add(frage);
             fragen.NextNode = wurzel;
             fragen.ProceedButton.Click += delegate { seiten.SelectedIndex = 4; };
+
+            // E8: die Simulation Destiny, zwei Läufe über drei Perioden, mit Protokoll
+            Evdavik.Destiny.DestinyLife sim = new Evdavik.Destiny.DestinyLife();
+            int umsatz = sim.RegisterD(new Evdavik.Destiny.NormalDistribution { Mu = 100, Sigma = 10 }, new Evdavik.Destiny.Destiny.Drawing(Evdavik.Destiny.Destiny.DrawingType.PerPeriod), "Umsatz");
+            int zins = sim.RegisterD(new Evdavik.Destiny.Constant(3), new Evdavik.Destiny.Destiny.Drawing(Evdavik.Destiny.Destiny.DrawingType.PerLoop), "Zins");
+            sim.Start(2, 3);
+            Evdavik.Destiny.RandomParameter rp = new Evdavik.Destiny.RandomParameter(0);
+            sim.CreateDispensation(rp, rp, 3);
+            System.IO.StringWriter protokoll = new System.IO.StringWriter();
+            sim.Dump(new System.CodeDom.Compiler.IndentedTextWriter(protokoll));
+            for (int lauf = 0; lauf < 2; lauf++)
+            {
+                rp.Period = 0;
+                sim.StartLoop(rp);
+                for (rp.Period = 0; rp.Period < 3; rp.Period++)
+                {
+                    sim.StartPeriod(rp);
+                    protokoll.WriteLine("Lauf {0}, Periode {1}: Umsatz {2:0.0}, Zins {3}", lauf, rp.Period, rp[umsatz], rp[zins]);
+                }
+            }
+            Seite("Simulation", new TextBox { Multiline = true, ScrollBars = ScrollBars.Both, Text = protokoll.ToString() });
         }
     }
 }
