@@ -21,69 +21,44 @@ namespace Telerik.Charting
         Second
     }
 
-    public class DataPoint
+    public class ScatterDataPoint
     {
-    }
-
-    public class ScatterDataPoint : DataPoint
-    {
-        public ScatterDataPoint()
-        {
-        }
-
         public ScatterDataPoint(double xValue, double yValue)
         {
             XValue = xValue;
             YValue = yValue;
         }
 
-        public double XValue { get; set; }
-        public double YValue { get; set; }
+        internal double XValue { get; }
+        internal double YValue { get; }
     }
 }
 
 namespace Telerik.WinControls.UI
 {
-    public class ChartArea
+    public class CartesianArea
     {
-        public bool ShowGrid { get; set; } = true;
+        internal bool ShowGrid { get; set; } = true;
     }
 
-    public class CartesianArea : ChartArea
-    {
-    }
-
-    public class Axis
-    {
-        public bool ShowLabels { get; set; } = true;
-    }
-
-    public class CartesianAxis : Axis
+    public class LinearAxis
     {
         /// <summary>First: horizontal, Second: vertical.</summary>
         public AxisType AxisType { get; set; }
-    }
 
-    public class LinearAxis : CartesianAxis
-    {
+        public bool ShowLabels { get; set; } = true;
     }
 
     public class ChartSeries
     {
         public string Name { get; set; }
-        public Color BackColor { get; set; } = Color.Empty;
-        public Color BorderColor { get; set; } = Color.Empty;
-    }
-
-    public class CartesianSeries : ChartSeries
-    {
-        public CartesianAxis HorizontalAxis { get; set; }
-        public CartesianAxis VerticalAxis { get; set; }
     }
 
     /// <summary>Points joined in the order given; the area between the line and zero is filled.</summary>
-    public class ScatterAreaSeries : CartesianSeries
+    public class ScatterAreaSeries : ChartSeries
     {
+        public LinearAxis HorizontalAxis { get; set; }
+        public LinearAxis VerticalAxis { get; set; }
         public Collection<ScatterDataPoint> DataPoints { get; } = new Collection<ScatterDataPoint>();
     }
 
@@ -112,7 +87,7 @@ namespace Telerik.WinControls.UI
         }
     }
 
-    public class RadChartElement : LightVisualElement
+    internal class RadChartElement : LightVisualElement
     {
         internal RadChartElement(RadChartView view)
         {
@@ -120,11 +95,11 @@ namespace Telerik.WinControls.UI
             Children.Add(Wrapper);
         }
 
-        public ChartWrapperElement Wrapper { get; }
+        internal ChartWrapperElement Wrapper { get; }
     }
 
     /// <summary>The title on top, the plot below it.</summary>
-    public class ChartWrapperElement : LightVisualElement
+    internal class ChartWrapperElement : LightVisualElement
     {
         internal ChartWrapperElement(RadChartView view)
         {
@@ -134,9 +109,9 @@ namespace Telerik.WinControls.UI
             Children.Add(Plot);
         }
 
-        public ChartTitleElement Title { get; }
+        internal ChartTitleElement Title { get; }
 
-        public CartesianPlotElement Plot { get; }
+        internal CartesianPlotElement Plot { get; }
 
         protected override SizeF ArrangeOverride(SizeF finalSize)
         {
@@ -151,7 +126,7 @@ namespace Telerik.WinControls.UI
         }
     }
 
-    public class CartesianPlotElement : LightVisualElement
+    internal class CartesianPlotElement : LightVisualElement
     {
         static readonly Color[] Palette = { Color.FromArgb(27, 157, 222), Color.FromArgb(141, 198, 63), Color.FromArgb(255, 161, 0), Color.FromArgb(229, 20, 0) };
         readonly RadChartView view;
@@ -185,19 +160,19 @@ namespace Telerik.WinControls.UI
             return v.ToString("N" + Math.Min(decimals, 6));
         }
 
-        protected override void PaintElement(IGraphics graphics, Rectangle rectangle)
+        internal override void PaintElement(IGraphics graphics, Rectangle rectangle)
         {
             Graphics g = (Graphics)graphics.UnderlayGraphics;
             Rectangle area = Bounds;
-            List<CartesianSeries> series = view.Series.OfType<CartesianSeries>().ToList();
+            List<ScatterAreaSeries> series = view.Series.OfType<ScatterAreaSeries>().ToList();
             if (series.Count == 0 || area.Width < 20 || area.Height < 20) return;
             Font font = Font;
-            var points = series.ToDictionary(s => s, s => (s as ScatterAreaSeries)?.DataPoints.ToList() ?? new List<ScatterDataPoint>());
+            var points = series.ToDictionary(s => s, s => s.DataPoints.ToList());
             var all = points.Values.SelectMany(p => p).ToList();
             if (all.Count == 0) return;
 
-            CartesianAxis hAxis = series.Select(s => s.HorizontalAxis).FirstOrDefault(a => a != null);
-            CartesianAxis vAxis = series.Select(s => s.VerticalAxis).FirstOrDefault(a => a != null);
+            LinearAxis hAxis = series.Select(s => s.HorizontalAxis).FirstOrDefault(a => a != null);
+            LinearAxis vAxis = series.Select(s => s.VerticalAxis).FirstOrDefault(a => a != null);
             bool hLabels = hAxis?.ShowLabels ?? true, vLabels = vAxis?.ShowLabels ?? true;
             float lineHeight = font.GetHeight(g) + 2;
 
@@ -254,10 +229,10 @@ namespace Telerik.WinControls.UI
                 g.SetClip(RectangleF.FromLTRB(left, top - 1, right + 1, bottom + 1));
                 g.SmoothingMode = SmoothingMode.AntiAlias;
                 int index = 0;
-                foreach (CartesianSeries s in series)
+                foreach (ScatterAreaSeries s in series)
                 {
                     List<ScatterDataPoint> pts = points[s];
-                    Color color = s.BackColor.IsEmpty ? Palette[index % Palette.Length] : s.BackColor;
+                    Color color = Palette[index % Palette.Length];
                     index++;
                     if (pts.Count == 0) continue;
                     float zero = (float)y.Scale(Math.Max(y.Min, Math.Min(y.Max, 0)), bottom, top - bottom);
@@ -268,7 +243,7 @@ namespace Telerik.WinControls.UI
                     using (var fill = new SolidBrush(Color.FromArgb(150, color)))
                         g.FillPolygon(fill, poly.ToArray());
                     if (line.Count > 1)
-                        using (var pen = new Pen(s.BorderColor.IsEmpty ? color : s.BorderColor, 1.5f))
+                        using (var pen = new Pen(color, 1.5f))
                             g.DrawLines(pen, line.ToArray());
                 }
                 g.Restore(state);
@@ -281,7 +256,7 @@ namespace Telerik.WinControls.UI
     public class RadChartView : RadControl
     {
         RadChartElement chartElement;
-        ChartArea area = new CartesianArea();
+        CartesianArea area = new CartesianArea();
 
         public RadChartView()
         {
@@ -295,11 +270,9 @@ namespace Telerik.WinControls.UI
             parent.Children.Add(chartElement);
         }
 
-        public RadChartElement ChartElement => chartElement;
-
         protected override Size DefaultSize => new Size(350, 250);
 
-        public ChartArea AreaDesign
+        public CartesianArea AreaDesign
         {
             get => area;
             set { area = value ?? new CartesianArea(); Invalidate(); }

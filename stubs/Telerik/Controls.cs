@@ -18,8 +18,6 @@ namespace Telerik.WinControls.UI
             BackColor = Color.Transparent;
         }
 
-        public RadLabelElement LabelElement => element;
-
         protected override void CreateChildItems(RadElement parent)
         {
             element = new RadLabelElement { StretchHorizontally = true, StretchVertically = true };
@@ -31,12 +29,6 @@ namespace Telerik.WinControls.UI
         {
             get => base.AutoSize;
             set { base.AutoSize = value; AdjustSize(); }
-        }
-
-        public ContentAlignment TextAlignment
-        {
-            get => element.TextAlignment;
-            set => element.TextAlignment = value;
         }
 
         protected override void OnTextChanged(EventArgs e)
@@ -123,8 +115,6 @@ namespace Telerik.WinControls.UI
             BackColor = SystemColors.Window;
         }
 
-        public RadTextBoxControlElement TextBoxElement => element;
-
         protected override Size DefaultSize => new Size(125, 20);
 
         protected override void CreateChildItems(RadElement parent)
@@ -161,7 +151,7 @@ namespace Telerik.WinControls.UI
     }
 
     /// <summary>The face of a button: fill, frame and centred text, lit while hot or pressed.</summary>
-    public class RadButtonElement : LightVisualElement
+    internal class RadButtonElement : LightVisualElement
     {
         internal bool Hot, Pressed;
 
@@ -171,7 +161,7 @@ namespace Telerik.WinControls.UI
             Padding = new Padding(4, 2, 4, 2);
         }
 
-        protected override void PaintElement(Telerik.WinControls.Paint.IGraphics graphics, Rectangle rectangle)
+        internal override void PaintElement(Telerik.WinControls.Paint.IGraphics graphics, Rectangle rectangle)
         {
             Color face = Pressed ? SystemColors.ControlDark : Hot ? SystemColors.ControlLight : SystemColors.Control;
             graphics.FillRectangle(Bounds, face);
@@ -183,8 +173,6 @@ namespace Telerik.WinControls.UI
     public class RadButton : RadControl
     {
         RadButtonElement element;
-
-        public RadButtonElement ButtonElement => element;
 
         protected override Size DefaultSize => new Size(110, 24);
 
@@ -210,7 +198,5 @@ namespace Telerik.WinControls.UI
             base.OnKeyUp(e);
             if (e.KeyCode == Keys.Space || e.KeyCode == Keys.Return) OnClick(EventArgs.Empty);
         }
-
-        public void PerformClick() => OnClick(EventArgs.Empty);
     }
 }

@@ -1,9 +1,10 @@
 // Stand-in for Telerik UI for WinForms, written for this project: grid editors.
 //
 // Base class for an editor: BaseGridEditor. Override CreateEditorElement() (called once, on the
-// first EditorElement read) and Value; the grid calls Initialize(grid, value), BeginEdit(),
-// and at the end EndEdit() and reads Value. OnKeyDown: Return ends the edit, Escape cancels it.
-// OnValueChanging raises ValueChanging (the grid passes it on as its own ValueChanging).
+// first EditorElement read) and Value; the grid sets Value to the cell's value, calls
+// BeginEdit(), and at the end EndEdit() and reads Value. OnKeyDown: Return ends the edit,
+// Escape cancels it. OnValueChanging is where a value change may be cancelled (e.Cancel);
+// nothing in the grid objects to a change, so it leaves e as it is.
 using System;
 using System.Collections.Generic;
 using System.Drawing;
@@ -12,56 +13,31 @@ using System.Windows.Forms;
 
 namespace Telerik.WinControls.UI
 {
-    public interface IInputEditor
-    {
-        object Value { get; set; }
-        RadElement EditorElement { get; }
-        void BeginEdit();
-        bool EndEdit();
-    }
-
-    public abstract class BaseGridEditor : IInputEditor
+    public abstract class BaseGridEditor
     {
         RadElement editorElement;
-        object value;
 
         /// <summary>The element shown over the cell while editing.</summary>
         public virtual RadElement EditorElement => editorElement ?? (editorElement = CreateEditorElement());
 
         protected abstract RadElement CreateEditorElement();
 
-        public virtual object Value
-        {
-            get => value;
-            set => this.value = value;
-        }
+        public abstract object Value { get; set; }
 
         /// <summary>The grid that runs the edit.</summary>
-        public RadGridView OwnerGrid { get; private set; }
+        internal RadGridView OwnerGrid { get; private set; }
 
-        public bool IsInBeginEditMode { get; private set; }
-
-        public virtual Type DataType => typeof(object);
-
-        public event ValueChangingEventHandler ValueChanging;
-        public event EventHandler ValueChanged;
-
-        public virtual void Initialize(object owner, object value)
+        internal virtual void Initialize(RadGridView owner, object value)
         {
-            OwnerGrid = owner as RadGridView;
+            OwnerGrid = owner;
             Value = value;
         }
 
         public virtual void BeginEdit()
         {
-            IsInBeginEditMode = true;
         }
 
-        public virtual bool EndEdit()
-        {
-            IsInBeginEditMode = false;
-            return true;
-        }
+        public virtual bool EndEdit() => true;
 
         public virtual void OnKeyDown(KeyEventArgs e)
         {
@@ -78,19 +54,19 @@ namespace Telerik.WinControls.UI
             }
         }
 
-        protected virtual void OnValueChanging(ValueChangingEventArgs e) => ValueChanging?.Invoke(this, e);
-
-        protected virtual void OnValueChanged() => ValueChanged?.Invoke(this, EventArgs.Empty);
+        protected virtual void OnValueChanging(ValueChangingEventArgs e)
+        {
+        }
     }
 
     /// <summary>Edits the cell's text; Value is the text (the grid converts it to the item's type).</summary>
-    public class RadTextBoxEditor : BaseGridEditor
+    internal class RadTextBoxEditor : BaseGridEditor
     {
         protected override RadElement CreateEditorElement() => new RadTextBoxElement { StretchVertically = true };
 
         RadTextBoxElement Box => (RadTextBoxElement)EditorElement;
 
-        public override void Initialize(object owner, object value)
+        internal override void Initialize(RadGridView owner, object value)
         {
             base.Initialize(owner, value);
             GridViewDataColumn c = OwnerGrid?.CurrentColumn;
@@ -119,7 +95,7 @@ namespace Telerik.WinControls.UI
     }
 
     /// <summary>A drop-down list of a combo box column's items.</summary>
-    public class RadDropDownListEditorElement : LightVisualElement, IControlHostElement
+    internal class RadDropDownListEditorElement : LightVisualElement, IControlHostElement
     {
         readonly ComboBox combo = new ComboBox { DropDownStyle = ComboBoxStyle.DropDownList, Visible = false, DisplayMember = "Value" };
 
@@ -155,7 +131,7 @@ namespace Telerik.WinControls.UI
 
         protected override SizeF MeasureOverride(SizeF availableSize) => new SizeF(80, combo.PreferredHeight);
 
-        protected override void OnElementTreeChanged(RadControl oldTree, RadControl newTree)
+        internal override void OnElementTreeChanged(RadControl oldTree, RadControl newTree)
         {
             if (oldTree != null && combo.Parent == oldTree) oldTree.Controls.Remove(combo);
             if (newTree != null) newTree.Controls.Add(combo);
@@ -168,15 +144,15 @@ namespace Telerik.WinControls.UI
         }
     }
 
-    public class RadDropDownListEditor : BaseGridEditor
+    internal class RadDropDownListEditor : BaseGridEditor
     {
         protected override RadElement CreateEditorElement() => new RadDropDownListEditorElement();
 
         RadDropDownListEditorElement List => (RadDropDownListEditorElement)EditorElement;
 
-        public override void Initialize(object owner, object value)
+        internal override void Initialize(RadGridView owner, object value)
         {
-            var grid = owner as RadGridView;
+            var grid = owner;
             List.SetItems((grid?.CurrentColumn as GridViewComboBoxColumn)?.GetItems() ?? Enumerable.Empty<KeyValuePair<object, string>>());
             base.Initialize(owner, value);
         }

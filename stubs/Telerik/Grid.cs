@@ -1,8 +1,8 @@
 // Stand-in for Telerik UI for WinForms, written for this project: RadGridView, a grid of the rows
 // of a bound list. It paints a header, one GridRowElement per row with one cell element per
-// column (GetCellType / CreateCell), highlights the current row, scrolls vertically, and edits:
-// a click on the current cell, a double click, Return or F2 begins an edit; the editor
-// (GetDefaultEditorType / EditorRequired, a BaseGridEditor) gets Initialize(grid, value) and
+// column (GetCellType), highlights the current row, scrolls vertically, and edits: a click on
+// the current cell, a double click, Return or F2 begins an edit; the editor
+// (GetDefaultEditorType, a BaseGridEditor) gets Initialize(grid, value) and
 // BeginEdit(), its element is shown over the cell; Return (or a click elsewhere, or leaving the
 // grid) ends it: EndEdit(), then the editor's Value is converted and written to the item;
 // Escape cancels (EndEdit() is still called, nothing is written). A check box cell toggles on click.
@@ -18,103 +18,6 @@ using Telerik.WinControls.UI.Localization;
 
 namespace Telerik.WinControls.UI
 {
-    #region event args
-
-    public class GridViewCreateCellEventArgs : EventArgs
-    {
-        public GridViewCreateCellEventArgs(GridRowElement row, GridViewColumn column, Type defaultCellType)
-        {
-            Row = row;
-            Column = column;
-            CellType = defaultCellType;
-        }
-
-        public GridRowElement Row { get; }
-        public GridViewColumn Column { get; }
-        public Type CellType { get; set; }
-        public GridCellElement CellElement { get; set; }
-    }
-
-    public delegate void GridViewCreateCellEventHandler(object sender, GridViewCreateCellEventArgs e);
-
-    public class EditorRequiredEventArgs : EventArgs
-    {
-        public EditorRequiredEventArgs(Type editorType)
-        {
-            EditorType = editorType;
-        }
-
-        public Type EditorType { get; set; }
-        public IInputEditor Editor { get; set; }
-    }
-
-    public delegate void EditorRequiredEventHandler(object sender, EditorRequiredEventArgs e);
-
-    public class GridViewCellEventArgs : EventArgs
-    {
-        public GridViewCellEventArgs(GridViewRowInfo row, GridViewColumn column, IInputEditor editor)
-        {
-            Row = row;
-            Column = column;
-            ActiveEditor = editor;
-        }
-
-        public GridViewRowInfo Row { get; }
-        public GridViewColumn Column { get; }
-        public IInputEditor ActiveEditor { get; }
-        public int RowIndex => Row?.Index ?? -1;
-        public int ColumnIndex => Column?.Index ?? -1;
-        public object Value => Row != null && Column is GridViewDataColumn c ? Row.GetValue(c) : null;
-    }
-
-    public delegate void GridViewCellEventHandler(object sender, GridViewCellEventArgs e);
-
-    public class GridViewCellCancelEventArgs : CancelEventArgs
-    {
-        public GridViewCellCancelEventArgs(GridViewRowInfo row, GridViewColumn column, IInputEditor editor)
-        {
-            Row = row;
-            Column = column;
-            ActiveEditor = editor;
-        }
-
-        public GridViewRowInfo Row { get; }
-        public GridViewColumn Column { get; }
-        public IInputEditor ActiveEditor { get; }
-    }
-
-    public delegate void GridViewCellCancelEventHandler(object sender, GridViewCellCancelEventArgs e);
-
-    public class CellFormattingEventArgs : EventArgs
-    {
-        public CellFormattingEventArgs(GridCellElement cell)
-        {
-            CellElement = cell;
-        }
-
-        public GridCellElement CellElement { get; }
-        public GridViewColumn Column => CellElement.ColumnInfo;
-        public GridViewRowInfo Row => CellElement.RowInfo;
-    }
-
-    public delegate void CellFormattingEventHandler(object sender, CellFormattingEventArgs e);
-
-    public class CurrentRowChangedEventArgs : EventArgs
-    {
-        public CurrentRowChangedEventArgs(GridViewRowInfo oldRow, GridViewRowInfo currentRow)
-        {
-            OldRow = oldRow;
-            CurrentRow = currentRow;
-        }
-
-        public GridViewRowInfo OldRow { get; }
-        public GridViewRowInfo CurrentRow { get; }
-    }
-
-    public delegate void CurrentRowChangedEventHandler(object sender, CurrentRowChangedEventArgs e);
-
-    #endregion
-
     /// <summary>Header row, then the rows at RowHeight each, shifted by the scroll position.</summary>
     public class GridTableElement : LightVisualElement
     {
@@ -129,17 +32,13 @@ namespace Telerik.WinControls.UI
             BackColor = SystemColors.Window;
         }
 
-        public int RowHeight { get; set; } = 24;
-
-        public int TableHeaderHeight { get; set; } = 26;
+        internal const int RowHeight = 24, TableHeaderHeight = 26;
 
         internal int ScrollOffset { get; set; }
 
         internal int ContentWidth { get; set; }
 
         internal Rectangle ColumnRect(GridViewDataColumn column) => columnRects.TryGetValue(column, out Rectangle r) ? r : Rectangle.Empty;
-
-        internal IEnumerable<GridViewDataColumn> VisibleColumns => grid.Columns.Where(c => c.IsVisible);
 
         internal int RowsTop => TableHeaderHeight;
 
@@ -148,8 +47,8 @@ namespace Telerik.WinControls.UI
         protected override SizeF ArrangeOverride(SizeF finalSize)
         {
             columnRects.Clear();
-            int x = grid.ShowRowHeaderColumn ? RowHeaderWidth : 0;
-            var cols = VisibleColumns.ToList();
+            int x = RowHeaderWidth;
+            var cols = grid.Columns.ToList();
             int room = (int)finalSize.Width - x;
             int total = cols.Sum(c => c.Width);
             bool fill = grid.AutoSizeColumnsMode == GridViewAutoSizeColumnsMode.Fill && total > 0;
@@ -157,7 +56,7 @@ namespace Telerik.WinControls.UI
             for (int i = 0; i < cols.Count; i++)
             {
                 int w = fill ? (i == cols.Count - 1 ? room - used : (int)((long)cols[i].Width * room / total)) : cols[i].Width;
-                w = Math.Max(cols[i].MinWidth, w);
+                w = Math.Max(GridViewColumn.MinWidth, w);
                 columnRects[cols[i]] = new Rectangle(x, 0, w, RowHeight);
                 x += w;
                 used += w;
@@ -195,12 +94,12 @@ namespace Telerik.WinControls.UI
             graphics.FillRectangle(header, SystemColors.Control);
             graphics.DrawLine(SystemColors.ControlDark, header.X, header.Bottom - 1, header.Right, header.Bottom - 1);
             Font bold = Font;
-            foreach (GridViewDataColumn c in VisibleColumns)
+            foreach (GridViewDataColumn c in grid.Columns)
             {
                 Rectangle r = ColumnRect(c);
                 var cell = new Rectangle(b.X + r.X, b.Y, r.Width, TableHeaderHeight);
                 graphics.DrawLine(SystemColors.ControlDark, cell.Right - 1, cell.Y + 3, cell.Right - 1, cell.Bottom - 4);
-                using (StringFormat f = FormatFor(c.HeaderTextAlignment))
+                using (StringFormat f = FormatFor(ContentAlignment.MiddleCenter))
                     graphics.DrawString(c.HeaderText ?? c.Name ?? string.Empty, Rectangle.Inflate(cell, -3, 0), bold, SystemColors.ControlText, f);
             }
             if (Children.Count == 0)
@@ -214,11 +113,11 @@ namespace Telerik.WinControls.UI
 
     public class RadGridView : RadControl
     {
+        // Mono paints a child shown late only on demand, so the editor host stays visible and is moved out of sight.
+        static readonly Rectangle Hidden = new Rectangle(-200, -200, 10, 10);
         GridTableElement table;
         readonly VScrollBar scroll = new VScrollBar { Visible = false };
         readonly ElementHostControl editorHost = new ElementHostControl { Bounds = Hidden, TabStop = false };
-        // Mono paints a child shown late only on demand, so the editor host stays visible and is moved out of sight.
-        static readonly Rectangle Hidden = new Rectangle(-200, -200, 10, 10);
         readonly Dictionary<GridViewRowInfo, GridRowElement> rowElements = new Dictionary<GridViewRowInfo, GridRowElement>();
         readonly Dictionary<Type, BaseGridEditor> editors = new Dictionary<Type, BaseGridEditor>();
         GridViewRowInfo currentRow;
@@ -226,11 +125,12 @@ namespace Telerik.WinControls.UI
         GridViewRowInfo editRow;
         GridViewDataColumn editColumn;
         bool ending;
+        GridViewAutoSizeColumnsMode autoSize;
 
         public RadGridView()
         {
-            MasterTemplate = new GridViewTemplate(this);
-            MasterTemplate.Source.ListChanged += (s, e) => SyncRows();
+            Columns = new GridViewColumnCollection(this);
+            Source.ListChanged += (s, e) => SyncRows();
             BackColor = SystemColors.Window;
             scroll.Dock = DockStyle.Right;
             scroll.ValueChanged += (s, e) => { table.ScrollOffset = scroll.Value; DoElementLayout(); };
@@ -245,52 +145,51 @@ namespace Telerik.WinControls.UI
             parent.Children.Add(table);
         }
 
-        public GridViewTemplate MasterTemplate { get; }
+        protected override Size DefaultSize => new Size(240, 150);
+
+        internal BindingSourceView Source { get; } = new BindingSourceView();
 
         public GridTableElement TableElement => table;
 
-        protected override Size DefaultSize => new Size(240, 150);
+        public GridViewColumnCollection Columns { get; }
 
-        public GridViewColumnCollection Columns => MasterTemplate.Columns;
+        public GridViewRowCollection Rows { get; } = new GridViewRowCollection();
 
-        public GridViewRowCollection Rows => MasterTemplate.Rows;
-
+        /// <summary>The list whose items are the rows; with AutoGenerateColumns and no columns yet, one column per property.</summary>
         public object DataSource
         {
-            get => MasterTemplate.DataSource;
-            set => MasterTemplate.DataSource = value;
+            get => Source.DataSource;
+            set
+            {
+                Source.DataSource = value;
+                if (AutoGenerateColumns && Columns.Count == 0) GenerateColumns();
+            }
         }
 
-        public bool AllowAddNewRow { get => MasterTemplate.AllowAddNewRow; set => MasterTemplate.AllowAddNewRow = value; }
-        public bool AllowDeleteRow { get => MasterTemplate.AllowDeleteRow; set => MasterTemplate.AllowDeleteRow = value; }
-        public bool AllowEditRow { get => MasterTemplate.AllowEditRow; set => MasterTemplate.AllowEditRow = value; }
-        public bool AutoGenerateColumns { get => MasterTemplate.AutoGenerateColumns; set => MasterTemplate.AutoGenerateColumns = value; }
-        public bool EnableGrouping { get => MasterTemplate.EnableGrouping; set => MasterTemplate.EnableGrouping = value; }
-        public bool EnableSorting { get => MasterTemplate.EnableSorting; set => MasterTemplate.EnableSorting = value; }
-        public bool EnableFiltering { get => MasterTemplate.EnableFiltering; set => MasterTemplate.EnableFiltering = value; }
-        public bool ShowGroupPanel { get; set; }
-        public bool ReadOnly { get => MasterTemplate.ReadOnly; set => MasterTemplate.ReadOnly = value; }
-        public bool ShowRowHeaderColumn { get => MasterTemplate.ShowRowHeaderColumn; set { MasterTemplate.ShowRowHeaderColumn = value; InvalidateGridLayout(); } }
-        public GridViewAutoSizeColumnsMode AutoSizeColumnsMode { get => MasterTemplate.AutoSizeColumnsMode; set => MasterTemplate.AutoSizeColumnsMode = value; }
+        public bool AutoGenerateColumns { get; set; } = true;
 
-        public event GridViewCreateCellEventHandler CreateCell;
-        public event EditorRequiredEventHandler EditorRequired;
-        public event GridViewCellCancelEventHandler CellBeginEdit;
-        public event GridViewCellEventHandler CellEndEdit;
-        public event GridViewCellEventHandler CellValueChanged;
-        public event GridViewCellEventHandler CellClick;
-        public event GridViewCellEventHandler CellDoubleClick;
-        public event CellFormattingEventHandler CellFormatting;
-        public event CurrentRowChangedEventHandler CurrentRowChanged;
-        public event EventHandler SelectionChanged;
-        public event ValueChangingEventHandler ValueChanging;
+        /// <summary>The grid has no line for adding rows; rows come from the bound list.</summary>
+        public bool AllowAddNewRow { get; set; }
+
+        public GridViewAutoSizeColumnsMode AutoSizeColumnsMode
+        {
+            get => autoSize;
+            set { autoSize = value; RequestLayout(); }
+        }
+
+        void GenerateColumns()
+        {
+            foreach (PropertyDescriptor pd in Source.GetItemProperties())
+            {
+                if (!pd.IsBrowsable) continue;
+                Type t = Nullable.GetUnderlyingType(pd.PropertyType) ?? pd.PropertyType;
+                Columns.Add(t == typeof(bool) ? new GridViewCheckBoxColumn(pd.Name)
+                    : t == typeof(double) || t == typeof(float) || t == typeof(decimal) ? new GridViewDecimalColumn(pd.Name)
+                    : (GridViewDataColumn)new GridViewTextBoxColumn(pd.Name));
+            }
+        }
 
         #region rows
-
-        internal void InvalidateGridLayout()
-        {
-            if (table != null) RequestLayout();
-        }
 
         internal void OnColumnsChanged()
         {
@@ -303,12 +202,11 @@ namespace Telerik.WinControls.UI
         void SyncRows()
         {
             if (table == null) return;
-            if (IsInEditMode && !ending && !MasterTemplate.Source.List.Contains(editRow.DataBoundItem)) CancelEdit();
-            BindingSourceView source = MasterTemplate.Source;
-            var old = Rows.Items.ToDictionary(r => r.DataBoundItem ?? r, r => r);
+            if (IsInEditMode && !ending && !Source.List.Contains(editRow.DataBoundItem)) CancelEdit();
+            var old = Rows.Items.Where(r => r.DataBoundItem != null).GroupBy(r => r.DataBoundItem).ToDictionary(g => g.Key, g => g.First());
             var rows = new List<GridViewRowInfo>();
-            foreach (object item in source.List)
-                rows.Add(item != null && old.TryGetValue(item, out GridViewRowInfo r) && !rows.Contains(r) ? r : new GridViewDataRowInfo(MasterTemplate, item));
+            foreach (object item in Source.List)
+                rows.Add(item != null && old.TryGetValue(item, out GridViewRowInfo r) && !rows.Contains(r) ? r : new GridViewRowInfo(this, item));
             int currentIndex = currentRow == null ? 0 : Rows.IndexOf(currentRow);
             Rows.Items = rows;
 
@@ -326,31 +224,29 @@ namespace Telerik.WinControls.UI
             }
 
             if (currentRow == null || !rows.Contains(currentRow))
-                SetCurrent(rows.Count == 0 ? null : rows[Math.Max(0, Math.Min(rows.Count - 1, currentIndex))], currentColumn ?? Columns.FirstOrDefault(c => c.IsVisible));
+                SetCurrent(rows.Count == 0 ? null : rows[Math.Max(0, Math.Min(rows.Count - 1, currentIndex))], currentColumn ?? Columns.FirstOrDefault());
             UpdateScroll();
             RequestLayout();
         }
 
         GridRowElement CreateRowElement(GridViewRowInfo row)
         {
-            var element = new GridDataRowElement(this, row);
+            var element = new GridRowElement(this, row);
             foreach (GridViewDataColumn column in Columns)
             {
-                var e = new GridViewCreateCellEventArgs(element, column, column.GetCellType(row));
-                CreateCell?.Invoke(this, e);
-                GridCellElement cell = e.CellElement;
-                if (cell == null || !cell.IsCompatible(column, row))
-                    cell = (GridCellElement)Activator.CreateInstance(e.CellType ?? typeof(GridDataCellElement), column, element);
+                var cell = (GridDataCellElement)Activator.CreateInstance(column.GetCellType(row) ?? typeof(GridDataCellElement), column, element);
+                if (!cell.IsCompatible(column, row))
+                    cell = new GridDataCellElement(column, element);
                 element.Children.Add(cell);
             }
             return element;
         }
 
-        internal GridRowElement GetRowElement(GridViewRowInfo row) => row != null && rowElements.TryGetValue(row, out GridRowElement e) ? e : null;
+        GridRowElement GetRowElement(GridViewRowInfo row) => row != null && rowElements.TryGetValue(row, out GridRowElement e) ? e : null;
 
         void UpdateScroll()
         {
-            int content = Rows.Count * table.RowHeight;
+            int content = Rows.Count * GridTableElement.RowHeight;
             int room = Math.Max(0, ClientSize.Height - table.RowsTop);
             bool need = content > room && room > 0;
             scroll.Visible = need;
@@ -358,7 +254,7 @@ namespace Telerik.WinControls.UI
             {
                 scroll.Minimum = 0;
                 scroll.LargeChange = Math.Max(1, room);
-                scroll.SmallChange = table.RowHeight;
+                scroll.SmallChange = GridTableElement.RowHeight;
                 scroll.Maximum = content;
                 if (scroll.Value > content - room) scroll.Value = Math.Max(0, content - room);
             }
@@ -407,23 +303,14 @@ namespace Telerik.WinControls.UI
             set => SetCurrent(currentRow, value);
         }
 
-        public GridViewCellInfo CurrentCell => currentRow != null && currentColumn != null ? currentRow.Cells[currentColumn] : null;
-
-        public IList<GridViewRowInfo> SelectedRows => currentRow == null ? new GridViewRowInfo[0] : new[] { currentRow };
-
         void SetCurrent(GridViewRowInfo row, GridViewDataColumn column)
         {
             if (row == currentRow && column == currentColumn) return;
             if (IsInEditMode) EndEdit();
-            GridViewRowInfo old = currentRow;
+            bool rowChanged = row != currentRow;
             currentRow = row;
             currentColumn = column;
-            if (old != row)
-            {
-                CurrentRowChanged?.Invoke(this, new CurrentRowChangedEventArgs(old, row));
-                SelectionChanged?.Invoke(this, EventArgs.Empty);
-                EnsureVisible(row);
-            }
+            if (rowChanged) EnsureVisible(row);
             Invalidate();
         }
 
@@ -436,34 +323,30 @@ namespace Telerik.WinControls.UI
         void EnsureVisible(GridViewRowInfo row)
         {
             if (row == null || !scroll.Visible) return;
-            int top = row.Index * table.RowHeight;
+            int top = row.Index * GridTableElement.RowHeight;
             int room = ClientSize.Height - table.RowsTop;
             if (top < scroll.Value) scroll.Value = top;
-            else if (top + table.RowHeight > scroll.Value + room) scroll.Value = Math.Min(scroll.Maximum, top + table.RowHeight - room);
+            else if (top + GridTableElement.RowHeight > scroll.Value + room) scroll.Value = Math.Min(scroll.Maximum, top + GridTableElement.RowHeight - room);
         }
 
-        GridCellElement CellAt(Point p)
+        GridDataCellElement CellAt(Point p)
         {
+            if (p.Y < table.RowsTop) return null;
             RadElement hit = table.HitTest(p);
-            while (hit != null && !(hit is GridCellElement)) hit = hit.Parent;
-            if (hit != null && p.Y < table.RowsTop) return null;
-            return (GridCellElement)hit;
+            while (hit != null && !(hit is GridDataCellElement)) hit = hit.Parent;
+            return (GridDataCellElement)hit;
         }
 
         protected override void OnMouseDown(MouseEventArgs e)
         {
             if (CanFocus) Focus();
-            GridCellElement cell = CellAt(e.Location);
+            GridDataCellElement cell = CellAt(e.Location);
             if (IsInEditMode) EndEdit();
             if (cell == null || e.Button != MouseButtons.Left) return;
             bool wasCurrent = cell.IsCurrent;
             SetCurrent(cell.RowInfo, cell.ColumnInfo);
-            CellClick?.Invoke(this, new GridViewCellEventArgs(cell.RowInfo, cell.ColumnInfo, null));
-            if (cell is GridCheckBoxCellElement && CanEdit(cell.ColumnInfo))
-            {
-                bool v = cell.Value is bool b && b;
-                WriteValue(cell.RowInfo, cell.ColumnInfo, !v);
-            }
+            if (cell is GridCheckBoxCellElement)
+                WriteValue(cell.RowInfo, cell.ColumnInfo, !(cell.Value is bool b && b));
             else if (wasCurrent && e.Clicks == 1)
                 BeginEdit();
         }
@@ -471,17 +354,15 @@ namespace Telerik.WinControls.UI
         protected override void OnMouseDoubleClick(MouseEventArgs e)
         {
             base.OnMouseDoubleClick(e);
-            GridCellElement cell = CellAt(e.Location);
-            if (cell == null) return;
-            CellDoubleClick?.Invoke(this, new GridViewCellEventArgs(cell.RowInfo, cell.ColumnInfo, null));
-            if (!IsInEditMode && !(cell is GridCheckBoxCellElement)) BeginEdit();
+            GridDataCellElement cell = CellAt(e.Location);
+            if (cell != null && !IsInEditMode && !(cell is GridCheckBoxCellElement)) BeginEdit();
         }
 
         protected override void OnMouseWheel(MouseEventArgs e)
         {
             base.OnMouseWheel(e);
             if (!scroll.Visible) return;
-            int v = scroll.Value - Math.Sign(e.Delta) * table.RowHeight * 3;
+            int v = scroll.Value - Math.Sign(e.Delta) * GridTableElement.RowHeight * 3;
             scroll.Value = Math.Max(0, Math.Min(scroll.Maximum - scroll.LargeChange + 1, v));
         }
 
@@ -489,20 +370,19 @@ namespace Telerik.WinControls.UI
         {
             base.OnKeyDown(e);
             if (e.Handled || IsInEditMode) return;
-            var cols = Columns.Where(c => c.IsVisible).ToList();
-            int r = currentRow?.Index ?? -1, c = currentColumn == null ? -1 : cols.IndexOf(currentColumn);
+            int c = currentColumn == null ? -1 : Columns.IndexOf(currentColumn);
             switch (e.KeyCode)
             {
                 case Keys.Up: MoveCurrentRow(-1); break;
                 case Keys.Down: MoveCurrentRow(1); break;
-                case Keys.Left: if (c > 0) SetCurrent(currentRow, cols[c - 1]); break;
-                case Keys.Right: if (c < cols.Count - 1) SetCurrent(currentRow, cols[c + 1]); break;
+                case Keys.Left: if (c > 0) SetCurrent(currentRow, Columns[c - 1]); break;
+                case Keys.Right: if (c < Columns.Count - 1) SetCurrent(currentRow, Columns[c + 1]); break;
                 case Keys.F2:
                 case Keys.Return:
                     BeginEdit();
                     break;
                 case Keys.Space:
-                    if (currentColumn is GridViewCheckBoxColumn && currentRow != null && CanEdit(currentColumn))
+                    if (currentColumn is GridViewCheckBoxColumn && currentRow != null)
                         WriteValue(currentRow, currentColumn, !(currentRow.GetValue(currentColumn) is bool b && b));
                     break;
                 default:
@@ -521,37 +401,24 @@ namespace Telerik.WinControls.UI
 
         #region editing
 
-        public bool IsInEditMode => ActiveEditor != null;
+        internal bool IsInEditMode => ActiveEditor != null;
 
         public BaseGridEditor ActiveEditor { get; private set; }
-
-        bool CanEdit(GridViewDataColumn column) => column != null && !column.ReadOnly && !ReadOnly && AllowEditRow;
 
         public bool BeginEdit()
         {
             if (IsInEditMode) return true;
             GridViewRowInfo row = currentRow;
             GridViewDataColumn column = currentColumn;
-            if (row == null || !CanEdit(column)) return false;
-            var cancel = new GridViewCellCancelEventArgs(row, column, null);
-            CellBeginEdit?.Invoke(this, cancel);
-            if (cancel.Cancel) return false;
-
-            var required = new EditorRequiredEventArgs(column.GetDefaultEditorType());
-            EditorRequired?.Invoke(this, required);
-            BaseGridEditor editor = required.Editor as BaseGridEditor;
-            if (editor == null && required.EditorType != null)
-            {
-                if (!editors.TryGetValue(required.EditorType, out editor))
-                    editors[required.EditorType] = editor = (BaseGridEditor)Activator.CreateInstance(required.EditorType);
-            }
-            if (editor == null) return false;
+            Type type = column?.GetDefaultEditorType();
+            if (row == null || type == null) return false;
+            if (!editors.TryGetValue(type, out BaseGridEditor editor))
+                editors[type] = editor = (BaseGridEditor)Activator.CreateInstance(type);
 
             editRow = row;
             editColumn = column;
             ActiveEditor = editor;
             editor.Initialize(this, row.GetValue(column));
-            editor.ValueChanging += Editor_ValueChanging;
             RadElement element = editor.EditorElement;
             if (!editorHost.RootElement.Children.Contains(element))
             {
@@ -591,13 +458,11 @@ namespace Telerik.WinControls.UI
             editorHost.Bounds = new Rectangle(r.X + c.X, r.Y, c.Width, r.Height);
         }
 
-        void Editor_ValueChanging(object sender, ValueChangingEventArgs e) => ValueChanging?.Invoke(this, e);
-
         /// <summary>Ends the edit and writes the editor's value to the item.</summary>
         public bool EndEdit() => Finish(true);
 
         /// <summary>Ends the edit without writing.</summary>
-        public bool CancelEdit() => Finish(false);
+        internal bool CancelEdit() => Finish(false);
 
         bool Finish(bool commit)
         {
@@ -608,14 +473,12 @@ namespace Telerik.WinControls.UI
             {
                 editor.EndEdit();
                 object value = editor.Value;
-                editor.ValueChanging -= Editor_ValueChanging;
                 ActiveEditor = null;
                 editorHost.Bounds = Hidden;
                 editorHost.RootElement.Children.Clear();
                 if (CanFocus) Focus();
                 if (commit && Rows.Contains(editRow))
                     WriteValue(editRow, editColumn, value);
-                CellEndEdit?.Invoke(this, new GridViewCellEventArgs(editRow, editColumn, editor));
             }
             finally
             {
@@ -625,16 +488,12 @@ namespace Telerik.WinControls.UI
             return true;
         }
 
-        /// <summary>Writes a cell value to the bound item and tells CellValueChanged.</summary>
+        /// <summary>Writes a cell value to the bound item.</summary>
         internal void WriteValue(GridViewRowInfo row, GridViewDataColumn column, object value)
         {
-            if (row == null || column == null) return;
-            if (!MasterTemplate.Source.SetValue(row.DataBoundItem, column.FieldName, value)) return;
-            CellValueChanged?.Invoke(this, new GridViewCellEventArgs(row, column, null));
-            Invalidate();
+            if (row != null && column != null && Source.SetValue(row.DataBoundItem, column.FieldName, value))
+                Invalidate();
         }
-
-        internal void OnCellFormatting(GridCellElement cell) => CellFormatting?.Invoke(this, new CellFormattingEventArgs(cell));
 
         #endregion
 

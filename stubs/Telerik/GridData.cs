@@ -16,9 +16,9 @@ namespace Telerik.WinControls.Data
         IBindingList bindingList;
         IList list = new object[0];
 
-        public event ListChangedEventHandler ListChanged;
+        internal event ListChangedEventHandler ListChanged;
 
-        public object DataSource
+        internal object DataSource
         {
             get => dataSource;
             set
@@ -40,18 +40,10 @@ namespace Telerik.WinControls.Data
             foreach (object o in e) yield return o;
         }
 
-        public IList List => list;
-
-        public int Count => list.Count;
-
-        public object this[int index] => list[index];
-
-        public bool CanAddNew => bindingList != null && bindingList.AllowNew;
-
-        public object AddNew() => bindingList?.AddNew();
+        internal IList List => list;
 
         /// <summary>The properties of the list's items (from ITypedList, the item type or the first item).</summary>
-        public PropertyDescriptorCollection GetItemProperties()
+        internal PropertyDescriptorCollection GetItemProperties()
         {
             if (list is ITypedList typed) return typed.GetItemProperties(null);
             Type t = list.GetType();
@@ -62,19 +54,19 @@ namespace Telerik.WinControls.Data
             return PropertyDescriptorCollection.Empty;
         }
 
-        public PropertyDescriptor Find(object item, string name)
+        static PropertyDescriptor Find(object item, string name)
         {
             if (item == null || string.IsNullOrEmpty(name)) return null;
             return TypeDescriptor.GetProperties(item).Find(name, true);
         }
 
-        public object GetValue(object item, string name) => Find(item, name)?.GetValue(item);
+        internal object GetValue(object item, string name) => Find(item, name)?.GetValue(item);
 
         /// <summary>
         /// Converts the value to the property's type (strings in the current culture) and sets it;
         /// false when it does not convert or equals the value the property has.
         /// </summary>
-        public bool SetValue(object item, string name, object value)
+        internal bool SetValue(object item, string name, object value)
         {
             PropertyDescriptor pd = Find(item, name);
             if (pd == null || pd.IsReadOnly) return false;
@@ -84,7 +76,7 @@ namespace Telerik.WinControls.Data
             return true;
         }
 
-        public static bool TryConvert(object value, Type type, out object result)
+        static bool TryConvert(object value, Type type, out object result)
         {
             result = value;
             Type target = Nullable.GetUnderlyingType(type) ?? type;
@@ -122,11 +114,11 @@ namespace Telerik.WinControls.UI.Localization
     /// <summary>The grid's own texts.</summary>
     public class RadGridLocalizationProvider
     {
-        public const string NoDataText = "NoDataText";
+        internal const string NoDataText = "NoDataText";
 
-        public static RadGridLocalizationProvider CurrentProvider { get; set; } = new RadGridLocalizationProvider();
+        internal static RadGridLocalizationProvider CurrentProvider { get; } = new RadGridLocalizationProvider();
 
-        public virtual string GetLocalizedString(string id)
+        internal string GetLocalizedString(string id)
         {
             switch (id)
             {

@@ -1,7 +1,7 @@
 // Stand-in for Telerik UI for WinForms, written for this project: layout panels. GridLayout places
 // each child in the cell named by its GridLayout.ColumnIndexProperty/RowIndexProperty values;
-// auto-sized columns and rows take their largest child, fixed ones their size, proportional ones
-// share what is left by weight (with none proportional, the last column takes the rest of the width).
+// auto-sized columns and rows take their largest child, proportional ones share what is left
+// equally (with none proportional, the last column takes the rest of the width).
 using System;
 using System.Collections.Generic;
 using System.Drawing;
@@ -18,33 +18,23 @@ namespace Telerik.WinControls.Layouts
     public enum GridLayoutSizingType
     {
         AutoSize,
-        Proportional,
-        Fixed
+        Proportional
     }
 
     public class GridLayoutColumn
     {
         public GridLayoutSizingType SizingType { get; set; } = GridLayoutSizingType.Proportional;
-        public float FixedWidth { get; set; }
-        public float ProportionalWidthWeight { get; set; } = 1f;
     }
 
     public class GridLayoutRow
     {
         public GridLayoutSizingType SizingType { get; set; } = GridLayoutSizingType.Proportional;
-        public float FixedHeight { get; set; }
-        public float ProportionalHeightWeight { get; set; } = 1f;
     }
 
     public class GridLayout : LayoutPanel
     {
-        public static readonly RadProperty ColumnIndexProperty = RadProperty.Register("ColumnIndex", typeof(int), typeof(GridLayout), 0);
-        public static readonly RadProperty RowIndexProperty = RadProperty.Register("RowIndex", typeof(int), typeof(GridLayout), 0);
-
-        public GridLayout()
-            : this(1, 1)
-        {
-        }
+        public static readonly RadProperty ColumnIndexProperty = RadProperty.Register(0);
+        public static readonly RadProperty RowIndexProperty = RadProperty.Register(0);
 
         public GridLayout(int columns, int rows)
         {
@@ -74,28 +64,25 @@ namespace Telerik.WinControls.Layouts
                 desiredWidths[c] = Math.Max(desiredWidths[c], child.DesiredSize.Width);
                 desiredHeights[r] = Math.Max(desiredHeights[r], child.DesiredSize.Height);
             }
-            for (int i = 0; i < Columns.Count; i++)
-                if (Columns[i].SizingType == GridLayoutSizingType.Fixed) desiredWidths[i] = Columns[i].FixedWidth;
-            for (int i = 0; i < Rows.Count; i++)
-                if (Rows[i].SizingType == GridLayoutSizingType.Fixed) desiredHeights[i] = Rows[i].FixedHeight;
             Padding p = Padding;
             return new SizeF(desiredWidths.Sum() + p.Horizontal, desiredHeights.Sum() + p.Vertical);
         }
 
-        static float[] Sizes<T>(IList<T> items, float[] desired, float total, Func<T, GridLayoutSizingType> type, Func<T, float> weight, bool fillLast)
+        static float[] Sizes<T>(IList<T> items, float[] desired, float total, Func<T, GridLayoutSizingType> type, bool fillLast)
         {
             var sizes = new float[items.Count];
-            float used = 0, weights = 0;
+            float used = 0;
+            int shares = 0;
             for (int i = 0; i < items.Count; i++)
             {
-                if (type(items[i]) == GridLayoutSizingType.Proportional) weights += weight(items[i]);
+                if (type(items[i]) == GridLayoutSizingType.Proportional) shares++;
                 else { sizes[i] = i < desired.Length ? desired[i] : 0; used += sizes[i]; }
             }
             float rest = Math.Max(0, total - used);
-            if (weights > 0)
+            if (shares > 0)
             {
                 for (int i = 0; i < items.Count; i++)
-                    if (type(items[i]) == GridLayoutSizingType.Proportional) sizes[i] = rest * weight(items[i]) / weights;
+                    if (type(items[i]) == GridLayoutSizingType.Proportional) sizes[i] = rest / shares;
             }
             else if (fillLast && items.Count > 0)
             {
@@ -107,8 +94,8 @@ namespace Telerik.WinControls.Layouts
         protected override SizeF ArrangeOverride(SizeF finalSize)
         {
             Padding p = Padding;
-            float[] widths = Sizes(Columns, desiredWidths, finalSize.Width - p.Horizontal, c => c.SizingType, c => c.ProportionalWidthWeight, true);
-            float[] heights = Sizes(Rows, desiredHeights, finalSize.Height - p.Vertical, r => r.SizingType, r => r.ProportionalHeightWeight, false);
+            float[] widths = Sizes(Columns, desiredWidths, finalSize.Width - p.Horizontal, c => c.SizingType, true);
+            float[] heights = Sizes(Rows, desiredHeights, finalSize.Height - p.Vertical, r => r.SizingType, false);
             foreach (RadElement child in Children)
             {
                 if (Columns.Count == 0 || Rows.Count == 0) { child.Arrange(RectangleF.Empty); continue; }

@@ -18,7 +18,7 @@ namespace Telerik.WinControls.Paint
         void DrawString(string text, Rectangle rectangle, Font font, Color color, StringFormat format);
     }
 
-    public class RadGdiGraphics : IGraphics
+    internal class RadGdiGraphics : IGraphics
     {
         readonly Graphics graphics;
 

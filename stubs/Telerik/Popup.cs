@@ -3,8 +3,8 @@
 // Base class for a drop-down editor element: PopupEditorBaseElement (Telerik.WinControls.UI).
 // - It draws a frame and an arrow button at its right end; its other children share the rest.
 // - The popup shows the element given by the virtual PopupContent property (set it, or override
-//   the getter); ShowPopup() opens it below the element in a FloatingWindow, ClosePopup() hides
-//   it, IsPopupOpen tells. A click on the element or its arrow opens/closes it.
+//   the getter); a click on the element or its arrow opens it below the element in a
+//   FloatingWindow (another click closes it), ClosePopup() hides it, IsPopupOpen tells.
 // - The popup is at least MinPopupWidth x MinPopupHeight and at least as wide as the element; it
 //   grows to what the content and its children measure.
 // - In the popup, Return goes on to the element's own host (a grid editor ends the edit), Escape
@@ -22,18 +22,13 @@ namespace Telerik.WinControls
 {
     public class ValueChangingEventArgs : CancelEventArgs
     {
-        public ValueChangingEventArgs(object newValue)
-            : this(newValue, null)
-        {
-        }
-
         public ValueChangingEventArgs(object newValue, object oldValue)
         {
             NewValue = newValue;
             OldValue = oldValue;
         }
 
-        public object NewValue { get; set; }
+        public object NewValue { get; }
         public object OldValue { get; }
     }
 
@@ -43,7 +38,7 @@ namespace Telerik.WinControls
 namespace Telerik.WinControls.UI
 {
     /// <summary>The small button with a down arrow.</summary>
-    public class RadArrowButtonElement : LightVisualElement
+    internal class RadArrowButtonElement : LightVisualElement
     {
         public RadArrowButtonElement()
         {
@@ -52,7 +47,7 @@ namespace Telerik.WinControls.UI
 
         protected override SizeF MeasureOverride(SizeF availableSize) => new SizeF(17, 14);
 
-        protected override void PaintElement(IGraphics graphics, Rectangle rectangle)
+        internal override void PaintElement(IGraphics graphics, Rectangle rectangle)
         {
             Rectangle b = Bounds;
             graphics.FillRectangle(b, SystemColors.Control);
@@ -101,7 +96,7 @@ namespace Telerik.WinControls.UI
             BackColor = SystemColors.Window;
         }
 
-        public RadArrowButtonElement ArrowButton { get; }
+        internal RadArrowButtonElement ArrowButton { get; }
 
         public int MinPopupWidth { get; set; }
 
@@ -112,10 +107,7 @@ namespace Telerik.WinControls.UI
 
         public virtual bool IsPopupOpen => popup != null && popup.Visible;
 
-        public event EventHandler PopupOpened;
-        public event EventHandler PopupClosed;
-
-        public virtual void ShowPopup()
+        internal void ShowPopup()
         {
             if (IsPopupOpen) return;
             RadElement content = PopupContent;
@@ -139,7 +131,6 @@ namespace Telerik.WinControls.UI
             popup.Host.DoElementLayout();
             if (outside == null) outside = new OutsideClick(this);
             Application.AddMessageFilter(outside);
-            OnPopupOpened(EventArgs.Empty);
         }
 
         public virtual void ClosePopup()
@@ -147,18 +138,13 @@ namespace Telerik.WinControls.UI
             if (outside != null) Application.RemoveMessageFilter(outside);
             if (!IsPopupOpen) return;
             popup.Hide();
-            OnPopupClosed(EventArgs.Empty);
         }
 
-        public void TogglePopup()
+        internal void TogglePopup()
         {
             if (IsPopupOpen) ClosePopup();
             else ShowPopup();
         }
-
-        protected virtual void OnPopupOpened(EventArgs e) => PopupOpened?.Invoke(this, e);
-
-        protected virtual void OnPopupClosed(EventArgs e) => PopupClosed?.Invoke(this, e);
 
         void Popup_KeyDown(object sender, KeyEventArgs e)
         {
@@ -173,7 +159,7 @@ namespace Telerik.WinControls.UI
             }
         }
 
-        protected override void OnMouseDown(MouseEventArgs e)
+        internal override void OnMouseDown(MouseEventArgs e)
         {
             base.OnMouseDown(e);
             if (e.Button == MouseButtons.Left) TogglePopup();
@@ -220,7 +206,7 @@ namespace Telerik.WinControls.UI.Docking
     /// <summary>A borderless tool window that shows one element (used as the popup of drop-downs).</summary>
     public class FloatingWindow : Form
     {
-        public FloatingWindow()
+        internal FloatingWindow()
         {
             FormBorderStyle = FormBorderStyle.None;
             ShowInTaskbar = false;
@@ -231,9 +217,9 @@ namespace Telerik.WinControls.UI.Docking
             Controls.Add(Host);
         }
 
-        public ElementHostControl Host { get; }
+        internal ElementHostControl Host { get; }
 
-        public void SetContent(RadElement content)
+        internal void SetContent(RadElement content)
         {
             if (Host.RootElement.Children.Contains(content)) return;
             Host.RootElement.Children.Clear();
@@ -241,7 +227,7 @@ namespace Telerik.WinControls.UI.Docking
         }
 
         /// <summary>The size the content needs, at least the given minimum.</summary>
-        public Size SizeFor(RadElement content, Size minimum)
+        internal Size SizeFor(RadElement content, Size minimum)
         {
             var avail = new SizeF(Math.Max(1, minimum.Width), Math.Max(1, minimum.Height));
             content.Measure(avail);
@@ -260,7 +246,7 @@ namespace Telerik.WinControls.UI.Docking
 namespace Telerik.WinControls.UI
 {
     /// <summary>A RadControl that shows whatever elements are put under its root.</summary>
-    public class ElementHostControl : RadControl
+    internal class ElementHostControl : RadControl
     {
         public ElementHostControl()
         {

@@ -12,39 +12,30 @@ namespace Telerik.WinControls.Primitives
     public enum RadFitToSizeMode
     {
         FitToParentBounds,
-        FitToParentPadding,
-        FitToParentContent
-    }
-
-    public class BasePrimitive : VisualElement
-    {
-        /// <summary>Draws the primitive at its Bounds on the given surface (parent coordinates).</summary>
-        public virtual void PaintPrimitive(IGraphics graphics, float angle, SizeF scale)
-        {
-            PaintElement(graphics, Bounds);
-        }
+        FitToParentPadding
     }
 
     /// <summary>A one-pixel frame around its bounds in BorderColor.</summary>
-    public class BorderPrimitive : BasePrimitive
+    public class BorderPrimitive : VisualElement
     {
-        protected override void PaintElement(IGraphics graphics, Rectangle rectangle)
+        internal override void PaintElement(IGraphics graphics, Rectangle rectangle)
         {
             graphics.DrawRectangle(Bounds, BorderColor);
         }
     }
 
-    public class TextPrimitive : BasePrimitive
+    public class TextPrimitive : VisualElement
     {
         public RadFitToSizeMode FitToSizeMode { get; set; } = RadFitToSizeMode.FitToParentPadding;
 
-        public override void PaintPrimitive(IGraphics graphics, float angle, SizeF scale)
+        /// <summary>Draws the text at the primitive's Bounds on the given surface.</summary>
+        public void PaintPrimitive(IGraphics graphics, float angle, SizeF scale)
         {
             if (Visibility != ElementVisibility.Visible) return;
             DrawMarkup((Graphics)graphics.UnderlayGraphics, Text, Bounds, Font, ForeColor, TextAlignment, FitToSizeMode == RadFitToSizeMode.FitToParentBounds);
         }
 
-        protected override void PaintText(IGraphics graphics, Rectangle rectangle)
+        internal override void PaintText(IGraphics graphics, Rectangle rectangle)
         {
             DrawMarkup((Graphics)graphics.UnderlayGraphics, Text, rectangle, Font, ForeColor, TextAlignment, FitToSizeMode == RadFitToSizeMode.FitToParentBounds);
         }

@@ -33,8 +33,6 @@ namespace Telerik.WinControls
 
         public RootRadElement RootElement { get; }
 
-        public RadElement FocusedElement => focusedElement;
-
         /// <summary>Fills the root with the control's own elements; called once from the constructor.</summary>
         protected virtual void CreateChildItems(RadElement parent)
         {
@@ -52,8 +50,6 @@ namespace Telerik.WinControls
             if (initCount > 0) initCount--;
             if (initCount == 0) RequestLayout();
         }
-
-        public bool IsInitializing => initCount > 0;
 
         internal void RequestLayout()
         {
@@ -82,7 +78,7 @@ namespace Telerik.WinControls
         }
 
         /// <summary>Measures and arranges the element tree over the client area now.</summary>
-        public void DoElementLayout()
+        internal void DoElementLayout()
         {
             layoutPending = false;
             Size s = ElementAreaSize;
@@ -219,12 +215,6 @@ namespace Telerik.WinControls
             if (!e.Handled) focusedElement?.CallKeyPress(e);
         }
 
-        protected override void OnKeyUp(KeyEventArgs e)
-        {
-            base.OnKeyUp(e);
-            if (!e.Handled) focusedElement?.CallKeyUp(e);
-        }
-
         /// <summary>A key that the focused element left unhandled (also from hosted text boxes).</summary>
         internal event KeyEventHandler UnhandledKeyDown;
 
@@ -241,8 +231,6 @@ namespace Telerik.WinControls
             if (CanFocus && !(hit is IControlHostElement)) Focus();
             for (RadElement el = hit; el != null; el = el.Parent)
                 el.CallMouseDown(e);
-            if (e.Button == MouseButtons.Left)
-                hit.CallClick(EventArgs.Empty);
         }
 
         #endregion

@@ -9,7 +9,7 @@
 //   ArrangeOverride lay every child over the padded area.
 // - CreateChildElements runs once, from the RadElement constructor (before a derived constructor's
 //   body and before object initializers).
-// - Keys reach the focused element of a host control through OnKeyDown/OnKeyPress/OnKeyUp.
+// - Keys reach the focused element of a host control through OnKeyDown/OnKeyPress.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -29,25 +29,14 @@ namespace Telerik.WinControls
     /// <summary>A value slot of an element (set, default override or registered default).</summary>
     public class RadProperty
     {
-        public string Name { get; }
-        public Type PropertyType { get; }
-        public Type OwnerType { get; }
-        public object DefaultValue { get; }
+        internal object DefaultValue { get; }
 
-        RadProperty(string name, Type propertyType, Type ownerType, object defaultValue)
+        RadProperty(object defaultValue)
         {
-            Name = name;
-            PropertyType = propertyType;
-            OwnerType = ownerType;
             DefaultValue = defaultValue;
         }
 
-        public static RadProperty Register(string name, Type propertyType, Type ownerType, object defaultValue)
-        {
-            return new RadProperty(name, propertyType, ownerType, defaultValue);
-        }
-
-        public override string ToString() => OwnerType.Name + "." + Name;
+        internal static RadProperty Register(object defaultValue) => new RadProperty(defaultValue);
     }
 
     public class RadElementCollection : IEnumerable<RadElement>
@@ -66,14 +55,9 @@ namespace Telerik.WinControls
 
         public void Add(RadElement element)
         {
-            Insert(items.Count, element);
-        }
-
-        public void Insert(int index, RadElement element)
-        {
             if (element == null) throw new ArgumentNullException(nameof(element));
             element.Parent?.Children.Remove(element);
-            items.Insert(index, element);
+            items.Add(element);
             element.SetParent(owner);
             owner.InvalidateLayout();
         }
@@ -86,17 +70,13 @@ namespace Telerik.WinControls
             return true;
         }
 
-        public void RemoveAt(int index) => Remove(items[index]);
-
-        public void Clear()
+        internal void Clear()
         {
             foreach (RadElement e in items.ToArray())
                 Remove(e);
         }
 
-        public bool Contains(RadElement element) => items.Contains(element);
-
-        public int IndexOf(RadElement element) => items.IndexOf(element);
+        internal bool Contains(RadElement element) => items.Contains(element);
 
         public IEnumerator<RadElement> GetEnumerator() => items.GetEnumerator();
 
@@ -105,10 +85,10 @@ namespace Telerik.WinControls
 
     public class RadElement : IDisposable
     {
-        public static readonly RadProperty VisibilityProperty = RadProperty.Register("Visibility", typeof(ElementVisibility), typeof(RadElement), ElementVisibility.Visible);
-        public static readonly RadProperty PaddingProperty = RadProperty.Register("Padding", typeof(Padding), typeof(RadElement), Padding.Empty);
-        public static readonly RadProperty MarginProperty = RadProperty.Register("Margin", typeof(Padding), typeof(RadElement), Padding.Empty);
-        public static readonly RadProperty AlignmentProperty = RadProperty.Register("Alignment", typeof(ContentAlignment), typeof(RadElement), ContentAlignment.MiddleLeft);
+        public static readonly RadProperty VisibilityProperty = RadProperty.Register(ElementVisibility.Visible);
+        public static readonly RadProperty PaddingProperty = RadProperty.Register(Padding.Empty);
+        public static readonly RadProperty MarginProperty = RadProperty.Register(Padding.Empty);
+        public static readonly RadProperty AlignmentProperty = RadProperty.Register(ContentAlignment.MiddleLeft);
 
         readonly Dictionary<RadProperty, object> values = new Dictionary<RadProperty, object>();
         readonly Dictionary<RadProperty, object> defaults = new Dictionary<RadProperty, object>();
@@ -123,9 +103,7 @@ namespace Telerik.WinControls
 
         public string Name { get; set; }
 
-        public object Tag { get; set; }
-
-        public RadElement Parent { get; private set; }
+        internal RadElement Parent { get; private set; }
 
         public RadElementCollection Children { get; }
 
@@ -135,17 +113,16 @@ namespace Telerik.WinControls
 
         public bool AutoSize { get; set; } = true;
 
-        public SizeF DesiredSize { get; private set; }
+        internal SizeF DesiredSize { get; private set; }
 
         /// <summary>Bounds in the parent's coordinates.</summary>
-        public Rectangle Bounds
+        internal Rectangle Bounds
         {
             get => bounds;
             set
             {
                 if (bounds == value) return;
                 bounds = value;
-                OnBoundsChanged();
             }
         }
 
@@ -161,13 +138,13 @@ namespace Telerik.WinControls
             set => Bounds = new Rectangle(bounds.Location, value);
         }
 
-        public ElementVisibility Visibility
+        internal ElementVisibility Visibility
         {
             get => (ElementVisibility)GetValue(VisibilityProperty);
             set => SetValue(VisibilityProperty, value);
         }
 
-        public Padding Padding
+        internal Padding Padding
         {
             get => (Padding)GetValue(PaddingProperty);
             set => SetValue(PaddingProperty, value);
@@ -185,12 +162,8 @@ namespace Telerik.WinControls
             set => SetValue(AlignmentProperty, value);
         }
 
-        public bool IsDisposed => disposed;
-
-        public bool IsFocused => ElementTree != null && ElementTree.FocusedElement == this;
-
         /// <summary>The host control of the tree this element is in, or null.</summary>
-        public RadControl ElementTree
+        internal RadControl ElementTree
         {
             get
             {
@@ -205,7 +178,7 @@ namespace Telerik.WinControls
 
         #region values
 
-        public object GetValue(RadProperty property)
+        internal object GetValue(RadProperty property)
         {
             if (values.TryGetValue(property, out object v)) return v;
             if (defaults.TryGetValue(property, out v)) return v;
@@ -218,11 +191,6 @@ namespace Telerik.WinControls
             OnPropertyChanged(property);
         }
 
-        public void ResetValue(RadProperty property)
-        {
-            if (values.Remove(property)) OnPropertyChanged(property);
-        }
-
         /// <summary>Changes the value the property has while nobody set it.</summary>
         public void SetDefaultValueOverride(RadProperty property, object value)
         {
@@ -230,7 +198,7 @@ namespace Telerik.WinControls
             if (!values.ContainsKey(property)) OnPropertyChanged(property);
         }
 
-        protected virtual void OnPropertyChanged(RadProperty property)
+        void OnPropertyChanged(RadProperty property)
         {
             if (property == VisibilityProperty)
                 ElementTree?.SyncHostedControls();
@@ -261,7 +229,7 @@ namespace Telerik.WinControls
         }
 
         /// <summary>Called when the element moves into or out of a host control.</summary>
-        protected virtual void OnElementTreeChanged(RadControl oldTree, RadControl newTree)
+        internal virtual void OnElementTreeChanged(RadControl oldTree, RadControl newTree)
         {
         }
 
@@ -278,7 +246,7 @@ namespace Telerik.WinControls
         }
 
         /// <summary>Bounds in the host control's client coordinates.</summary>
-        public Rectangle ControlBoundingRectangle
+        internal Rectangle ControlBoundingRectangle
         {
             get
             {
@@ -290,7 +258,7 @@ namespace Telerik.WinControls
         }
 
         /// <summary>Visible here and in every parent.</summary>
-        public bool IsVisibleInTree
+        internal bool IsVisibleInTree
         {
             get
             {
@@ -304,18 +272,14 @@ namespace Telerik.WinControls
 
         #region layout
 
-        public void InvalidateLayout()
+        internal void InvalidateLayout()
         {
             ElementTree?.RequestLayout();
         }
 
-        public void Invalidate()
+        internal void Invalidate()
         {
             ElementTree?.Invalidate();
-        }
-
-        protected virtual void OnBoundsChanged()
-        {
         }
 
         public void Measure(SizeF availableSize)
@@ -374,7 +338,7 @@ namespace Telerik.WinControls
         }
 
         /// <summary>Size of what the element draws itself (text), apart from its children.</summary>
-        protected virtual SizeF MeasureContent(SizeF availableSize) => SizeF.Empty;
+        internal virtual SizeF MeasureContent(SizeF availableSize) => SizeF.Empty;
 
         protected virtual SizeF ArrangeOverride(SizeF finalSize)
         {
@@ -409,7 +373,7 @@ namespace Telerik.WinControls
         }
 
         /// <summary>Draws the element's own fill, border and text; nothing for a bare element.</summary>
-        protected virtual void PaintElement(IGraphics graphics, Rectangle rectangle)
+        internal virtual void PaintElement(IGraphics graphics, Rectangle rectangle)
         {
         }
 
@@ -425,27 +389,21 @@ namespace Telerik.WinControls
             return true;
         }
 
-        public event KeyEventHandler KeyDown;
-        public event KeyPressEventHandler KeyPress;
-        public event KeyEventHandler KeyUp;
-        public event EventHandler Click;
-        public event MouseEventHandler MouseDown;
-
         internal void CallKeyDown(KeyEventArgs e) => OnKeyDown(e);
         internal void CallKeyPress(KeyPressEventArgs e) => OnKeyPress(e);
-        internal void CallKeyUp(KeyEventArgs e) => OnKeyUp(e);
         internal void CallMouseDown(MouseEventArgs e) => OnMouseDown(e);
-        internal void CallClick(EventArgs e) => OnClick(e);
 
-        protected virtual void OnKeyDown(KeyEventArgs e) => KeyDown?.Invoke(this, e);
+        protected virtual void OnKeyDown(KeyEventArgs e)
+        {
+        }
 
-        protected virtual void OnKeyPress(KeyPressEventArgs e) => KeyPress?.Invoke(this, e);
+        protected virtual void OnKeyPress(KeyPressEventArgs e)
+        {
+        }
 
-        protected virtual void OnKeyUp(KeyEventArgs e) => KeyUp?.Invoke(this, e);
-
-        protected virtual void OnMouseDown(MouseEventArgs e) => MouseDown?.Invoke(this, e);
-
-        protected virtual void OnClick(EventArgs e) => Click?.Invoke(this, e);
+        internal virtual void OnMouseDown(MouseEventArgs e)
+        {
+        }
 
         /// <summary>The deepest visible element under a point given in this element's parent coordinates.</summary>
         internal RadElement HitTest(Point p)
@@ -484,7 +442,7 @@ namespace Telerik.WinControls
             Control = control;
         }
 
-        public RadControl Control { get; }
+        internal RadControl Control { get; }
 
         /// <summary>The bounds the designer saved for the control.</summary>
         public Rectangle ControlBounds { get; set; }

@@ -1,6 +1,6 @@
 // Stand-in for Telerik UI for WinForms, written for this project: text box elements. A
 // RadTextBoxItem shows a real WinForms TextBox over its bounds in the host control; its keys go to
-// the element that owns it (OnKeyDown/OnKeyPress/OnKeyUp), a key that element leaves unhandled goes
+// the element that owns it (OnKeyDown/OnKeyPress), a key that element leaves unhandled goes
 // on to the host. TextChanging comes before TextChanged and, when cancelled, puts the old text back.
 // Base classes: RadEditorElement (border + TextBoxItem) for RadTextBoxElement and
 // RadTextBoxControlElement.
@@ -14,14 +14,9 @@ namespace Telerik.WinControls
 {
     public class TextChangingEventArgs : CancelEventArgs
     {
-        public TextChangingEventArgs(string oldValue, string newValue)
+        internal TextChangingEventArgs()
         {
-            OldValue = oldValue;
-            NewValue = newValue;
         }
-
-        public string OldValue { get; }
-        public string NewValue { get; }
     }
 
     public delegate void TextChangingEventHandler(object sender, TextChangingEventArgs e);
@@ -53,7 +48,6 @@ namespace Telerik.WinControls.UI
             box.TextChanged += TextBox_TextChanged;
             box.KeyDown += (s, e) => Route(e);
             box.KeyPress += (s, e) => KeyTarget.CallKeyPress(e);
-            box.KeyUp += (s, e) => KeyTarget.CallKeyUp(e);
             box.GotFocus += (s, e) => ElementTree?.FocusElementOnly(KeyTarget);
             return box;
         }
@@ -63,13 +57,10 @@ namespace Telerik.WinControls.UI
 
         Control IControlHostElement.HostedControl => textBox;
 
-        /// <summary>The TextBox shown while the item is in a host control, else null.</summary>
-        public TextBox HostedControl => textBox;
-
         public event TextChangingEventHandler TextChanging;
-        public event EventHandler TextChanged;
+        internal event EventHandler TextChanged;
 
-        public string Text
+        internal string Text
         {
             get => textBox?.Text ?? text;
             set
@@ -80,25 +71,25 @@ namespace Telerik.WinControls.UI
                     textBox.Text = value;
                     return;
                 }
-                if (value == text || !Changing(value)) return;
+                if (value == text || !Changing()) return;
                 text = value;
                 TextChanged?.Invoke(this, EventArgs.Empty);
             }
         }
 
-        public HorizontalAlignment TextAlign
+        internal HorizontalAlignment TextAlign
         {
             get => textAlign;
             set { textAlign = value; if (textBox != null) textBox.TextAlign = value; }
         }
 
-        public Color BackColor
+        internal Color BackColor
         {
             get => backColor;
             set { backColor = value; if (textBox != null) textBox.BackColor = value; }
         }
 
-        public void Focus(bool selectAll)
+        internal void Focus(bool selectAll)
         {
             if (textBox == null) return;
             textBox.Focus();
@@ -112,9 +103,9 @@ namespace Telerik.WinControls.UI
             if (e.Handled) e.SuppressKeyPress = true;
         }
 
-        bool Changing(string newText)
+        bool Changing()
         {
-            var args = new TextChangingEventArgs(text, newText);
+            var args = new TextChangingEventArgs();
             TextChanging?.Invoke(this, args);
             return !args.Cancel;
         }
@@ -122,7 +113,7 @@ namespace Telerik.WinControls.UI
         void TextBox_TextChanged(object sender, EventArgs e)
         {
             if (reverting) return;
-            if (!Changing(textBox.Text))
+            if (!Changing())
             {
                 reverting = true;
                 int caret = Math.Max(0, textBox.SelectionStart - 1);
@@ -142,7 +133,7 @@ namespace Telerik.WinControls.UI
             return new SizeF(Math.Max(60, t.Width), textBox?.PreferredHeight ?? (int)Math.Ceiling(font.GetHeight()) + 3);
         }
 
-        protected override void OnElementTreeChanged(RadControl oldTree, RadControl newTree)
+        internal override void OnElementTreeChanged(RadControl oldTree, RadControl newTree)
         {
             if (textBox != null)
             {
@@ -198,9 +189,9 @@ namespace Telerik.WinControls.UI
             set => TextBoxItem.TextAlign = value;
         }
 
-        protected override SizeF MeasureContent(SizeF availableSize) => SizeF.Empty;
+        internal override SizeF MeasureContent(SizeF availableSize) => SizeF.Empty;
 
-        protected override void PaintText(Telerik.WinControls.Paint.IGraphics graphics, Rectangle rectangle)
+        internal override void PaintText(Telerik.WinControls.Paint.IGraphics graphics, Rectangle rectangle)
         {
         }
 

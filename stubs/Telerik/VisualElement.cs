@@ -14,10 +14,10 @@ namespace Telerik.WinControls
         Color foreColor = Color.Empty;
         ContentAlignment textAlignment = ContentAlignment.MiddleLeft;
 
-        public Color BackColor { get; set; } = Color.Empty;
+        internal Color BackColor { get; set; } = Color.Empty;
 
         /// <summary>Own colour, else the parent's, else the host control's.</summary>
-        public Color ForeColor
+        internal Color ForeColor
         {
             get
             {
@@ -42,13 +42,13 @@ namespace Telerik.WinControls
             set { if (Equals(font, value)) return; font = value; InvalidateLayout(); }
         }
 
-        public bool DrawFill { get; set; }
+        internal bool DrawFill { get; set; }
 
-        public bool DrawBorder { get; set; }
+        internal bool DrawBorder { get; set; }
 
-        public Color BorderColor { get; set; } = SystemColors.ControlDark;
+        internal Color BorderColor { get; set; } = SystemColors.ControlDark;
 
-        public event EventHandler TextChanged;
+        internal event EventHandler TextChanged;
 
         public virtual string Text
         {
@@ -69,9 +69,9 @@ namespace Telerik.WinControls
             set { if (textAlignment == value) return; textAlignment = value; Invalidate(); }
         }
 
-        protected virtual void OnTextChanged(EventArgs e) => TextChanged?.Invoke(this, e);
+        internal void OnTextChanged(EventArgs e) => TextChanged?.Invoke(this, e);
 
-        protected override SizeF MeasureContent(SizeF availableSize)
+        internal override SizeF MeasureContent(SizeF availableSize)
         {
             if (string.IsNullOrEmpty(Text)) return SizeF.Empty;
             return MeasureText(Text, Font);
@@ -96,7 +96,7 @@ namespace Telerik.WinControls
             return f;
         }
 
-        protected override void PaintElement(IGraphics graphics, Rectangle rectangle)
+        internal override void PaintElement(IGraphics graphics, Rectangle rectangle)
         {
             if (DrawFill && !BackColor.IsEmpty) graphics.FillRectangle(Bounds, BackColor);
             if (DrawBorder) graphics.DrawRectangle(Bounds, BorderColor);
@@ -104,7 +104,7 @@ namespace Telerik.WinControls
         }
 
         /// <summary>Draws Text into the rectangle less the padding.</summary>
-        protected virtual void PaintText(IGraphics graphics, Rectangle rectangle)
+        internal virtual void PaintText(IGraphics graphics, Rectangle rectangle)
         {
             if (string.IsNullOrEmpty(Text)) return;
             System.Windows.Forms.Padding p = Padding;
