@@ -36,8 +36,6 @@ namespace Telerik.WinControls.UI
 
         internal int ScrollOffset { get; set; }
 
-        internal int ContentWidth { get; set; }
-
         internal Rectangle ColumnRect(GridViewDataColumn column) => columnRects.TryGetValue(column, out Rectangle r) ? r : Rectangle.Empty;
 
         internal int RowsTop => TableHeaderHeight;
@@ -61,7 +59,6 @@ namespace Telerik.WinControls.UI
                 x += w;
                 used += w;
             }
-            ContentWidth = x;
             int y = RowsTop - ScrollOffset;
             foreach (RadElement child in Children)
             {
@@ -93,14 +90,13 @@ namespace Telerik.WinControls.UI
             var header = new Rectangle(b.X, b.Y, b.Width, TableHeaderHeight);
             graphics.FillRectangle(header, SystemColors.Control);
             graphics.DrawLine(SystemColors.ControlDark, header.X, header.Bottom - 1, header.Right, header.Bottom - 1);
-            Font bold = Font;
             foreach (GridViewDataColumn c in grid.Columns)
             {
                 Rectangle r = ColumnRect(c);
                 var cell = new Rectangle(b.X + r.X, b.Y, r.Width, TableHeaderHeight);
                 graphics.DrawLine(SystemColors.ControlDark, cell.Right - 1, cell.Y + 3, cell.Right - 1, cell.Bottom - 4);
                 using (StringFormat f = FormatFor(ContentAlignment.MiddleCenter))
-                    graphics.DrawString(c.HeaderText ?? c.Name ?? string.Empty, Rectangle.Inflate(cell, -3, 0), bold, SystemColors.ControlText, f);
+                    graphics.DrawString(c.HeaderText ?? c.Name ?? string.Empty, Rectangle.Inflate(cell, -3, 0), Font, SystemColors.ControlText, f);
             }
             if (Children.Count == 0)
             {
