@@ -18,6 +18,8 @@ Public Class BeispielProgramm
 
     Public Sub New()
         Appname = "Beispiel"
+        formats.Add(New teldarel.common.currency)
+        formats.Add(New teldarel.common.currency With {.name = "percent", .text = "%", .digits = 1, .exponent = -2})
     End Sub
 
     Private Shared Function Logo() As Control

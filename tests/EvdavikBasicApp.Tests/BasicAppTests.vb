@@ -69,10 +69,15 @@ Public Class BasicAppTests
             app.OptionsPageManager.OnAddOptions(fo.TabControl1, fo)
             CType(fo.Controls.Find("MaximumMRU", True)(0), NumericUpDown).Value = 2
             CType(fo.Controls.Find("HeaderLeft", True)(0), TextBox).Text = "&f"
+            Dim nf As New teldarel.common.NumberFormats
+            nf.Add(New teldarel.common.currency)
+            fo.TabControl1.TabPages.Add(New TabbedControl(New NumberFormatPage(fo, nf)))
+            CType(fo.Controls.Find("CurrencyText", True)(0), TextBox).Text = "CHF"
             fo.Show()
             fo.ApplyButton.PerformClick()
             Assert.Equal(2, app.DocumentHandler.recentfiles.maxfiles)
             Assert.Equal("&f", CType(Evdavik.GlobalRes.My.Settings.Item("Printing"), Evdavik.Render.HeaderFooter).header(0))
+            Assert.Equal("CHF", nf.currency.text)
         End Using
         app.DocumentHandler.recentfiles.maxfiles = 4
     End Sub

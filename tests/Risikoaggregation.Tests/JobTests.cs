@@ -34,6 +34,7 @@ namespace Risikoaggregation.Tests
         public void R1_StartRegistersTheFactoriesSetsTheCultureAndOpensTheGivenFile()
         {
             Fenster.Einrichten();
+            var vorher = Fenster.Schluessel.Select(Distributions.GetSafe).ToList();
             string datei = Path.Combine(Path.GetTempPath(), "r1-start.xml");
             var pp = (ProjectPackage)new ProjectPackageStreamer().DoFileNew();
             pp.Projekt(0).Name = "Start";
@@ -64,8 +65,8 @@ namespace Risikoaggregation.Tests
                 Thread.CurrentThread.CurrentCulture = cc;
             }
 
-            Assert.All(Fenster.Schluessel, k => Assert.NotNull(Distributions.GetSafe(k)));
-            Assert.Equal(8, Program.TranslateDistribution.Count);
+            Assert.All(Fenster.Schluessel, k => Assert.DoesNotContain(Distributions.GetSafe(k), vorher));
+            Assert.Equal(Resources.distBinNormal, Program.TranslateDistribution["normalbinomial"]);
             Assert.Equal("en-US", kultur);
             Assert.Equal("Risikoaggregation - r1-start.xml", titel);
             Assert.Equal("Start", Program.CurrentDocument.Projekt(0).Name);
