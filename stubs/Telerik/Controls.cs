@@ -58,23 +58,19 @@ namespace Telerik.WinControls.UI
         }
     }
 
-    /// <summary>A single-line text box; Text and TextChanged are those of the box inside.</summary>
-    public class RadTextBox : RadControl
+    /// <summary>A text box control around one framed editor element; Text and TextChanged are those of the box inside.</summary>
+    public abstract class RadTextBoxBase<TElement> : RadControl where TElement : RadEditorElement, new()
     {
-        RadTextBoxElement element;
+        protected TElement element;
 
-        public RadTextBox()
+        protected RadTextBoxBase()
         {
             BackColor = SystemColors.Window;
         }
 
-        public RadTextBoxElement TextBoxElement => element;
-
-        protected override Size DefaultSize => new Size(100, 20);
-
         protected override void CreateChildItems(RadElement parent)
         {
-            element = new RadTextBoxElement { StretchVertically = true };
+            element = new TElement { StretchVertically = true };
             element.TextChanged += (s, e) => OnTextChanged(e);
             parent.Children.Add(element);
         }
@@ -105,49 +101,18 @@ namespace Telerik.WinControls.UI
         }
     }
 
-    /// <summary>A text box control; same behaviour as RadTextBox over a RadTextBoxControlElement.</summary>
-    public class RadTextBoxControl : RadControl
+    /// <summary>A single-line text box.</summary>
+    public class RadTextBox : RadTextBoxBase<RadTextBoxElement>
     {
-        RadTextBoxControlElement element;
+        public RadTextBoxElement TextBoxElement => element;
 
-        public RadTextBoxControl()
-        {
-            BackColor = SystemColors.Window;
-        }
+        protected override Size DefaultSize => new Size(100, 20);
+    }
 
+    /// <summary>A text box control; same behaviour as RadTextBox over a RadTextBoxControlElement.</summary>
+    public class RadTextBoxControl : RadTextBoxBase<RadTextBoxControlElement>
+    {
         protected override Size DefaultSize => new Size(125, 20);
-
-        protected override void CreateChildItems(RadElement parent)
-        {
-            element = new RadTextBoxControlElement { StretchVertically = true };
-            element.TextChanged += (s, e) => OnTextChanged(e);
-            parent.Children.Add(element);
-        }
-
-        public override string Text
-        {
-            get => element == null ? base.Text : element.Text;
-            set { if (element == null) base.Text = value; else element.Text = value; }
-        }
-
-        public HorizontalAlignment TextAlign
-        {
-            get => element.TextAlign;
-            set => element.TextAlign = value;
-        }
-
-        protected override void OnBackColorChanged(EventArgs e)
-        {
-            base.OnBackColorChanged(e);
-            element.BackColor = BackColor;
-            element.TextBoxItem.BackColor = BackColor.A == 255 ? BackColor : SystemColors.Window;
-        }
-
-        protected override void OnGotFocus(EventArgs e)
-        {
-            base.OnGotFocus(e);
-            element.TextBoxItem.Focus(false);
-        }
     }
 
     /// <summary>The face of a button: fill, frame and centred text, lit while hot or pressed.</summary>
