@@ -1,4 +1,5 @@
 using System;
+using System.IO;
 using System.Linq;
 using System.Windows.Forms;
 using Evdavik.BasicApp;
@@ -19,6 +20,12 @@ namespace Risikoaggregation.Tests
         internal static readonly string[] Schluessel = { "fix", "dreieck", "uniform", "normal", "fixbinomial", "dreieckbinomial", "uniformbinomial", "normalbinomial" };
 
         public readonly Form1 Form;
+
+        static Fenster()
+        {
+            // recent files and options the tests store stay out of the program's own settings file
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Path.GetTempPath(), "Risikoaggregation.Tests"));
+        }
 
         internal static void Einrichten()
         {
