@@ -20,10 +20,6 @@ namespace Evdavik.Destiny
 			m_max = max;
 		}
 
-		public double Min { get { return m_min; } }
-		public double Mod { get { return m_mod; } }
-		public double Max { get { return m_max; } }
-
 		public Generator Generator
 		{
 			get { return m_Generator; }
