@@ -73,7 +73,9 @@ Public Class HelpManager
             End If
         End If
 
-        If String.IsNullOrEmpty(page) AndAlso node IsNot Nothing Then
+        If node Is Nothing Then Exit Sub
+
+        If String.IsNullOrEmpty(page) Then
             ' Only attributes declared directly on the node's class count, because inherit is
             ' False.
             Dim a() As HelpAttribute = DirectCast(node.GetType().GetCustomAttributes(GetType(HelpAttribute), False), HelpAttribute())
@@ -84,7 +86,7 @@ Public Class HelpManager
             End If
         End If
 
-        If String.IsNullOrEmpty(page) AndAlso node IsNot Nothing Then
+        If String.IsNullOrEmpty(page) Then
             System.Windows.Forms.Help.ShowHelp(NavBase.Program.MainWindow, m_helpfile, node.Text)
         End If
 

@@ -12,7 +12,6 @@ namespace BrineVel
     public class CabinetDropDownElement : PopupEditorBaseElement
     {
         private object m_value;
-        private ParameterLayout m_parameter;
 
         public event ValueChangingEventHandler CalculatorValueChanging;
 
@@ -27,13 +26,8 @@ namespace BrineVel
 
         public ParameterLayout Parameter
         {
-            get => m_parameter;
-            set
-            {
-                m_parameter = value;
-                if (PopupContentElement != null)
-                    PopupContentElement.LayoutParameter = value;
-            }
+            get => PopupContentElement?.LayoutParameter;
+            set => PopupContentElement.LayoutParameter = value;
         }
 
         public override RadElement PopupContent
