@@ -65,8 +65,6 @@ namespace Evdavik.Styles
                 (m_owner as CheckBox).Checked = !(m_owner as CheckBox).Checked;
                 ContextMenu m = MyContextMenu;
                 m.MenuItems["SetDefaultValue"].Enabled = !m_data.stylevalue.inherited;
-                if (m.MenuItems.ContainsKey("DefaultSettings"))
-                    m.MenuItems["DefaultSettings"].Visible = !m_data.stylevalue.inherited;
                 m.Show(m_owner, MenuLocation);
             }
         }
