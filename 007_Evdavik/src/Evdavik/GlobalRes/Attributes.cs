@@ -27,26 +27,15 @@ namespace Evdavik.GlobalRes
     {
         public ConfigFileAttribute(string name, string element, Type type)
         {
-            Name = name;
-            Element = element;
-            Type = type;
         }
-
-        public string Name { get; private set; }
-        public string Element { get; private set; }
-        public Type Type { get; private set; }
     }
 
     public class EnumClassAttribute : Attribute
     {
         public EnumClassAttribute(string name, string description)
         {
-            Name = name;
-            Description = description;
         }
 
-        public string Name { get; private set; }
-        public string Description { get; private set; }
         public virtual string EnumName { get { return GetType().Name; } }
     }
 

@@ -20,11 +20,6 @@ namespace Evdavik.Nodes
 
         protected Control m_control;
 
-        public FormNode(string text)
-            : base(text)
-        {
-        }
-
         public FormNode(string text, Control control)
             : base(text)
         {
@@ -34,16 +29,6 @@ namespace Evdavik.Nodes
         public virtual Control control()
         {
             return m_control;
-        }
-
-        /// <summary>
-        /// Changes the text and tells the program, which updates the heading.
-        /// </summary>
-        public void Rename(string text)
-        {
-            Text = text;
-            if (Renamed != null)
-                Renamed(this);
         }
 
         public virtual string AppTitle { get { return null; } }
