@@ -30,7 +30,7 @@ namespace Evdavik
                 if (Stacktrace)
                     msg += Environment.NewLine + Environment.NewLine + ex.StackTrace;
                 System.Diagnostics.Trace.WriteLine(msg);
-                MessageBox.Show(msg, ApplicationName, MessageBoxButtons.OK, MessageBoxIcon.Error);
+                Message.Box(msg, MessageBoxButtons.OK, MessageBoxIcon.Error);
             }
             catch (Exception)
             {
