@@ -12,8 +12,6 @@ namespace Evdavik.Elements.Table
     {
         public static Brush DefaultEmptyBackground = Brushes.White;
 
-        private DataTable m_table;
-
         public TableView()
         {
             ReadOnly = true;
@@ -38,12 +36,8 @@ namespace Evdavik.Elements.Table
 
         public DataTable Table
         {
-            get { return m_table; }
-            set
-            {
-                m_table = value;
-                DataSource = value;
-            }
+            get { return DataSource as DataTable; }
+            set { DataSource = value; }
         }
     }
 }
