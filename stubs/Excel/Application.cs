@@ -2,7 +2,7 @@
 // CreateObject("Excel.Application"), and there is no COM under Mono. Mono's
 // Interaction.CreateObject makes the class whose ProgId fits from the assemblies beside the program,
 // so this plain class plugs in. It keeps the cells it is given; late-bound callers use Workbooks.Add(),
-// ActiveSheet, Worksheets(i), Cells(row, column).Value and Visible.
+// ActiveSheet, Cells(row, column).Value and Visible.
 using System.Collections.Generic;
 using System.Runtime.InteropServices;
 
@@ -23,8 +23,6 @@ namespace Excel
 
 		public Worksheet ActiveSheet => ActiveWorkbook?.ActiveSheet;
 
-		public Sheets Worksheets => ActiveWorkbook?.Worksheets;
-
 		/// <summary>Nothing is shown here; the flag is kept.</summary>
 		public bool Visible { get; set; }
 	}
@@ -32,7 +30,6 @@ namespace Excel
 	public class Workbooks
 	{
 		private readonly Application m_application;
-		private readonly List<Workbook> m_books = new List<Workbook>();
 
 		internal Workbooks(Application application)
 		{
@@ -43,52 +40,19 @@ namespace Excel
 		public Workbook Add()
 		{
 			var book = new Workbook();
-			m_books.Add(book);
 			m_application.ActiveWorkbook = book;
 			return book;
 		}
-
-		public int Count => m_books.Count;
-
-		/// <summary>1-based, as in Excel.</summary>
-		public Workbook this[int index] => m_books[index - 1];
 	}
 
 	public class Workbook
 	{
-		public Workbook()
-		{
-			Worksheets = new Sheets();
-			ActiveSheet = Worksheets.Add();
-		}
-
-		public Sheets Worksheets { get; }
-
-		public Worksheet ActiveSheet { get; }
-	}
-
-	public class Sheets
-	{
-		private readonly List<Worksheet> m_sheets = new List<Worksheet>();
-
-		public Worksheet Add()
-		{
-			var sheet = new Worksheet { Name = "Sheet" + (m_sheets.Count + 1) };
-			m_sheets.Add(sheet);
-			return sheet;
-		}
-
-		public int Count => m_sheets.Count;
-
-		/// <summary>1-based, as in Excel.</summary>
-		public Worksheet this[int index] => m_sheets[index - 1];
+		public Worksheet ActiveSheet { get; } = new Worksheet();
 	}
 
 	public class Worksheet
 	{
 		private readonly Dictionary<long, object> m_values = new Dictionary<long, object>();
-
-		public string Name { get; set; }
 
 		/// <summary>The cell at a 1-based row and column.</summary>
 		public Range Cells(int row, int column)
