@@ -2,8 +2,6 @@
 // Mono's assembly is a shell: the chart control with its areas, series, titles and annotations.
 using System.Collections.ObjectModel;
 using System.Drawing;
-using System.Drawing.Imaging;
-using System.IO;
 
 namespace System.Windows.Forms.DataVisualization.Charting
 {
@@ -41,7 +39,7 @@ namespace System.Windows.Forms.DataVisualization.Charting
 		public Color PageColor { get; set; } = Color.White;
 	}
 
-	public partial class Chart : Control, System.ComponentModel.ISupportInitialize
+	public partial class Chart : Control
 	{
 		public Chart()
 		{
@@ -64,49 +62,6 @@ namespace System.Windows.Forms.DataVisualization.Charting
 		public void DataBind()
 		{
 			Invalidate();
-		}
-
-		public void BeginInit() { }
-
-		public void EndInit() { }
-
-		public void SaveImage(Stream imageStream, ChartImageFormat format)
-		{
-			using (Bitmap bmp = RenderBitmap())
-				bmp.Save(imageStream, ToImageFormat(format));
-		}
-
-		public void SaveImage(string imageFileName, ChartImageFormat format)
-		{
-			using (Bitmap bmp = RenderBitmap())
-				bmp.Save(imageFileName, ToImageFormat(format));
-		}
-
-		public void SaveImage(Stream imageStream, ImageFormat format)
-		{
-			using (Bitmap bmp = RenderBitmap())
-				bmp.Save(imageStream, format);
-		}
-
-		private static ImageFormat ToImageFormat(ChartImageFormat format)
-		{
-			switch (format)
-			{
-				case ChartImageFormat.Jpeg: return ImageFormat.Jpeg;
-				case ChartImageFormat.Bmp: return ImageFormat.Bmp;
-				case ChartImageFormat.Gif: return ImageFormat.Gif;
-				case ChartImageFormat.Tiff: return ImageFormat.Tiff;
-				default: return ImageFormat.Png;
-			}
-		}
-
-		/// <summary>The chart drawn at its current size.</summary>
-		private Bitmap RenderBitmap()
-		{
-			var bmp = new Bitmap(Math.Max(1, Width), Math.Max(1, Height));
-			using (Graphics g = Graphics.FromImage(bmp))
-				PaintChart(g, new Rectangle(0, 0, bmp.Width, bmp.Height));
-			return bmp;
 		}
 
 		protected override void OnPaint(PaintEventArgs e)

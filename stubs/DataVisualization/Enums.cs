@@ -21,6 +21,4 @@ namespace System.Windows.Forms.DataVisualization.Charting
 	public enum AxisEnabled { Auto, True, False }
 
 	public enum CalloutStyle { SimpleLine, Borderline, Rectangle }
-
-	public enum ChartImageFormat { Png, Jpeg, Bmp, Gif, Tiff }
 }
