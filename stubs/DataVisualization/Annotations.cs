@@ -7,7 +7,6 @@ namespace System.Windows.Forms.DataVisualization.Charting
 {
 	public abstract class Annotation
 	{
-		public string Name { get; set; } = string.Empty;
 		public DataPoint AnchorDataPoint { get; set; }
 		public Axis AxisX { get; set; }
 		public Axis AxisY { get; set; }

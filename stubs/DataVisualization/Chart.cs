@@ -7,14 +7,11 @@ namespace System.Windows.Forms.DataVisualization.Charting
 {
 	public class Title
 	{
-		public Title() { }
-
 		public Title(string text)
 		{
 			Text = text;
 		}
 
-		public string Name { get; set; } = string.Empty;
 		public string Text { get; set; } = string.Empty;
 		public Font Font { get; set; }
 		public Color ForeColor { get; set; } = Color.Black;

@@ -52,12 +52,8 @@ namespace System.Windows.Forms.DataVisualization.Charting
 
 	public class Axis
 	{
-		internal Axis(string name)
-		{
-			Name = name;
-		}
+		internal Axis() { }
 
-		public string Name { get; }
 		public AxisEnabled Enabled { get; set; } = AxisEnabled.Auto;
 		/// <summary>NaN: computed from the data.</summary>
 		public double Minimum { get; set; } = double.NaN;
@@ -76,8 +72,6 @@ namespace System.Windows.Forms.DataVisualization.Charting
 		public LabelStyle LabelStyle { get; } = new LabelStyle();
 		public AxisScaleBreakStyle ScaleBreakStyle { get; } = new AxisScaleBreakStyle();
 		public StripLinesCollection StripLines { get; } = new StripLinesCollection();
-		public Color LineColor { get; set; } = Color.Black;
-		public string Title { get; set; } = string.Empty;
 	}
 
 	public class ChartArea
@@ -87,16 +81,14 @@ namespace System.Windows.Forms.DataVisualization.Charting
 		public ChartArea(string name)
 		{
 			Name = name;
-			AxisX = new Axis("X");
-			AxisY = new Axis("Y");
-			AxisX2 = new Axis("X2");
-			AxisY2 = new Axis("Y2");
+			AxisX = new Axis();
+			AxisY = new Axis();
+			AxisY2 = new Axis();
 		}
 
 		public string Name { get; set; }
 		public Axis AxisX { get; }
 		public Axis AxisY { get; }
-		public Axis AxisX2 { get; }
 		public Axis AxisY2 { get; }
 		public Color BackColor { get; set; } = Color.Empty;
 
@@ -118,28 +110,11 @@ namespace System.Windows.Forms.DataVisualization.Charting
 			m_chart = chart;
 		}
 
-		public ChartArea this[string name]
-		{
-			get
-			{
-				ChartArea a = FindByName(name);
-				if (a == null) throw new ArgumentException("Chart area '" + name + "' not found.");
-				return a;
-			}
-		}
-
 		public ChartArea FindByName(string name)
 		{
 			foreach (ChartArea a in this)
 				if (a.Name == name) return a;
 			return null;
-		}
-
-		public ChartArea Add(string name)
-		{
-			var a = new ChartArea(name);
-			Add(a);
-			return a;
 		}
 
 		protected override void InsertItem(int index, ChartArea item)

@@ -28,11 +28,6 @@ namespace System.Windows.Forms.DataVisualization.Charting
 			return (float)Math.Max(-100000, Math.Min(100000, p));
 		}
 
-		public double FromPixel(float p)
-		{
-			return Min + (p - From) / (To - From) * (Max - Min);
-		}
-
 		/// <summary>Values from Min to Max at the given step (in years, months or days on a date axis).</summary>
 		public IEnumerable<double> Steps(double interval, double offset)
 		{

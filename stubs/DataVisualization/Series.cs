@@ -22,8 +22,6 @@ namespace System.Windows.Forms.DataVisualization.Charting
 
 	public class DataPoint : DataPointCustomProperties
 	{
-		public DataPoint() { }
-
 		public DataPoint(double xValue, double yValue)
 		{
 			XValue = xValue;
@@ -79,7 +77,6 @@ namespace System.Windows.Forms.DataVisualization.Charting
 		public DataPointCollection Points { get; }
 		public ChartValueType XValueType { get; set; } = ChartValueType.Auto;
 		public AxisType YAxisType { get; set; } = AxisType.Primary;
-		public AxisType XAxisType { get; set; } = AxisType.Primary;
 		public string LegendText { get; set; } = string.Empty;
 		public bool IsVisibleInLegend { get; set; } = true;
 		public bool Enabled { get; set; } = true;
@@ -98,37 +95,15 @@ namespace System.Windows.Forms.DataVisualization.Charting
 		{
 			this[name] = propertyValue;
 		}
-
-		public string GetCustomProperty(string name)
-		{
-			return this[name];
-		}
 	}
 
 	public class SeriesCollection : Collection<Series>
 	{
-		public Series this[string name]
-		{
-			get
-			{
-				Series s = FindByName(name);
-				if (s == null) throw new ArgumentException("Series '" + name + "' not found.");
-				return s;
-			}
-		}
-
 		public Series FindByName(string name)
 		{
 			foreach (Series s in this)
 				if (s.Name == name) return s;
 			return null;
-		}
-
-		public Series Add(string name)
-		{
-			var s = new Series(name);
-			Add(s);
-			return s;
 		}
 	}
 }
