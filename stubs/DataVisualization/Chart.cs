@@ -14,7 +14,6 @@ namespace System.Windows.Forms.DataVisualization.Charting
 
 		public string Text { get; set; } = string.Empty;
 		public Font Font { get; set; }
-		public Color ForeColor { get; set; } = Color.Black;
 	}
 
 	public class TitleCollection : Collection<Title>

@@ -26,8 +26,6 @@ namespace System.Windows.Forms.DataVisualization.Charting
 		public double IntervalOffset { get; set; } = double.NaN;
 		public DateTimeIntervalType IntervalOffsetType { get; set; } = DateTimeIntervalType.Auto;
 		public bool IsEndLabelVisible { get; set; } = true;
-		public Font Font { get; set; }
-		public Color ForeColor { get; set; } = Color.Black;
 	}
 
 	public class AxisScaleBreakStyle
@@ -37,13 +35,10 @@ namespace System.Windows.Forms.DataVisualization.Charting
 
 	public class StripLine
 	{
-		/// <summary>0: one strip only, starting at IntervalOffset.</summary>
-		public double Interval { get; set; }
 		public double IntervalOffset { get; set; }
 		public double StripWidth { get; set; }
 		public Color BackColor { get; set; } = Color.Empty;
 		public Color ForeColor { get; set; } = Color.Black;
-		public string Text { get; set; } = string.Empty;
 	}
 
 	public class StripLinesCollection : Collection<StripLine>
@@ -66,7 +61,6 @@ namespace System.Windows.Forms.DataVisualization.Charting
 		public IntervalAutoMode IntervalAutoMode { get; set; } = IntervalAutoMode.FixedCount;
 		public bool IsMarginVisible { get; set; } = true;
 		public bool IsLabelAutoFit { get; set; } = true;
-		public bool IsStartedFromZero { get; set; } = true;
 		public Grid MajorGrid { get; } = new Grid();
 		public TickMark MajorTickMark { get; } = new TickMark();
 		public LabelStyle LabelStyle { get; } = new LabelStyle();
@@ -90,7 +84,6 @@ namespace System.Windows.Forms.DataVisualization.Charting
 		public Axis AxisX { get; }
 		public Axis AxisY { get; }
 		public Axis AxisY2 { get; }
-		public Color BackColor { get; set; } = Color.Empty;
 
 		internal Chart Chart { get; set; }
 

@@ -123,7 +123,7 @@ namespace System.Windows.Forms.DataVisualization.Charting
 				if (string.IsNullOrEmpty(t.Text)) continue;
 				Font f = t.Font ?? Font;
 				SizeF sz = g.MeasureString(t.Text, f, inner.Width);
-				using (var b = new SolidBrush(t.ForeColor))
+				using (var b = new SolidBrush(Color.Black))
 				using (var sf = new StringFormat { Alignment = StringAlignment.Center })
 					g.DrawString(t.Text, f, b, new RectangleF(inner.Left, top, inner.Width, sz.Height), sf);
 				top += sz.Height + 2;
@@ -204,7 +204,7 @@ namespace System.Windows.Forms.DataVisualization.Charting
 					max = Math.Max(max, v + half);
 				}
 			}
-			if (!horizontal && axis.IsStartedFromZero && min <= max) { min = Math.Min(min, 0); max = Math.Max(max, 0); }
+			if (!horizontal && min <= max) { min = Math.Min(min, 0); max = Math.Max(max, 0); }
 			if (min > max) { min = 0; max = horizontal ? 10 : 100; }
 			if (!double.IsNaN(axis.Minimum)) min = axis.Minimum;
 			if (!double.IsNaN(axis.Maximum)) max = axis.Maximum;
@@ -249,14 +249,13 @@ namespace System.Windows.Forms.DataVisualization.Charting
 
 		private void PaintArea(Graphics g, ChartArea area, RectangleF rect)
 		{
-			List<Series> series = Series.Where(s => s.Enabled && AreaOf(s) == area).ToList();
+			List<Series> series = Series.Where(s => AreaOf(s) == area).ToList();
 			List<Series> primary = series.Where(s => s.YAxisType == AxisType.Primary).ToList();
 			List<Series> secondary = series.Where(s => s.YAxisType == AxisType.Secondary).ToList();
 			bool showY = area.AxisY.Enabled == AxisEnabled.True || (area.AxisY.Enabled == AxisEnabled.Auto && (primary.Count > 0 || secondary.Count == 0));
 			bool showY2 = area.AxisY2.Enabled == AxisEnabled.True || (area.AxisY2.Enabled == AxisEnabled.Auto && secondary.Count > 0);
 			bool showX = area.AxisX.Enabled != AxisEnabled.False;
 
-			Font xf = area.AxisX.LabelStyle.Font ?? Font, yf = area.AxisY.LabelStyle.Font ?? Font, y2f = area.AxisY2.LabelStyle.Font ?? Font;
 			float topRoom = Annotations.Count > 0 ? Font.Height + 8 : 8;
 			// First pass with a guessed plot size, to know the label widths.
 			AxisScale x = Scale(area, area.AxisX, true, series, rect.Width - 80);
@@ -264,9 +263,9 @@ namespace System.Windows.Forms.DataVisualization.Charting
 			AxisScale y2 = Scale(area, area.AxisY2, false, secondary, rect.Height - topRoom - 24);
 			var ylabels = showY ? Labels(g, y) : new List<KeyValuePair<double, string>>();
 			var y2labels = showY2 ? Labels(g, y2) : new List<KeyValuePair<double, string>>();
-			float left = 6 + (ylabels.Count > 0 ? ylabels.Max(l => g.MeasureString(l.Value, yf).Width) + 6 : 0);
-			float right = 10 + (y2labels.Count > 0 ? y2labels.Max(l => g.MeasureString(l.Value, y2f).Width) + 6 : 0);
-			float bottom = 6 + (showX && area.AxisX.LabelStyle.Enabled ? xf.Height + 6 : 0);
+			float left = 6 + (ylabels.Count > 0 ? ylabels.Max(l => g.MeasureString(l.Value, Font).Width) + 6 : 0);
+			float right = 10 + (y2labels.Count > 0 ? y2labels.Max(l => g.MeasureString(l.Value, Font).Width) + 6 : 0);
+			float bottom = 6 + (showX && area.AxisX.LabelStyle.Enabled ? Font.Height + 6 : 0);
 			var plot = new RectangleF(rect.Left + left, rect.Top + topRoom, Math.Max(10, rect.Width - left - right), Math.Max(10, rect.Height - topRoom - bottom));
 			x.From = plot.Left; x.To = plot.Right;
 			y.From = y2.From = plot.Bottom; y.To = y2.To = plot.Top;
@@ -275,10 +274,6 @@ namespace System.Windows.Forms.DataVisualization.Charting
 			m_scales[area.AxisY] = y;
 			m_scales[area.AxisY2] = y2;
 			m_plots[area] = plot;
-
-			if (!area.BackColor.IsEmpty)
-				using (var b = new SolidBrush(area.BackColor))
-					g.FillRectangle(b, plot);
 
 			GraphicsState state = g.Save();
 			g.SetClip(plot);
@@ -304,36 +299,29 @@ namespace System.Windows.Forms.DataVisualization.Charting
 				if (showY) g.DrawLine(axisPen, plot.Left, plot.Top, plot.Left, plot.Bottom);
 				if (showY2) g.DrawLine(axisPen, plot.Right, plot.Top, plot.Right, plot.Bottom);
 			}
-			if (showX) PaintAxisLabels(g, x, plot.Bottom, xf, plot, rect);
-			if (showY) PaintAxisLabels(g, y, plot.Left, yf, plot, rect);
-			if (showY2) PaintAxisLabels(g, y2, plot.Right, y2f, plot, rect);
+			if (showX) PaintAxisLabels(g, x, plot.Bottom, plot, rect);
+			if (showY) PaintAxisLabels(g, y, plot.Left, plot, rect);
+			if (showY2) PaintAxisLabels(g, y2, plot.Right, plot, rect);
 		}
 
 		private void PaintStripLines(Graphics g, AxisScale sc, RectangleF plot)
 		{
 			foreach (StripLine sl in sc.Axis.StripLines)
 			{
-				var starts = sl.Interval > 0 ? sc.Steps(sl.Interval, sl.IntervalOffset) : new[] { sl.IntervalOffset };
-				foreach (double v in starts)
-				{
-					float a = sc.ToPixel(v), b = sc.ToPixel(v + sl.StripWidth);
-					RectangleF r = sc.Horizontal ? RectangleF.FromLTRB(Math.Min(a, b), plot.Top, Math.Max(a, b), plot.Bottom) : RectangleF.FromLTRB(plot.Left, Math.Min(a, b), plot.Right, Math.Max(a, b));
-					if (sl.StripWidth == 0)
-						using (Pen p = MakePen(sl.BackColor.IsEmpty ? sl.ForeColor : sl.BackColor, 1, ChartDashStyle.Solid))
-						{
-							if (p != null) g.DrawLine(p, r.Left, r.Top, sc.Horizontal ? r.Left : r.Right, sc.Horizontal ? r.Bottom : r.Top);
-						}
-					else if (!sl.BackColor.IsEmpty)
-						using (var br = new SolidBrush(sl.BackColor))
-							g.FillRectangle(br, r);
-					if (!string.IsNullOrEmpty(sl.Text))
-						using (var br = new SolidBrush(sl.ForeColor))
-							g.DrawString(sl.Text, Font, br, r.Left + 2, r.Top + 2);
-				}
+				float a = sc.ToPixel(sl.IntervalOffset), b = sc.ToPixel(sl.IntervalOffset + sl.StripWidth);
+				RectangleF r = sc.Horizontal ? RectangleF.FromLTRB(Math.Min(a, b), plot.Top, Math.Max(a, b), plot.Bottom) : RectangleF.FromLTRB(plot.Left, Math.Min(a, b), plot.Right, Math.Max(a, b));
+				if (sl.StripWidth == 0)
+					using (Pen p = MakePen(sl.BackColor.IsEmpty ? sl.ForeColor : sl.BackColor, 1, ChartDashStyle.Solid))
+					{
+						if (p != null) g.DrawLine(p, r.Left, r.Top, sc.Horizontal ? r.Left : r.Right, sc.Horizontal ? r.Bottom : r.Top);
+					}
+				else if (!sl.BackColor.IsEmpty)
+					using (var br = new SolidBrush(sl.BackColor))
+						g.FillRectangle(br, r);
 			}
 		}
 
-		private void PaintAxisLabels(Graphics g, AxisScale sc, float at, Font f, RectangleF plot, RectangleF area)
+		private void PaintAxisLabels(Graphics g, AxisScale sc, float at, RectangleF plot, RectangleF area)
 		{
 			var labels = Labels(g, sc);
 			Axis axis = sc.Axis;
@@ -350,18 +338,18 @@ namespace System.Windows.Forms.DataVisualization.Charting
 			int every = 1;
 			if (sc.Horizontal && labels.Count > 1)
 			{
-				float widest = labels.Max(l => g.MeasureString(l.Value, f).Width) + 6;
+				float widest = labels.Max(l => g.MeasureString(l.Value, Font).Width) + 6;
 				float spacing = Math.Abs(sc.ToPixel(labels[1].Key) - sc.ToPixel(labels[0].Key));
 				if (spacing > 0 && widest > spacing) every = (int)Math.Ceiling(widest / spacing);
 			}
-			using (var b = new SolidBrush(axis.LabelStyle.ForeColor))
+			using (var b = new SolidBrush(Color.Black))
 				for (int i = 0; i < labels.Count; i += every)
 				{
 					float px = sc.ToPixel(labels[i].Key);
-					SizeF sz = g.MeasureString(labels[i].Value, f);
-					if (sc.Horizontal) g.DrawString(labels[i].Value, f, b, Math.Max(area.Left, Math.Min(area.Right - sz.Width, px - sz.Width / 2)), at + 5);
-					else if (at <= plot.Left) g.DrawString(labels[i].Value, f, b, at - 5 - sz.Width, px - sz.Height / 2);
-					else g.DrawString(labels[i].Value, f, b, at + 5, px - sz.Height / 2);
+					SizeF sz = g.MeasureString(labels[i].Value, Font);
+					if (sc.Horizontal) g.DrawString(labels[i].Value, Font, b, Math.Max(area.Left, Math.Min(area.Right - sz.Width, px - sz.Width / 2)), at + 5);
+					else if (at <= plot.Left) g.DrawString(labels[i].Value, Font, b, at - 5 - sz.Width, px - sz.Height / 2);
+					else g.DrawString(labels[i].Value, Font, b, at + 5, px - sz.Height / 2);
 				}
 		}
 

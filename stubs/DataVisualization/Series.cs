@@ -79,7 +79,6 @@ namespace System.Windows.Forms.DataVisualization.Charting
 		public AxisType YAxisType { get; set; } = AxisType.Primary;
 		public string LegendText { get; set; } = string.Empty;
 		public bool IsVisibleInLegend { get; set; } = true;
-		public bool Enabled { get; set; } = true;
 		/// <summary>Name of the chart area the series is drawn in; empty means the first area.</summary>
 		public string ChartArea { get; set; } = string.Empty;
 		public DataPointCustomProperties EmptyPointStyle { get; } = new DataPointCustomProperties { Color = Color.Empty, BorderDashStyle = ChartDashStyle.Solid };

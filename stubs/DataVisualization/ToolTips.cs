@@ -40,7 +40,7 @@ namespace System.Windows.Forms.DataVisualization.Charting
 				Series s = Series[k];
 				ChartArea area = AreaOf(s);
 				AxisScale x, y;
-				if (!s.Enabled || area == null || !m_scales.TryGetValue(area.AxisX, out x) || !m_scales.TryGetValue(s.YAxisType == AxisType.Secondary ? area.AxisY2 : area.AxisY, out y)) continue;
+				if (area == null || !m_scales.TryGetValue(area.AxisX, out x) || !m_scales.TryGetValue(s.YAxisType == AxisType.Secondary ? area.AxisY2 : area.AxisY, out y)) continue;
 				double half = s.ChartType == SeriesChartType.Column ? ColumnSpacing(s) * CustomDouble(s, "PointWidth", 0.8) / 2 : 0;
 				foreach (DataPoint p in s.Points)
 				{
