@@ -37,14 +37,10 @@ namespace System.Windows.Forms.DataVisualization.Charting
 		public CalloutStyle CalloutStyle { get; set; } = CalloutStyle.Rectangle;
 	}
 
-	public class LineAnnotation : Annotation
+	public class VerticalLineAnnotation : Annotation
 	{
 		/// <summary>The line runs across the whole chart area.</summary>
 		public bool IsInfinitive { get; set; }
-	}
-
-	public class VerticalLineAnnotation : LineAnnotation
-	{
 	}
 
 	public class AnnotationCollection : Collection<Annotation>

@@ -529,19 +529,14 @@ namespace System.Windows.Forms.DataVisualization.Charting
 				ChartArea clip = string.IsNullOrEmpty(a.ClipToChartArea) ? null : ChartAreas.FindByName(a.ClipToChartArea);
 				if (clip != null && m_plots.ContainsKey(clip)) g.SetClip(m_plots[clip]);
 				Font f = a.Font ?? Font;
-				var line = a as LineAnnotation;
+				var line = a as VerticalLineAnnotation;
 				var callout = a as CalloutAnnotation;
 				var text = a as TextAnnotation;
 				if (line != null)
 				{
 					using (Pen p = MakePen(a.LineColor, a.LineWidth, ChartDashStyle.Solid))
 						if (p != null)
-						{
-							if (line is VerticalLineAnnotation)
-								g.DrawLine(p, at.X, line.IsInfinitive ? plot.Top : at.Y, at.X, plot.Bottom);
-							else
-								g.DrawLine(p, line.IsInfinitive ? plot.Left : at.X, at.Y, plot.Right, at.Y);
-						}
+							g.DrawLine(p, at.X, line.IsInfinitive ? plot.Top : at.Y, at.X, plot.Bottom);
 				}
 				else if (callout != null)
 				{
