@@ -145,9 +145,6 @@ namespace System.Windows.Forms.DataVisualization.Charting
 			switch (style)
 			{
 				case ChartDashStyle.Dash: p.DashStyle = DashStyle.Dash; break;
-				case ChartDashStyle.DashDot: p.DashStyle = DashStyle.DashDot; break;
-				case ChartDashStyle.DashDotDot: p.DashStyle = DashStyle.DashDotDot; break;
-				case ChartDashStyle.Dot: p.DashStyle = DashStyle.Dot; break;
 			}
 			return p;
 		}
@@ -474,8 +471,6 @@ namespace System.Windows.Forms.DataVisualization.Charting
 			PointF[] shape;
 			switch (ms)
 			{
-				case MarkerStyle.Diamond: shape = new[] { new PointF(c.X, c.Y - h), new PointF(c.X + h, c.Y), new PointF(c.X, c.Y + h), new PointF(c.X - h, c.Y) }; break;
-				case MarkerStyle.Triangle: shape = new[] { new PointF(c.X, c.Y - h), new PointF(c.X + h, c.Y + h), new PointF(c.X - h, c.Y + h) }; break;
 				case MarkerStyle.Cross:
 					float t = Math.Max(1, size / 5f);
 					shape = new[]
@@ -490,7 +485,6 @@ namespace System.Windows.Forms.DataVisualization.Charting
 			using (var path = new GraphicsPath())
 			{
 				if (shape != null) path.AddPolygon(shape);
-				else if (ms == MarkerStyle.Square) path.AddRectangle(new RectangleF(c.X - h, c.Y - h, size, size));
 				else path.AddEllipse(c.X - h, c.Y - h, size, size);
 				if (!fill.IsEmpty && fill.A > 0)
 					using (var b = new SolidBrush(fill)) g.FillPath(b, path);

@@ -6,19 +6,19 @@ namespace System.Windows.Forms.DataVisualization.Charting
 
 	public enum ChartValueType { Auto, Double, DateTime }
 
-	public enum ChartDashStyle { NotSet, Dash, DashDot, DashDotDot, Dot, Solid }
+	public enum ChartDashStyle { NotSet, Dash, Solid }
 
 	public enum BorderSkinStyle { None, Emboss }
 
 	public enum DateTimeIntervalType { Auto, Number, Years, Months, Days }
 
-	public enum IntervalAutoMode { FixedCount, VariableCount }
+	public enum IntervalAutoMode { FixedCount }
 
-	public enum MarkerStyle { None, Square, Circle, Diamond, Triangle, Cross }
+	public enum MarkerStyle { None, Circle, Cross }
 
 	public enum AxisType { Primary, Secondary }
 
 	public enum AxisEnabled { Auto, True, False }
 
-	public enum CalloutStyle { SimpleLine, Borderline, Rectangle }
+	public enum CalloutStyle { SimpleLine, Rectangle }
 }
