@@ -28,6 +28,9 @@ namespace System.Windows.Forms.DataVisualization.Charting
 			return (float)Math.Max(-100000, Math.Min(100000, p));
 		}
 
+		/// <summary>Pixel of 0 held inside the range: where columns and areas start.</summary>
+		public float BasePixel => ToPixel(Math.Max(Min, Math.Min(Max, 0)));
+
 		/// <summary>Values from Min to Max at the given step (in years, months or days on a date axis).</summary>
 		public IEnumerable<double> Steps(double interval, double offset)
 		{
@@ -168,6 +171,32 @@ namespace System.Windows.Forms.DataVisualization.Charting
 			return d == double.MaxValue ? 1 : d;
 		}
 
+		/// <summary>Width of a column series' columns in X units: the smallest spacing times PointWidth.</summary>
+		private static double ColumnWidth(Series s)
+		{
+			return ColumnSpacing(s) * CustomDouble(s, "PointWidth", 0.8);
+		}
+
+		/// <summary>Each point's column in pixels, as drawn and as hit by the mouse (null where the point is not
+		/// drawn): ColumnWidth wide but at least MinPixelPointWidth pixels, from the value to the axis base.</summary>
+		private static RectangleF?[] ColumnRects(Series s, AxisScale x, AxisScale y)
+		{
+			double width = ColumnWidth(s);
+			float minPx = (float)CustomDouble(s, "MinPixelPointWidth", 0);
+			float baseY = y.BasePixel;
+			var rects = new RectangleF?[s.Points.Count];
+			for (int i = 0; i < rects.Length; i++)
+			{
+				DataPoint p = s.Points[i];
+				if (IsEmptyPoint(p) || double.IsNaN(p.XValue)) continue;
+				float l = x.ToPixel(p.XValue - width / 2), r = x.ToPixel(p.XValue + width / 2);
+				float w = Math.Max(r - l, minPx);
+				float cx = x.ToPixel(p.XValue), top = y.ToPixel(p.YValues[0]);
+				rects[i] = RectangleF.FromLTRB(cx - w / 2, Math.Min(top, baseY), cx + w / 2, Math.Max(top, baseY));
+			}
+			return rects;
+		}
+
 		private static double CustomDouble(Series s, string name, double fallback)
 		{
 			double v;
@@ -191,7 +220,7 @@ namespace System.Windows.Forms.DataVisualization.Charting
 			foreach (Series s in series)
 			{
 				if (horizontal && s.XValueType == ChartValueType.DateTime) date = true;
-				double half = horizontal && s.ChartType == SeriesChartType.Column ? ColumnSpacing(s) * CustomDouble(s, "PointWidth", 0.8) / 2 : 0;
+				double half = horizontal && s.ChartType == SeriesChartType.Column ? ColumnWidth(s) / 2 : 0;
 				if (!horizontal && IsFilled(s.ChartType) && s.Points.Count > 0) { min = Math.Min(min, 0); max = Math.Max(max, 0); }
 				foreach (DataPoint p in s.Points)
 				{
@@ -365,27 +394,20 @@ namespace System.Windows.Forms.DataVisualization.Charting
 		private void PaintSeries(Graphics g, Series s, AxisScale x, AxisScale y)
 		{
 			Color color = SeriesColor(s);
-			float baseY = y.ToPixel(Math.Max(y.Min, Math.Min(y.Max, 0)));
+			float baseY = y.BasePixel;
 			switch (s.ChartType)
 			{
 				case SeriesChartType.Column:
-					{
-						double width = ColumnSpacing(s) * CustomDouble(s, "PointWidth", 0.8);
-						float minPx = (float)CustomDouble(s, "MinPixelPointWidth", 0);
-						using (var fill = new SolidBrush(color))
-						using (Pen border = MakePen(s.BorderColor, s.BorderWidth, s.BorderDashStyle))
-							foreach (DataPoint p in s.Points)
-							{
-								if (IsEmptyPoint(p) || double.IsNaN(p.XValue)) continue;
-								float l = x.ToPixel(p.XValue - width / 2), r = x.ToPixel(p.XValue + width / 2);
-								float w = Math.Max(r - l, minPx);
-								float cx = x.ToPixel(p.XValue), top = y.ToPixel(p.YValues[0]);
-								var rect = RectangleF.FromLTRB(cx - w / 2, Math.Min(top, baseY), cx + w / 2, Math.Max(top, baseY));
-								g.FillRectangle(fill, rect);
-								if (border != null) g.DrawRectangle(border, rect.X, rect.Y, rect.Width, rect.Height);
-							}
-						break;
-					}
+					using (var fill = new SolidBrush(color))
+					using (Pen border = MakePen(s.BorderColor, s.BorderWidth, s.BorderDashStyle))
+						foreach (RectangleF? column in ColumnRects(s, x, y))
+						{
+							if (column == null) continue;
+							RectangleF rect = column.Value;
+							g.FillRectangle(fill, rect);
+							if (border != null) g.DrawRectangle(border, rect.X, rect.Y, rect.Width, rect.Height);
+						}
+					break;
 				case SeriesChartType.Area:
 				case SeriesChartType.SplineArea:
 					{

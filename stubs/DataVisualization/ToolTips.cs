@@ -41,20 +41,22 @@ namespace System.Windows.Forms.DataVisualization.Charting
 				ChartArea area = AreaOf(s);
 				AxisScale x, y;
 				if (area == null || !m_scales.TryGetValue(area.AxisX, out x) || !m_scales.TryGetValue(s.YAxisType == AxisType.Secondary ? area.AxisY2 : area.AxisY, out y)) continue;
-				double half = s.ChartType == SeriesChartType.Column ? ColumnSpacing(s) * CustomDouble(s, "PointWidth", 0.8) / 2 : 0;
-				foreach (DataPoint p in s.Points)
+				RectangleF?[] columns = s.ChartType == SeriesChartType.Column ? ColumnRects(s, x, y) : null;
+				for (int i = 0; i < s.Points.Count; i++)
 				{
+					DataPoint p = s.Points[i];
 					if (IsEmptyPoint(p) || double.IsNaN(p.XValue)) continue;
-					float px = x.ToPixel(p.XValue), py = y.ToPixel(p.YValues[0]);
 					bool hit;
-					if (s.ChartType == SeriesChartType.Column)
+					if (columns != null)
 					{
-						float w = Math.Max(Math.Abs(x.ToPixel(p.XValue + half) - px), (float)CustomDouble(s, "MinPixelPointWidth", 0) / 2);
-						float baseY = y.ToPixel(Math.Max(y.Min, Math.Min(y.Max, 0)));
-						hit = Math.Abs(m.X - px) <= w && m.Y >= Math.Min(py, baseY) && m.Y <= Math.Max(py, baseY);
+						RectangleF c = columns[i].Value;
+						hit = m.X >= c.Left && m.X <= c.Right && m.Y >= c.Top && m.Y <= c.Bottom;
 					}
 					else
+					{
+						float px = x.ToPixel(p.XValue), py = y.ToPixel(p.YValues[0]);
 						hit = Math.Abs(m.X - px) <= 5 && Math.Abs(m.Y - py) <= 5;
+					}
 					if (!hit) continue;
 					string text = !string.IsNullOrEmpty(p.ToolTip) ? p.ToolTip : s.ToolTip;
 					if (!string.IsNullOrEmpty(text)) return Keywords(text, s, p);
