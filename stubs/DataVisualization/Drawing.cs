@@ -261,7 +261,7 @@ namespace System.Windows.Forms.DataVisualization.Charting
 			return sc;
 		}
 
-		private List<KeyValuePair<double, string>> Labels(Graphics g, AxisScale sc)
+		private List<KeyValuePair<double, string>> Labels(AxisScale sc)
 		{
 			var list = new List<KeyValuePair<double, string>>();
 			if (!sc.Axis.LabelStyle.Enabled) return list;
@@ -287,8 +287,8 @@ namespace System.Windows.Forms.DataVisualization.Charting
 			AxisScale x = Scale(area, area.AxisX, true, series, rect.Width - 80);
 			AxisScale y = Scale(area, area.AxisY, false, primary, rect.Height - topRoom - 24);
 			AxisScale y2 = Scale(area, area.AxisY2, false, secondary, rect.Height - topRoom - 24);
-			var ylabels = showY ? Labels(g, y) : new List<KeyValuePair<double, string>>();
-			var y2labels = showY2 ? Labels(g, y2) : new List<KeyValuePair<double, string>>();
+			var ylabels = showY ? Labels(y) : new List<KeyValuePair<double, string>>();
+			var y2labels = showY2 ? Labels(y2) : new List<KeyValuePair<double, string>>();
 			float left = 6 + (ylabels.Count > 0 ? ylabels.Max(l => g.MeasureString(l.Value, Font).Width) + 6 : 0);
 			float right = 10 + (y2labels.Count > 0 ? y2labels.Max(l => g.MeasureString(l.Value, Font).Width) + 6 : 0);
 			float bottom = 6 + (showX && area.AxisX.LabelStyle.Enabled ? Font.Height + 6 : 0);
@@ -325,9 +325,9 @@ namespace System.Windows.Forms.DataVisualization.Charting
 				if (showY) g.DrawLine(axisPen, plot.Left, plot.Top, plot.Left, plot.Bottom);
 				if (showY2) g.DrawLine(axisPen, plot.Right, plot.Top, plot.Right, plot.Bottom);
 			}
-			if (showX) PaintAxisLabels(g, x, plot.Bottom, plot, rect);
-			if (showY) PaintAxisLabels(g, y, plot.Left, plot, rect);
-			if (showY2) PaintAxisLabels(g, y2, plot.Right, plot, rect);
+			if (showX) PaintAxisLabels(g, x, Labels(x), plot.Bottom, plot, rect);
+			if (showY) PaintAxisLabels(g, y, ylabels, plot.Left, plot, rect);
+			if (showY2) PaintAxisLabels(g, y2, y2labels, plot.Right, plot, rect);
 		}
 
 		private void PaintStripLines(Graphics g, AxisScale sc, RectangleF plot)
@@ -347,9 +347,9 @@ namespace System.Windows.Forms.DataVisualization.Charting
 			}
 		}
 
-		private void PaintAxisLabels(Graphics g, AxisScale sc, float at, RectangleF plot, RectangleF area)
+		/// <summary>Tick marks and labels of one axis; labels are those Labels gave for its scale.</summary>
+		private void PaintAxisLabels(Graphics g, AxisScale sc, List<KeyValuePair<double, string>> labels, float at, RectangleF plot, RectangleF area)
 		{
-			var labels = Labels(g, sc);
 			Axis axis = sc.Axis;
 			using (Pen tick = axis.MajorTickMark.Enabled ? MakePen(axis.MajorTickMark.LineColor, 1, ChartDashStyle.Solid) : null)
 				if (tick != null)
