@@ -69,7 +69,6 @@ namespace System.Windows.Forms.DataVisualization.Charting
 		{
 			Name = name;
 			Points = new DataPointCollection(this);
-			BorderColor = Color.Empty;
 		}
 
 		public string Name { get; set; }
@@ -81,7 +80,7 @@ namespace System.Windows.Forms.DataVisualization.Charting
 		public bool IsVisibleInLegend { get; set; } = true;
 		/// <summary>Name of the chart area the series is drawn in; empty means the first area.</summary>
 		public string ChartArea { get; set; } = string.Empty;
-		public DataPointCustomProperties EmptyPointStyle { get; } = new DataPointCustomProperties { Color = Color.Empty, BorderDashStyle = ChartDashStyle.Solid };
+		public DataPointCustomProperties EmptyPointStyle { get; } = new DataPointCustomProperties();
 
 		/// <summary>Custom properties read when drawing (PointWidth, MinPixelPointWidth).</summary>
 		public string this[string name]
