@@ -72,6 +72,10 @@ namespace Evdavik.Tests
             Assert.Equal(new[] { "Hinterhof" }, b.Zeilen);
             Assert.Equal(21, back["NameLaenge"]);
             Assert.Equal("adressen.xml", back.DocumentName);
+            Assert.Equal("Köln", ext.Loaded.GetExtensionMemberPath("Anschrift/Ort"));
+            Assert.Equal("Hinterhof", ext.Loaded.GetExtensionMemberPath("Anschrift/Zeilen/Item/0"));
+            Assert.Null(ext.Loaded.GetExtensionMemberPath("Anschrift/Strasse"));
+            Assert.Equal("Köln", ObjectExplorer.PathResolve(back["Anschrift"], new List<string> { "Ort" }));
 
             XMLBasedDocument leer = new XMLBasedDocument(new DocTemplate());
             leer.Load(new MemoryStream(System.Text.Encoding.UTF8.GetBytes("<Leer/>")), "leer.xml");
@@ -90,24 +94,6 @@ namespace Evdavik.Tests
             Assert.Equal(4, doc["NameLaenge"]);
             Assert.Throws<System.InvalidOperationException>(() => doc["NameLaenge"] = 3);
             Assert.Throws<System.InvalidOperationException>(() => doc["Unbekannt"] = 3);
-        }
-
-        [Fact]
-        public void ExtensionMemberPathsWalkIntoTheMemberValue()
-        {
-            AdressExtension ext = new AdressExtension();
-            XMLBasedDocument doc = NewDocument(ext);
-            doc.XmlDocument = new XmlDocument { InnerXml = "<Adressen/>" };
-            doc["Name"] = "x";
-            ((Anschrift)doc["Anschrift"]).Ort = "Bonn";
-            ((Anschrift)doc["Anschrift"]).Plz = 53111;
-            ((Anschrift)doc["Anschrift"]).Zeilen.Add("Erste");
-            XMLBasedDocument back = SavedAndLoaded(doc, ext);
-
-            Assert.Equal("Bonn", ext.Loaded.GetExtensionMemberPath("Anschrift/Ort"));
-            Assert.Equal("Erste", ext.Loaded.GetExtensionMemberPath("Anschrift/Zeilen/Item/0"));
-            Assert.Null(ext.Loaded.GetExtensionMemberPath("Anschrift/Strasse"));
-            Assert.Equal("Bonn", ObjectExplorer.PathResolve(back["Anschrift"], new List<string> { "Ort" }));
         }
 
         [Fact]
