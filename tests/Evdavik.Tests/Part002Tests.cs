@@ -57,14 +57,6 @@ namespace Evdavik.Tests
             public void Say(string text) { SetStatus(new StatusMessage { sender = this, text = text, progress = -1 }); }
         }
 
-        static object Call(object o, string method, params object[] args)
-        {
-            Type t = o.GetType();
-            while (t.GetMethod(method, BindingFlags.NonPublic | BindingFlags.Instance) == null)
-                t = t.BaseType;
-            return t.GetMethod(method, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(o, args);
-        }
-
         /// <summary>Runs act on the next modal dialog of type T once it shows.</summary>
         static void OnDialog<T>(Action<T> act) where T : Form
         {
@@ -176,7 +168,7 @@ namespace Evdavik.Tests
             ListBox list = (ListBox)((ToolStripControlHost)back.DropDownItems[0]).Control;
             Assert.Equal(new object[] { "Seite C", "Seite B" }, list.Items.Cast<object>());
             list.SelectedIndex = 1;
-            Call(typeof(FavNavAgent).GetField("backward", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(fn), "OnListClick", list, EventArgs.Empty);
+            Reflect.Call(typeof(FavNavAgent).GetField("backward", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(fn), "OnListClick", list, EventArgs.Empty);
             Assert.Same(b, nav.Current);
             Assert.True(forward.Enabled);
 
@@ -223,7 +215,7 @@ namespace Evdavik.Tests
             INavigateTarget went = null;
             form2.NavigatedTo += t => went = t;
             TreeNode favnode = form2.Controls.OfType<TreeView>().Single().Nodes[0].Nodes[0].Nodes[0];
-            Call(form2, "OnNodeMouseClick", null, new TreeNodeMouseClickEventArgs(favnode, MouseButtons.Left, 1, 0, 0));
+            Reflect.Call(form2, "OnNodeMouseClick", null, new TreeNodeMouseClickEventArgs(favnode, MouseButtons.Left, 1, 0, 0));
             Assert.Same(page, went);
             Assert.Equal(1, page.Entered);
         }
@@ -287,10 +279,10 @@ namespace Evdavik.Tests
             button.PerformButtonClick();
             Assert.Equal(1.5F, target.Zoom);
             agent.ZoomCustom.Text = "900 %";
-            Call(agent, "toolZoomCustom_KeyDown", null, new KeyEventArgs(Keys.Return));
+            Reflect.Call(agent, "toolZoomCustom_KeyDown", null, new KeyEventArgs(Keys.Return));
             Assert.Equal(4F, target.Zoom);
             agent.ZoomCustom.Text = "5";
-            Call(agent, "toolZoomCustom_KeyDown", null, new KeyEventArgs(Keys.Return));
+            Reflect.Call(agent, "toolZoomCustom_KeyDown", null, new KeyEventArgs(Keys.Return));
             Assert.Equal(0.1F, target.Zoom);
 
             foreach (string name in new[] { "Bilanz", "GuV", "" })

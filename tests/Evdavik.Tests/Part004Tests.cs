@@ -53,8 +53,7 @@ namespace Evdavik.Tests
         static void Type(DoubleBox box, string text)
         {
             box.Text = text;
-            typeof(Control).GetMethod("OnValidating", BindingFlags.NonPublic | BindingFlags.Instance)
-                .Invoke(box, new object[] { new CancelEventArgs() });
+            Reflect.Call(box, "OnValidating", new CancelEventArgs());
         }
 
         static string Xml(Cabinet c)
@@ -167,7 +166,7 @@ namespace Evdavik.Tests
                     var text = All(ctrl).OfType<CabinetTextControl>().First();
                     var tb = All(text).OfType<TextBox>().First();
                     tb.Text = "3"; tb.Modified = true;
-                    typeof(Control).GetMethod("OnValidated", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(tb, new object[] { EventArgs.Empty });
+                    Reflect.Call(tb, "OnValidated", EventArgs.Empty);
                     Assert.Equal(3.0, text.Cabinet.FixedValue);
                 }
             }
@@ -240,7 +239,7 @@ namespace Evdavik.Tests
             var tb = All(text).OfType<TextBox>().First();
             Assert.Equal("dreieck", tb.Text);
             tb.Text = "3"; tb.Modified = true;
-            typeof(Control).GetMethod("OnValidated", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(tb, new object[] { EventArgs.Empty });
+            Reflect.Call(tb, "OnValidated", EventArgs.Empty);
             Assert.True(c.IsFix);
             Assert.Equal(3, c.FixedValue);
         }

@@ -30,15 +30,6 @@ namespace Evdavik.Tests
                 yield return o;
         }
 
-        static void Call(object o, string method, params object[] args)
-        {
-            Type t = o.GetType();
-            MethodInfo m = null;
-            for (; m == null; t = t.BaseType)
-                m = t.GetMethod(method, BindingFlags.NonPublic | BindingFlags.Public | BindingFlags.Instance | BindingFlags.DeclaredOnly);
-            m.Invoke(o, args);
-        }
-
         // E11
         [Fact]
         public void BaseControlPaintsTheGradientOfBaseColors()
@@ -169,7 +160,7 @@ namespace Evdavik.Tests
             Assert.True(box.Font.Italic);
 
             box.Text = "rot";
-            Call(box, "OnValidating", new CancelEventArgs());
+            Reflect.Call(box, "OnValidating", new CancelEventArgs());
             Assert.Equal("rot", kind.Style[farbe]);
             Assert.False(box.Font.Italic);
             wurzel.Style[farbe] = "gelb";
@@ -195,7 +186,7 @@ namespace Evdavik.Tests
             CheckBox cb = new CheckBox();
             new CheckBoxStyler(cb).SetStyle(new StyleData(kind.Style, an));
             cb.Checked = true;
-            Call(cb, "OnValidating", new CancelEventArgs());
+            Reflect.Call(cb, "OnValidating", new CancelEventArgs());
             Assert.Equal(true, kind.Style[an]);
 
             RadioCollection<int> rc = new RadioCollection<int>();
@@ -203,16 +194,16 @@ namespace Evdavik.Tests
             rc.add(r1, 1);
             rc.add(r2, 2);
             new RadioCollectionStyler<int>(rc).SetStyle(new StyleData(kind.Style, wahl));
-            Call(r2, "OnMouseClick", new MouseEventArgs(MouseButtons.Left, 1, 1, 10, 0));
+            Reflect.Call(r2, "OnMouseClick", new MouseEventArgs(MouseButtons.Left, 1, 1, 10, 0));
             Assert.Equal(2, kind.Style[wahl]);
 
             StyledTextBox tb = new StyledTextBox();
             new SinglePercentStyler(tb).SetStyle(new StyleData(kind.Style, wert));
             Assert.Equal("50", tb.Text);
             tb.Text = "25";
-            Call(tb, "OnValidating", new CancelEventArgs());
+            Reflect.Call(tb, "OnValidating", new CancelEventArgs());
             Assert.Equal(0.25f, kind.Style[wert]);
-            Call(tb, "OnValidating", new CancelEventArgs());
+            Reflect.Call(tb, "OnValidating", new CancelEventArgs());
             Assert.Equal("25", tb.Text);
         }
 
