@@ -4,6 +4,7 @@ using System.ComponentModel;
 using System.Diagnostics;
 using System.Drawing;
 using System.IO;
+using System.Linq;
 using System.Reflection;
 using System.Threading;
 using System.Windows.Forms;
@@ -22,12 +23,6 @@ namespace Evdavik.Tests
         static T Field<T>(object o, string name)
         {
             return (T)o.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(o);
-        }
-
-        static IEnumerable<object> Elemente(System.Collections.IEnumerable e)
-        {
-            foreach (object o in e)
-                yield return o;
         }
 
         // E11
@@ -83,11 +78,11 @@ namespace Evdavik.Tests
             Panel child = new Panel { Height = 40 };
             box.ChildControl = child;
             box.Collapse(false);
-            Assert.Contains(child, Elemente(box.Controls));
+            Assert.Contains(child, box.Controls.Cast<object>());
             Assert.Equal(144, child.Width);
             box.Toggle();
             Assert.True(box.Collapsed);
-            Assert.DoesNotContain(child, Elemente(box.Controls));
+            Assert.DoesNotContain(child, box.Controls.Cast<object>());
             Assert.Equal(26, box.Height);
         }
 
@@ -326,12 +321,12 @@ namespace Evdavik.Tests
                 tv.Nodes.AddRange(new TreeNode[] { a, b, c });
                 f.Show();
                 tv.Ziehe(c, a, a.Bounds.Top + 1);
-                Assert.Equal(new[] { c, a, b }, Elemente(tv.Nodes));
+                Assert.Equal(new[] { c, a, b }, tv.Nodes.Cast<object>());
                 tv.Ziehe(c, b, b.Bounds.Bottom - 1);
-                Assert.Equal(new[] { a, b, c }, Elemente(tv.Nodes));
+                Assert.Equal(new[] { a, b, c }, tv.Nodes.Cast<object>());
                 tv.Ziehe(a, b, b.Bounds.Top + b.Bounds.Height / 2);
                 Assert.Same(b, a.Parent);
-                Assert.Equal(new[] { b, c }, Elemente(tv.Nodes));
+                Assert.Equal(new[] { b, c }, tv.Nodes.Cast<object>());
             }
         }
     }
