@@ -4,7 +4,6 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.IO;
 using System.Linq;
-using System.Reflection;
 using System.Windows.Forms;
 using System.Windows.Forms.Design;
 using System.Xml;
@@ -282,8 +281,8 @@ namespace Evdavik.Tests
                     dd.Hide();
                 };
                 t.Start();
-                typeof(DataGridViewCell).GetMethod("OnMouseDown", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(grid.Rows[0].Cells[0], new object[] {
-                    new DataGridViewCellMouseEventArgs(0, 0, grid.Columns[0].Width - 5, 5, new MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)) });
+                Reflect.Call(grid.Rows[0].Cells[0], "OnMouseDown",
+                    new DataGridViewCellMouseEventArgs(0, 0, grid.Columns[0].Width - 5, 5, new MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)));
                 for (int i = 0; i < 100 && t.Enabled; i++) { Application.DoEvents(); System.Threading.Thread.Sleep(10); }
                 Assert.Equal("dreieck", c.Picked);
                 Assert.Throws<InvalidCastException>(() => col.CellTemplate = new DataGridViewTextBoxCell());
