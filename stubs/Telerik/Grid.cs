@@ -8,13 +8,12 @@
 // Escape cancels (EndEdit() is still called, nothing is written). A check box cell toggles on click.
 using System;
 using System.Collections.Generic;
-using System.ComponentModel;
 using System.Drawing;
+using System.Globalization;
 using System.Linq;
 using System.Windows.Forms;
 using Telerik.WinControls.Data;
 using Telerik.WinControls.Paint;
-using Telerik.WinControls.UI.Localization;
 
 namespace Telerik.WinControls.UI
 {
@@ -102,7 +101,7 @@ namespace Telerik.WinControls.UI
             {
                 var empty = new Rectangle(b.X, b.Y + TableHeaderHeight, b.Width, RowHeight);
                 using (StringFormat f = FormatFor(ContentAlignment.MiddleCenter))
-                    graphics.DrawString(RadGridLocalizationProvider.CurrentProvider.GetLocalizedString(RadGridLocalizationProvider.NoDataText), empty, Font, SystemColors.GrayText, f);
+                    graphics.DrawString(CultureInfo.CurrentUICulture.TwoLetterISOLanguageName == "de" ? "Keine Daten vorhanden" : "No data to display", empty, Font, SystemColors.GrayText, f);
             }
         }
     }
@@ -151,18 +150,15 @@ namespace Telerik.WinControls.UI
 
         public GridViewRowCollection Rows { get; } = new GridViewRowCollection();
 
-        /// <summary>The list whose items are the rows; with AutoGenerateColumns and no columns yet, one column per property.</summary>
+        /// <summary>The list whose items are the rows.</summary>
         public object DataSource
         {
             get => Source.DataSource;
-            set
-            {
-                Source.DataSource = value;
-                if (AutoGenerateColumns && Columns.Count == 0) GenerateColumns();
-            }
+            set => Source.DataSource = value;
         }
 
-        public bool AutoGenerateColumns { get; set; } = true;
+        /// <summary>The stand-in generates no columns; the program adds its own.</summary>
+        public bool AutoGenerateColumns { get; set; }
 
         /// <summary>The grid has no line for adding rows; rows come from the bound list.</summary>
         public bool AllowAddNewRow { get; set; }
@@ -171,18 +167,6 @@ namespace Telerik.WinControls.UI
         {
             get => autoSize;
             set { autoSize = value; RequestLayout(); }
-        }
-
-        void GenerateColumns()
-        {
-            foreach (PropertyDescriptor pd in Source.GetItemProperties())
-            {
-                if (!pd.IsBrowsable) continue;
-                Type t = Nullable.GetUnderlyingType(pd.PropertyType) ?? pd.PropertyType;
-                Columns.Add(t == typeof(bool) ? new GridViewCheckBoxColumn(pd.Name)
-                    : t == typeof(double) || t == typeof(float) || t == typeof(decimal) ? new GridViewDecimalColumn(pd.Name)
-                    : (GridViewDataColumn)new GridViewTextBoxColumn(pd.Name));
-            }
         }
 
         #region rows
@@ -230,7 +214,7 @@ namespace Telerik.WinControls.UI
             var element = new GridRowElement(this, row);
             foreach (GridViewDataColumn column in Columns)
             {
-                var cell = (GridDataCellElement)Activator.CreateInstance(column.GetCellType(row) ?? typeof(GridDataCellElement), column, element);
+                var cell = (GridDataCellElement)Activator.CreateInstance(column.GetCellType(row), column, element);
                 if (!cell.IsCompatible(column, row))
                     cell = new GridDataCellElement(column, element);
                 element.Children.Add(cell);

@@ -97,12 +97,11 @@ namespace Telerik.WinControls.UI
         /// <summary>The (value, text) pairs of the list.</summary>
         internal IEnumerable<KeyValuePair<object, string>> GetItems()
         {
-            object l = DataSource is IListSource ls ? ls.GetList() : DataSource;
-            if (!(l is System.Collections.IEnumerable e)) yield break;
+            if (!(DataSource is System.Collections.IEnumerable e)) yield break;
             foreach (object item in e)
             {
-                object v = string.IsNullOrEmpty(ValueMember) ? item : TypeDescriptor.GetProperties(item).Find(ValueMember, true)?.GetValue(item);
-                object d = string.IsNullOrEmpty(DisplayMember) ? item : TypeDescriptor.GetProperties(item).Find(DisplayMember, true)?.GetValue(item);
+                object v = TypeDescriptor.GetProperties(item).Find(ValueMember, true)?.GetValue(item);
+                object d = TypeDescriptor.GetProperties(item).Find(DisplayMember, true)?.GetValue(item);
                 yield return new KeyValuePair<object, string>(v, Convert.ToString(d, CultureInfo.CurrentCulture));
             }
         }
