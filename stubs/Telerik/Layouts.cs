@@ -1,7 +1,7 @@
 // Stand-in for Telerik UI for WinForms, written for this project: layout panels. GridLayout places
 // each child in the cell named by its GridLayout.ColumnIndexProperty/RowIndexProperty values;
-// auto-sized columns and rows take their largest child, proportional ones share what is left
-// equally (with none proportional, the last column takes the rest of the width).
+// columns and rows are auto-sized (the only sizing the program uses): each takes its largest
+// child, and the last column takes the rest of the width.
 using System;
 using System.Collections.Generic;
 using System.Drawing;
@@ -17,18 +17,17 @@ namespace Telerik.WinControls.Layouts
 
     public enum GridLayoutSizingType
     {
-        AutoSize,
-        Proportional
+        AutoSize
     }
 
     public class GridLayoutColumn
     {
-        public GridLayoutSizingType SizingType { get; set; } = GridLayoutSizingType.Proportional;
+        public GridLayoutSizingType SizingType { get; set; }
     }
 
     public class GridLayoutRow
     {
-        public GridLayoutSizingType SizingType { get; set; } = GridLayoutSizingType.Proportional;
+        public GridLayoutSizingType SizingType { get; set; }
     }
 
     public class GridLayout : LayoutPanel
@@ -68,34 +67,25 @@ namespace Telerik.WinControls.Layouts
             return new SizeF(desiredWidths.Sum() + p.Horizontal, desiredHeights.Sum() + p.Vertical);
         }
 
-        static float[] Sizes<T>(IList<T> items, float[] desired, float total, Func<T, GridLayoutSizingType> type, bool fillLast)
+        static float[] Sizes(int count, float[] desired, float total, bool fillLast)
         {
-            var sizes = new float[items.Count];
+            var sizes = new float[count];
             float used = 0;
-            int shares = 0;
-            for (int i = 0; i < items.Count; i++)
+            for (int i = 0; i < count; i++)
             {
-                if (type(items[i]) == GridLayoutSizingType.Proportional) shares++;
-                else { sizes[i] = i < desired.Length ? desired[i] : 0; used += sizes[i]; }
+                sizes[i] = i < desired.Length ? desired[i] : 0;
+                used += sizes[i];
             }
-            float rest = Math.Max(0, total - used);
-            if (shares > 0)
-            {
-                for (int i = 0; i < items.Count; i++)
-                    if (type(items[i]) == GridLayoutSizingType.Proportional) sizes[i] = rest / shares;
-            }
-            else if (fillLast && items.Count > 0)
-            {
-                sizes[items.Count - 1] += rest;
-            }
+            if (fillLast && count > 0)
+                sizes[count - 1] += Math.Max(0, total - used);
             return sizes;
         }
 
         protected override SizeF ArrangeOverride(SizeF finalSize)
         {
             Padding p = Padding;
-            float[] widths = Sizes(Columns, desiredWidths, finalSize.Width - p.Horizontal, c => c.SizingType, true);
-            float[] heights = Sizes(Rows, desiredHeights, finalSize.Height - p.Vertical, r => r.SizingType, false);
+            float[] widths = Sizes(Columns.Count, desiredWidths, finalSize.Width - p.Horizontal, true);
+            float[] heights = Sizes(Rows.Count, desiredHeights, finalSize.Height - p.Vertical, false);
             foreach (RadElement child in Children)
             {
                 if (Columns.Count == 0 || Rows.Count == 0) { child.Arrange(RectangleF.Empty); continue; }
