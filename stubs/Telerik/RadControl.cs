@@ -230,7 +230,7 @@ namespace Telerik.WinControls
             focusedElement = hit;
             if (CanFocus && !(hit is IControlHostElement)) Focus();
             for (RadElement el = hit; el != null; el = el.Parent)
-                el.CallMouseDown(e);
+                el.OnMouseDown(e);
         }
 
         #endregion

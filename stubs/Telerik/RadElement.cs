@@ -111,6 +111,7 @@ namespace Telerik.WinControls
 
         public bool StretchVertically { get; set; } = true;
 
+        /// <summary>Layout ignores it: the program sets it only on a TextPrimitive it paints directly.</summary>
         public bool AutoSize { get; set; } = true;
 
         internal SizeF DesiredSize { get; private set; }
@@ -119,11 +120,7 @@ namespace Telerik.WinControls
         internal Rectangle Bounds
         {
             get => bounds;
-            set
-            {
-                if (bounds == value) return;
-                bounds = value;
-            }
+            set => bounds = value;
         }
 
         public Point Location
@@ -202,11 +199,7 @@ namespace Telerik.WinControls
         {
             if (property == VisibilityProperty)
                 ElementTree?.SyncHostedControls();
-            if (property != VisibilityProperty || Visibility == ElementVisibility.Collapsed)
-                InvalidateLayout();
-            else
-                Invalidate();
-            Parent?.InvalidateLayout();
+            InvalidateLayout();
         }
 
         #endregion
@@ -291,7 +284,7 @@ namespace Telerik.WinControls
             }
             Padding m = Margin;
             SizeF inner = new SizeF(Math.Max(0, availableSize.Width - m.Horizontal), Math.Max(0, availableSize.Height - m.Vertical));
-            SizeF size = AutoSize ? MeasureOverride(inner) : new SizeF(bounds.Width, bounds.Height);
+            SizeF size = MeasureOverride(inner);
             DesiredSize = new SizeF(size.Width + m.Horizontal, size.Height + m.Vertical);
         }
 
@@ -306,11 +299,6 @@ namespace Telerik.WinControls
             RectangleF r = new RectangleF(finalRect.X + m.Left, finalRect.Y + m.Top, Math.Max(0, finalRect.Width - m.Horizontal), Math.Max(0, finalRect.Height - m.Vertical));
             float w = StretchHorizontally ? r.Width : Math.Min(r.Width, DesiredSize.Width - m.Horizontal);
             float h = StretchVertically ? r.Height : Math.Min(r.Height, DesiredSize.Height - m.Vertical);
-            if (!AutoSize)
-            {
-                w = bounds.Width;
-                h = bounds.Height;
-            }
             float x = r.X, y = r.Y;
             ContentAlignment a = Alignment;
             if ((a & (ContentAlignment.TopCenter | ContentAlignment.MiddleCenter | ContentAlignment.BottomCenter)) != 0) x += (r.Width - w) / 2;
@@ -391,7 +379,6 @@ namespace Telerik.WinControls
 
         internal void CallKeyDown(KeyEventArgs e) => OnKeyDown(e);
         internal void CallKeyPress(KeyPressEventArgs e) => OnKeyPress(e);
-        internal void CallMouseDown(MouseEventArgs e) => OnMouseDown(e);
 
         protected virtual void OnKeyDown(KeyEventArgs e)
         {

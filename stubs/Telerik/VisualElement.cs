@@ -11,34 +11,17 @@ namespace Telerik.WinControls
         static readonly Graphics measureGraphics = Graphics.FromImage(new Bitmap(1, 1));
         Font font;
         string text = string.Empty;
-        Color foreColor = Color.Empty;
         ContentAlignment textAlignment = ContentAlignment.MiddleLeft;
 
         internal Color BackColor { get; set; } = Color.Empty;
 
-        /// <summary>Own colour, else the parent's, else the host control's.</summary>
-        internal Color ForeColor
-        {
-            get
-            {
-                if (!foreColor.IsEmpty) return foreColor;
-                for (RadElement p = Parent; p != null; p = p.Parent)
-                    if (p is VisualElement v && !v.foreColor.IsEmpty) return v.foreColor;
-                return ElementTree?.ForeColor ?? SystemColors.ControlText;
-            }
-            set { if (foreColor == value) return; foreColor = value; Invalidate(); }
-        }
+        /// <summary>The host control's colour (no element sets its own).</summary>
+        internal Color ForeColor => ElementTree?.ForeColor ?? SystemColors.ControlText;
 
-        /// <summary>Own font, else the parent's, else the host control's.</summary>
+        /// <summary>Own font, else the host control's (the one element given a font, the chart title, has no children).</summary>
         public Font Font
         {
-            get
-            {
-                if (font != null) return font;
-                for (RadElement p = Parent; p != null; p = p.Parent)
-                    if (p is VisualElement v && v.font != null) return v.font;
-                return ElementTree?.Font ?? System.Windows.Forms.Control.DefaultFont;
-            }
+            get => font ?? ElementTree?.Font ?? System.Windows.Forms.Control.DefaultFont;
             set { if (Equals(font, value)) return; font = value; InvalidateLayout(); }
         }
 
@@ -46,7 +29,7 @@ namespace Telerik.WinControls
 
         internal bool DrawBorder { get; set; }
 
-        internal Color BorderColor { get; set; } = SystemColors.ControlDark;
+        internal Color BorderColor => SystemColors.ControlDark;
 
         internal event EventHandler TextChanged;
 
