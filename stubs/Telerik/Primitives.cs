@@ -1,5 +1,5 @@
 // Stand-in for Telerik UI for WinForms, written for this project: primitives (a border, and a text
-// that understands the little HTML-like markup the project's formulas use: <html>, <b>, <i>, <u>,
+// that understands the little HTML-like markup the project's formulas use: <html> and
 // <span style='font-family:symbol'>, where the symbol font's Latin letters stand for Greek ones).
 using System;
 using System.Collections.Generic;
@@ -11,8 +11,7 @@ namespace Telerik.WinControls.Primitives
 {
     public enum RadFitToSizeMode
     {
-        FitToParentBounds,
-        FitToParentPadding
+        FitToParentBounds
     }
 
     /// <summary>A one-pixel frame around its bounds in BorderColor.</summary>
@@ -26,36 +25,25 @@ namespace Telerik.WinControls.Primitives
 
     public class TextPrimitive : VisualElement
     {
-        public RadFitToSizeMode FitToSizeMode { get; set; } = RadFitToSizeMode.FitToParentPadding;
+        /// <summary>Set by the program to FitToParentBounds; the text is always shrunk to fit.</summary>
+        public RadFitToSizeMode FitToSizeMode { get; set; }
 
         /// <summary>Draws the text at the primitive's Bounds on the given surface.</summary>
         public void PaintPrimitive(IGraphics graphics, float angle, SizeF scale)
         {
             if (Visibility != ElementVisibility.Visible) return;
-            DrawMarkup((Graphics)graphics.UnderlayGraphics, Text, Bounds, Font, ForeColor, TextAlignment, FitToSizeMode == RadFitToSizeMode.FitToParentBounds);
-        }
-
-        internal override void PaintText(IGraphics graphics, Rectangle rectangle)
-        {
-            DrawMarkup((Graphics)graphics.UnderlayGraphics, Text, rectangle, Font, ForeColor, TextAlignment, FitToSizeMode == RadFitToSizeMode.FitToParentBounds);
-        }
-
-        struct Run
-        {
-            public string Text;
-            public FontStyle Style;
+            DrawMarkup((Graphics)graphics.UnderlayGraphics, Text, Bounds, Font, ForeColor);
         }
 
         static readonly Regex Token = new Regex(@"<(/?)(\w+)([^>]*)>|[^<]+|<", RegexOptions.Compiled);
         const string SymbolLatin = "ABCDEFGHIJKLMNOPQRSTUVWXYZabcdefghijklmnopqrstuvwxyz";
         const string SymbolGreek = "ΑΒΧΔΕΦΓΗΙϑΚΛΜΝΟΠΘΡΣΤΥςΩΞΨΖαβχδεφγηιϕκλμνοπθρστυϖωξψζ";
 
-        static List<Run> Parse(string text)
+        /// <summary>The texts between the tags; other tags than span are left out.</summary>
+        static List<string> Parse(string text)
         {
-            var runs = new List<Run>();
-            var styles = new Stack<FontStyle>();
+            var runs = new List<string>();
             var symbol = new Stack<bool>();
-            FontStyle style = FontStyle.Regular;
             bool inSymbol = false;
             foreach (Match m in Token.Matches(text ?? string.Empty))
             {
@@ -63,20 +51,10 @@ namespace Telerik.WinControls.Primitives
                 {
                     string tag = m.Groups[2].Value.ToLowerInvariant();
                     bool close = m.Groups[1].Value == "/";
-                    if (tag == "b" || tag == "i" || tag == "u")
-                    {
-                        FontStyle s = tag == "b" ? FontStyle.Bold : tag == "i" ? FontStyle.Italic : FontStyle.Underline;
-                        if (close) style = styles.Count > 0 ? styles.Pop() : FontStyle.Regular;
-                        else { styles.Push(style); style |= s; }
-                    }
-                    else if (tag == "span")
+                    if (tag == "span")
                     {
                         if (close) inSymbol = symbol.Count > 0 && symbol.Pop();
                         else { symbol.Push(inSymbol); inSymbol = m.Groups[3].Value.IndexOf("symbol", StringComparison.OrdinalIgnoreCase) >= 0; }
-                    }
-                    else if (tag == "br")
-                    {
-                        runs.Add(new Run { Text = " ", Style = style });
                     }
                     continue;
                 }
@@ -91,43 +69,44 @@ namespace Telerik.WinControls.Primitives
                     }
                     t = new string(c);
                 }
-                runs.Add(new Run { Text = t, Style = style });
+                runs.Add(t);
             }
             return runs;
         }
 
-        /// <summary>Draws the runs in one line inside bounds; with fit, shrinks the font until it fits.</summary>
-        internal static void DrawMarkup(Graphics g, string text, Rectangle bounds, Font font, Color color, ContentAlignment alignment, bool fit)
+        /// <summary>Draws the runs in one line, left and vertically centred in bounds, shrinking the font until it fits.</summary>
+        static void DrawMarkup(Graphics g, string text, Rectangle bounds, Font font, Color color)
         {
-            List<Run> runs = Parse(text);
+            List<string> runs = Parse(text);
             if (runs.Count == 0 || bounds.Width <= 0 || bounds.Height <= 0) return;
             float size = font.Size;
-            float width;
+            var widths = new float[runs.Count];
             StringFormat f = StringFormat.GenericTypographic;
+            Font rf = null;
             while (true)
             {
-                width = 0;
-                foreach (Run r in runs)
-                    using (var rf = new Font(font.FontFamily, size, font.Style | r.Style, font.Unit))
-                        width += g.MeasureString(r.Text, rf, PointF.Empty, f).Width;
-                if (!fit || width <= bounds.Width - 2 || size <= 6) break;
+                rf?.Dispose();
+                rf = new Font(font.FontFamily, size, font.Style, font.Unit);
+                float width = 0;
+                for (int i = 0; i < runs.Count; i++)
+                {
+                    widths[i] = g.MeasureString(runs[i], rf, PointF.Empty, f).Width;
+                    width += widths[i];
+                }
+                if (width <= bounds.Width - 2 || size <= 6) break;
                 size = Math.Max(6, size * (bounds.Width - 2) / width - 0.1f);
             }
             float x = bounds.X + 2;
-            if ((alignment & (ContentAlignment.TopCenter | ContentAlignment.MiddleCenter | ContentAlignment.BottomCenter)) != 0) x = bounds.X + (bounds.Width - width) / 2;
-            else if ((alignment & (ContentAlignment.TopRight | ContentAlignment.MiddleRight | ContentAlignment.BottomRight)) != 0) x = bounds.Right - width - 2;
+            float y = bounds.Y + (bounds.Height - rf.GetHeight(g)) / 2;
             var state = g.Save();
             g.IntersectClip(bounds);
+            using (rf)
             using (var brush = new SolidBrush(color))
-                foreach (Run r in runs)
-                    using (var rf = new Font(font.FontFamily, size, font.Style | r.Style, font.Unit))
-                    {
-                        float h = rf.GetHeight(g);
-                        float y = bounds.Y + (bounds.Height - h) / 2;
-                        if ((alignment & (ContentAlignment.TopLeft | ContentAlignment.TopCenter | ContentAlignment.TopRight)) != 0) y = bounds.Y + 1;
-                        g.DrawString(r.Text, rf, brush, x, y, f);
-                        x += g.MeasureString(r.Text, rf, PointF.Empty, f).Width;
-                    }
+                for (int i = 0; i < runs.Count; i++)
+                {
+                    g.DrawString(runs[i], rf, brush, x, y, f);
+                    x += widths[i];
+                }
             g.Restore(state);
         }
     }
