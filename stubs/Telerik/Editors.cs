@@ -70,7 +70,7 @@ namespace Telerik.WinControls.UI
         {
             base.Initialize(owner, value);
             GridViewDataColumn c = OwnerGrid?.CurrentColumn;
-            Box.TextAlign = c != null && c.TextAlignment.ToString().EndsWith("Right") ? HorizontalAlignment.Right : HorizontalAlignment.Left;
+            Box.TextAlign = c != null && RadElement.Horizontal(c.TextAlignment) == StringAlignment.Far ? HorizontalAlignment.Right : HorizontalAlignment.Left;
         }
 
         /// <summary>Up and Down end the edit and move to the row above or below.</summary>

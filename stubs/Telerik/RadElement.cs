@@ -301,13 +301,26 @@ namespace Telerik.WinControls
             float h = StretchVertically ? r.Height : Math.Min(r.Height, DesiredSize.Height - m.Vertical);
             float x = r.X, y = r.Y;
             ContentAlignment a = Alignment;
-            if ((a & (ContentAlignment.TopCenter | ContentAlignment.MiddleCenter | ContentAlignment.BottomCenter)) != 0) x += (r.Width - w) / 2;
-            else if ((a & (ContentAlignment.TopRight | ContentAlignment.MiddleRight | ContentAlignment.BottomRight)) != 0) x += r.Width - w;
-            if ((a & (ContentAlignment.MiddleLeft | ContentAlignment.MiddleCenter | ContentAlignment.MiddleRight)) != 0) y += (r.Height - h) / 2;
-            else if ((a & (ContentAlignment.BottomLeft | ContentAlignment.BottomCenter | ContentAlignment.BottomRight)) != 0) y += r.Height - h;
+            StringAlignment ha = Horizontal(a), va = Vertical(a);
+            if (ha == StringAlignment.Center) x += (r.Width - w) / 2;
+            else if (ha == StringAlignment.Far) x += r.Width - w;
+            if (va == StringAlignment.Center) y += (r.Height - h) / 2;
+            else if (va == StringAlignment.Far) y += r.Height - h;
             Bounds = Rectangle.Round(new RectangleF(x, y, w, h));
             ArrangeOverride(new SizeF(bounds.Width, bounds.Height));
         }
+
+        /// <summary>The horizontal part of an alignment: Near (left), Center or Far (right).</summary>
+        internal static StringAlignment Horizontal(ContentAlignment a) =>
+            (a & (ContentAlignment.TopCenter | ContentAlignment.MiddleCenter | ContentAlignment.BottomCenter)) != 0 ? StringAlignment.Center
+            : (a & (ContentAlignment.TopRight | ContentAlignment.MiddleRight | ContentAlignment.BottomRight)) != 0 ? StringAlignment.Far
+            : StringAlignment.Near;
+
+        /// <summary>The vertical part of an alignment: Near (top), Center or Far (bottom).</summary>
+        internal static StringAlignment Vertical(ContentAlignment a) =>
+            (a & (ContentAlignment.MiddleLeft | ContentAlignment.MiddleCenter | ContentAlignment.MiddleRight)) != 0 ? StringAlignment.Center
+            : (a & (ContentAlignment.BottomLeft | ContentAlignment.BottomCenter | ContentAlignment.BottomRight)) != 0 ? StringAlignment.Far
+            : StringAlignment.Near;
 
         /// <summary>Measures the children in the padded room; returns the largest child plus padding.</summary>
         protected virtual SizeF MeasureOverride(SizeF availableSize)

@@ -71,12 +71,7 @@ namespace Telerik.WinControls
 
         internal static StringFormat FormatFor(ContentAlignment a)
         {
-            var f = new StringFormat(StringFormatFlags.NoWrap) { Trimming = StringTrimming.EllipsisCharacter };
-            if ((a & (ContentAlignment.TopCenter | ContentAlignment.MiddleCenter | ContentAlignment.BottomCenter)) != 0) f.Alignment = StringAlignment.Center;
-            else if ((a & (ContentAlignment.TopRight | ContentAlignment.MiddleRight | ContentAlignment.BottomRight)) != 0) f.Alignment = StringAlignment.Far;
-            if ((a & (ContentAlignment.MiddleLeft | ContentAlignment.MiddleCenter | ContentAlignment.MiddleRight)) != 0) f.LineAlignment = StringAlignment.Center;
-            else if ((a & (ContentAlignment.BottomLeft | ContentAlignment.BottomCenter | ContentAlignment.BottomRight)) != 0) f.LineAlignment = StringAlignment.Far;
-            return f;
+            return new StringFormat(StringFormatFlags.NoWrap) { Trimming = StringTrimming.EllipsisCharacter, Alignment = Horizontal(a), LineAlignment = Vertical(a) };
         }
 
         internal override void PaintElement(IGraphics graphics, Rectangle rectangle)
