@@ -72,9 +72,7 @@ namespace Telerik.WinControls.UI
         }
 
         protected override void InsertItem(int index, ChartSeries item) { base.InsertItem(index, item); owner.Invalidate(); }
-        protected override void RemoveItem(int index) { base.RemoveItem(index); owner.Invalidate(); }
         protected override void ClearItems() { base.ClearItems(); owner.Invalidate(); }
-        protected override void SetItem(int index, ChartSeries item) { base.SetItem(index, item); owner.Invalidate(); }
     }
 
     public class ChartTitleElement : LightVisualElement

@@ -126,9 +126,6 @@ namespace Telerik.WinControls.UI
         public GridViewDataColumn this[string name] => this.FirstOrDefault(c => c.Name == name);
 
         protected override void InsertItem(int index, GridViewDataColumn item) { base.InsertItem(index, item); owner.OnColumnsChanged(); }
-        protected override void RemoveItem(int index) { base.RemoveItem(index); owner.OnColumnsChanged(); }
-        protected override void SetItem(int index, GridViewDataColumn item) { base.SetItem(index, item); owner.OnColumnsChanged(); }
-        protected override void ClearItems() { base.ClearItems(); owner.OnColumnsChanged(); }
     }
 
     /// <summary>One bound item of the grid.</summary>

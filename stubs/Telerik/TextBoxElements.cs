@@ -189,8 +189,6 @@ namespace Telerik.WinControls.UI
             set => TextBoxItem.TextAlign = value;
         }
 
-        internal override SizeF MeasureContent(SizeF availableSize) => SizeF.Empty;
-
         internal override void PaintText(Telerik.WinControls.Paint.IGraphics graphics, Rectangle rectangle)
         {
         }
