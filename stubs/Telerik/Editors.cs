@@ -110,8 +110,6 @@ namespace Telerik.WinControls.UI
 
         Control IControlHostElement.HostedControl => combo;
 
-        public ComboBox HostedControl => combo;
-
         internal void SetItems(IEnumerable<KeyValuePair<object, string>> items)
         {
             combo.Items.Clear();

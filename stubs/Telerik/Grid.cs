@@ -417,7 +417,6 @@ namespace Telerik.WinControls.UI
         {
             foreach (RadElement e in Flatten(element))
                 if (e is RadTextBoxItem t) { t.Focus(true); return; }
-                else if (e is RadDropDownListEditorElement d) { d.HostedControl.Focus(); return; }
             if (!editorHost.Focused) editorHost.FocusElement(element);
         }
 
