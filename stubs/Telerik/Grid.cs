@@ -405,6 +405,7 @@ namespace Telerik.WinControls.UI
                 editorHost.RootElement.Children.Clear();
                 editorHost.RootElement.Children.Add(element);
             }
+            DoElementLayout();
             PlaceEditor();
             editorHost.BringToFront();
             editorHost.DoElementLayout();
@@ -431,7 +432,6 @@ namespace Telerik.WinControls.UI
         {
             GridRowElement row = GetRowElement(editRow);
             if (row == null) return;
-            DoElementLayout();
             Rectangle c = table.ColumnRect(editColumn);
             Rectangle r = row.ControlBoundingRectangle;
             editorHost.Bounds = new Rectangle(r.X + c.X, r.Y, c.Width, r.Height);
