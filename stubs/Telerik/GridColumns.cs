@@ -241,12 +241,8 @@ namespace Telerik.WinControls.UI
         /// <summary>The text shown for the value.</summary>
         protected virtual string ApplyFormatString(object value) => ColumnInfo?.FormatValue(value) ?? Convert.ToString(value);
 
-        internal override SizeF MeasureContent(SizeF availableSize) => SizeF.Empty;
-
         internal override void PaintElement(IGraphics graphics, Rectangle rectangle)
         {
-            Text = ApplyFormatString(Value);
-            TextAlignment = ColumnInfo?.TextAlignment ?? ContentAlignment.MiddleLeft;
             Color back = RowInfo != null && RowInfo.IsCurrent ? (IsCurrent ? Color.FromArgb(255, 214, 120) : Color.FromArgb(255, 236, 190)) : SystemColors.Window;
             graphics.FillRectangle(Bounds, back);
             graphics.DrawRectangle(new Rectangle(Bounds.X - 1, Bounds.Y - 1, Bounds.Width + 1, Bounds.Height + 1), Color.FromArgb(210, 210, 210));
@@ -256,7 +252,7 @@ namespace Telerik.WinControls.UI
         /// <summary>Draws the cell's text in its bounds (the graphics is in the row's coordinates).</summary>
         protected virtual void PaintContent(IGraphics graphics)
         {
-            PaintText(graphics, Bounds);
+            DrawText(graphics, Bounds, ApplyFormatString(Value), ColumnInfo?.TextAlignment ?? ContentAlignment.MiddleLeft);
         }
     }
 
@@ -267,8 +263,6 @@ namespace Telerik.WinControls.UI
             : base(column, row)
         {
         }
-
-        protected override string ApplyFormatString(object value) => null;
 
         protected override void PaintContent(IGraphics graphics)
         {

@@ -82,13 +82,16 @@ namespace Telerik.WinControls
         }
 
         /// <summary>Draws Text into the rectangle less the padding.</summary>
-        internal virtual void PaintText(IGraphics graphics, Rectangle rectangle)
+        internal virtual void PaintText(IGraphics graphics, Rectangle rectangle) => DrawText(graphics, rectangle, Text, TextAlignment);
+
+        /// <summary>Draws a text into the rectangle less the padding.</summary>
+        internal void DrawText(IGraphics graphics, Rectangle rectangle, string text, ContentAlignment alignment)
         {
-            if (string.IsNullOrEmpty(Text)) return;
+            if (string.IsNullOrEmpty(text)) return;
             System.Windows.Forms.Padding p = Padding;
             Rectangle r = new Rectangle(rectangle.X + p.Left, rectangle.Y + p.Top, rectangle.Width - p.Horizontal, rectangle.Height - p.Vertical);
-            using (StringFormat f = FormatFor(TextAlignment))
-                graphics.DrawString(Text, r, Font, ForeColor, f);
+            using (StringFormat f = FormatFor(alignment))
+                graphics.DrawString(text, r, Font, ForeColor, f);
         }
     }
 
