@@ -18,6 +18,8 @@ namespace Evdavik.BaseData
 			// A single name is resolved; argument lists are consumed by PathResolve as it goes.
 			object o = PathResolve(m_object, new List<string>{name});
 			System.ComponentModel.TypeConverter tc = System.ComponentModel.TypeDescriptor.GetConverter(typeof(T));
+			if (o is T)
+				return (T)o;
 			if (o!=null) {
 				if (tc.CanConvertFrom(o.GetType()))
 					return (T)tc.ConvertFrom(o);

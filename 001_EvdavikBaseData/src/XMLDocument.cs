@@ -527,7 +527,7 @@ namespace Evdavik.BaseData
         }
         /// <summary>
         /// Must match the root name XmlSerializer uses, honoring XmlRoot, then XmlType, then the
-        /// class name.
+        /// serializer's own name (the class name, "ArrayOfX" for a list of X).
         /// </summary>
         static public string XMLTypeName(Type T)
         { // Typename for XML may be overridden
@@ -537,7 +537,7 @@ namespace Evdavik.BaseData
             attr = T.GetCustomAttributes(typeof(System.Xml.Serialization.XmlTypeAttribute), false);
             if (attr.Length != 0)
                 return (attr[0] as System.Xml.Serialization.XmlTypeAttribute).TypeName;
-            return T.Name;
+            return new System.Xml.Serialization.XmlReflectionImporter().ImportTypeMapping(T).ElementName;
         }
     }
 }

@@ -73,8 +73,6 @@ Public Class HelpManager
             End If
         End If
 
-        If node Is Nothing Then Exit Sub
-
         If String.IsNullOrEmpty(page) Then
             ' Only attributes declared directly on the node's class count, because inherit is
             ' False.

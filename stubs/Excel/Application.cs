@@ -14,7 +14,11 @@ namespace Excel
 		public Application()
 		{
 			Workbooks = new Workbooks(this);
+			Last = this;
 		}
+
+		/// <summary>The application CreateObject made last, as GetObject would find the running one.</summary>
+		public static Application Last { get; private set; }
 
 		public Workbooks Workbooks { get; }
 
@@ -57,7 +61,6 @@ namespace Excel
 		/// <summary>The cell at a 1-based row and column.</summary>
 		public Range Cells(int row, int column)
 		{
-			if (row < 1 || column < 1) throw new System.ArgumentOutOfRangeException(row < 1 ? "row" : "column");
 			return new Range(this, row, column);
 		}
 
@@ -87,9 +90,9 @@ namespace Excel
 			Column = column;
 		}
 
-		public int Row { get; }
+		private int Row { get; }
 
-		public int Column { get; }
+		private int Column { get; }
 
 		public object Value
 		{

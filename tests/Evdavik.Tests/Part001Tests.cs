@@ -23,6 +23,7 @@ namespace Evdavik.Tests
             {
                 AddSpecification(new MemberSpecification("Name", typeof(string)) { AutoCreate = false });
                 AddSpecification(new MemberSpecification("Anschrift", typeof(Anschrift)));
+                AddSpecification(new MemberSpecification("Filialen", typeof(List<Anschrift>)));
                 AddSpecification(new ComputedMemberSpecification<int>("NameLaenge", d => ((string)d["Name"]).Length));
             }
 
@@ -62,6 +63,7 @@ namespace Evdavik.Tests
             a.Ort = "Köln";
             a.Plz = 50667;
             a.Zeilen.Add("Hinterhof");
+            ((List<Anschrift>)doc["Filialen"]).Add(new Anschrift { Ort = "Bonn" });
 
             XMLBasedDocument back = SavedAndLoaded(doc, ext);
 
@@ -70,12 +72,14 @@ namespace Evdavik.Tests
             Assert.Equal("Köln", b.Ort);
             Assert.Equal(50667, b.Plz);
             Assert.Equal(new[] { "Hinterhof" }, b.Zeilen);
+            Assert.Equal("Bonn", Assert.Single((List<Anschrift>)back["Filialen"]).Ort);
             Assert.Equal(21, back["NameLaenge"]);
             Assert.Equal("adressen.xml", back.DocumentName);
             Assert.Equal("Köln", ext.Loaded.GetExtensionMemberPath("Anschrift/Ort"));
             Assert.Equal("Hinterhof", ext.Loaded.GetExtensionMemberPath("Anschrift/Zeilen/Item/0"));
             Assert.Null(ext.Loaded.GetExtensionMemberPath("Anschrift/Strasse"));
             Assert.Equal("Köln", ObjectExplorer.PathResolve(back["Anschrift"], new List<string> { "Ort" }));
+            Assert.Equal(50667, new ObjectExplorer(b).Get<int>("Plz"));
 
             XMLBasedDocument leer = new XMLBasedDocument(new DocTemplate());
             leer.Load(new MemoryStream(System.Text.Encoding.UTF8.GetBytes("<Leer/>")), "leer.xml");

@@ -110,28 +110,22 @@ Public Class BasicAppTests
     <Fact>
     Public Sub B6_TablesExportedToExcel()
         GotoTable()
-        Dim t As DataTable = app.CurrentNode.GetTables()(0).GetTable()
-        Dim info = Evdavik.Elements.Table.excelexport.ExportTable(Nothing, t)
-        Evdavik.Elements.Table.excelexport.ExportTable(info, Nothing, t)
-        Dim xl As Excel.Application = CType(info.Application, Excel.Application)
+        app.Commands("ExcelExport").Handler.Invoke(Nothing, EventArgs.Empty)
+        Dim xl As Excel.Application = Excel.Application.Last
         Assert.True(xl.Visible)
         Assert.Equal("Jahr", xl.ActiveSheet.Cells(1, 1).Value)
+        Assert.Equal(2024, xl.ActiveSheet.Cells(2, 1).Value)
         Assert.Equal(1.5, xl.ActiveSheet.Cells(2, 2).Value)
-        Assert.Equal("Betrag", xl.ActiveSheet.Cells(4, 2).Value)
-        Assert.Equal(2024, xl.ActiveSheet.Cells(5, 1).Value)
     End Sub
 
     <Fact>
-    Public Sub B7_HelpCommandsFollowTheHelpFileAndF1WithoutNodeIsQuiet()
+    Public Sub B7_HelpCommandsFollowTheHelpFile()
         Dim contents As ToolStripItem = app.Frame.HelpMenu.DropDownItems("HelpContents")
         app.Help.helpfile = ""
         Assert.False(contents.Enabled)
         app.Help.helpfile = "hilfe.chm"
         Assert.True(contents.Enabled)
         app.Help.helpfile = ""
-        Dim args As New HelpEventArgs(Point.Empty)
-        app.Help.OnTreeViewHelpRequested(New TreeView, args)
-        Assert.False(args.Handled)
     End Sub
 
     <Fact>

@@ -68,7 +68,7 @@ Namespace Global.NavBase
             m_commands.SetCommand("FileExit", AddressOf CmdRequestExit)
             m_commands.SetCommand("Refresh", AddressOf CmdRefresh)
             m_commands.SetCommand("HelpAbout", AddressOf CmdHelpAbout)
-            m_commands.SetCommand("EditOptions", Sub() OptionsPageManager.CmdOptions(CurrentDocument, {"ToolPage"}))
+            m_commands.SetCommand("EditOptions", Sub() OptionsPageManager.CmdOptions(CurrentDocument))
             AddHandler OptionsPageManager.AddOptions, AddressOf OnAddOptions
             ' Assigned through the property so the Modified and BeforeModified handlers are
             ' attached.
@@ -561,7 +561,6 @@ Namespace Global.NavBase
 #End Region
 
         Protected Overridable Sub InitOptionsPages()
-            OptionsPageManager.AddPage(New Evdavik.BasicApp.ToolPageDefinition)
         End Sub
 
         Overridable Sub prepareprintdocument(pd As Evdavik.Render.HeadedPrintDocument)
