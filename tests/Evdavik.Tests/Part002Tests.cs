@@ -230,6 +230,7 @@ namespace Evdavik.Tests
             w.Commands = new CommandAgent();
             w.Favourites = new FavoriteFolder("Favoriten");
             w.Navigator = new NavigatorStack();
+            Assert.False(w.toolZoomMenu.DropDownItems["toolZoom200"].Enabled);
             ZoomPanel details = new ZoomPanel();
             w.SetDetails(false, details);
             Assert.NotSame(details.Parent, w.TreeView1.Parent);
@@ -282,7 +283,8 @@ namespace Evdavik.Tests
             Reflect.Call(agent, "toolZoomCustom_KeyDown", null, new KeyEventArgs(Keys.Return));
             Assert.Equal(4F, target.Zoom);
             agent.ZoomCustom.Text = "5";
-            Reflect.Call(agent, "toolZoomCustom_KeyDown", null, new KeyEventArgs(Keys.Return));
+            // under Mono the text box gets only the KeyUp of the Return
+            Reflect.Call(agent.ZoomCustom, "OnKeyUp", new KeyEventArgs(Keys.Return));
             Assert.Equal(0.1F, target.Zoom);
 
             foreach (string name in new[] { "Bilanz", "GuV", "" })

@@ -221,8 +221,13 @@ namespace Evdavik.Tests
             Assert.False(g.Rows[2].Visible || g.Rows[3].Visible);
             g.ExpandGroup(1);
             Assert.True(g.Rows[3].Visible);
-            // the group header paints its blue band across the visible columns
+            // a click on the first group's +/- in its row header closes it
             g.Size = new Size(200, 100);
+            Rectangle kopf = g.GetRowDisplayRectangle(0, false);
+            Reflect.Call(g, "OnMouseClick", new MouseEventArgs(MouseButtons.Left, 1, kopf.Left + 28, kopf.Top + 11, 0));
+            Assert.False(g.Rows[1].Visible);
+            g.ExpandGroup(0);
+            // the group header paints its blue band across the visible columns
             using (Bitmap bmp = new Bitmap(200, 100))
             {
                 g.DrawToBitmap(bmp, new Rectangle(0, 0, 200, 100));

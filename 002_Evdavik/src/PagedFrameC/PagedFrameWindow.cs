@@ -78,9 +78,12 @@ namespace PagedFrameC {
       zoom = new ZoomAgent();     // sorgt für Management und Eventhandling Zoom
       zoom.ZoomButton = toolZoomMenu;
       zoom.ZoomCustom = toolZoomCustom;
-      // the zoom items carry the names of the agent's commands: toolZoom200 runs "Zoom200"
-      foreach (ToolStripMenuItem mi in new ToolStripMenuItem[] { toolZoomIn2, toolZoomOut2, toolZoom400, toolZoom300, toolZoom200, toolZoom150, toolZoom100, toolZoom75, toolZoom50, toolZoom25 })
+      // the zoom items carry the names of the agent's commands: toolZoom200 runs "Zoom200";
+      // they stay disabled until SetDetails hands the agent a zoom target
+      foreach (ToolStripMenuItem mi in new ToolStripMenuItem[] { toolZoomIn2, toolZoomOut2, toolZoom400, toolZoom300, toolZoom200, toolZoom150, toolZoom100, toolZoom75, toolZoom50, toolZoom25 }) {
         CommandAgent.Main[mi.Name.Substring(4)].AddItem(mi);
+        mi.Enabled = false;
+      }
       ToolStripStatusLabel statuslabel = new ToolStripStatusLabel();
       ToolStripProgressBar statusbar = new ToolStripProgressBar();
       statusbar.Visible = false;

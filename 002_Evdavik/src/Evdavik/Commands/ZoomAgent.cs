@@ -44,14 +44,20 @@ namespace Evdavik.Commands
         {
             get { return m_ZoomCustom; }
             // Unhooks the old box before hooking the new one, so replacing or nulling the item
-            // never leaves a duplicate or stale KeyDown handler.
+            // never leaves a duplicate or stale key handler.
             set
             {
                 if (m_ZoomCustom != null)
+                {
                     m_ZoomCustom.KeyDown -= toolZoomCustom_KeyDown;
+                    m_ZoomCustom.KeyUp -= toolZoomCustom_KeyUp;
+                }
                 m_ZoomCustom = value;
                 if (m_ZoomCustom != null)
+                {
                     m_ZoomCustom.KeyDown += toolZoomCustom_KeyDown;
+                    m_ZoomCustom.KeyUp += toolZoomCustom_KeyUp;
+                }
             }
         }
         public ToolStripButton ZoomHome
@@ -302,6 +308,13 @@ namespace Evdavik.Commands
                 e.SuppressKeyPress = true;
                 e.Handled = true;
             }
+        }
+
+        private void toolZoomCustom_KeyUp(object sender, KeyEventArgs e)
+        {
+            // Mono closes the drop-down on Return itself and hands the text box only the KeyUp.
+            if (Type.GetType("Mono.Runtime") != null)
+                toolZoomCustom_KeyDown(sender, e);
         }
 
         private void toolZoomBox_KeyDown(object sender, KeyEventArgs e)

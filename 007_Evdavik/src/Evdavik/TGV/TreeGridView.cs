@@ -181,6 +181,17 @@ namespace Evdavik.TGV {
                     ToggleGroup(e.RowIndex);
         }
 
+        protected override void OnMouseClick(MouseEventArgs e) {
+            base.OnMouseClick(e);
+            // Mono raises no RowHeaderMouseClick for a click in the row header: it is raised here,
+            // relative to the row's header cell.
+            HitTestInfo hit = HitTest(e.X, e.Y);
+            if (Type.GetType("Mono.Runtime") != null && hit.Type == DataGridViewHitTestType.RowHeader) {
+                Rectangle row = GetRowDisplayRectangle(hit.RowIndex, false);
+                OnRowHeaderMouseClick(new DataGridViewCellMouseEventArgs(-1, hit.RowIndex, e.X - row.Left, e.Y - row.Top, e));
+            }
+        }
+
         protected virtual Brush GetGroupForegroundBrush(DataGridViewRowPostPaintEventArgs e) {
             if ((e.State & DataGridViewElementStates.Selected) == DataGridViewElementStates.Selected) {
                 // Returns a new brush each time, and the caller disposes it.
