@@ -53,9 +53,20 @@ Public Class PrintManager
         If node Is Nothing OrElse node.control() Is Nothing Then Return
         Dim c As Control = node.control()
         Using bmp As New Bitmap(Math.Max(1, c.Width), Math.Max(1, c.Height))
-            c.DrawToBitmap(bmp, New Rectangle(0, 0, bmp.Width, bmp.Height))
+            Zeichne(c, bmp, Point.Empty)
             Dim scale As Single = Math.Min(1.0F, Math.Min(CSng(e.MarginBounds.Width / bmp.Width), CSng(e.MarginBounds.Height / bmp.Height)))
             e.Graphics.DrawImage(bmp, e.MarginBounds.Left, e.MarginBounds.Top, bmp.Width * scale, bmp.Height * scale)
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' Zeichnet c an p in bmp, samt der untergeordneten Controls: die malt DrawToBitmap unter Mono nicht mit.
+    ''' </summary>
+    Private Shared Sub Zeichne(ByVal c As Control, ByVal bmp As Bitmap, ByVal p As Point)
+        c.DrawToBitmap(bmp, New Rectangle(p, c.Size))
+        If Type.GetType("Mono.Runtime") Is Nothing Then Return
+        For i As Integer = c.Controls.Count - 1 To 0 Step -1
+            If c.Controls(i).Visible Then Zeichne(c.Controls(i), bmp, p + CType(c.Controls(i).Location, Size))
+        Next
     End Sub
 End Class

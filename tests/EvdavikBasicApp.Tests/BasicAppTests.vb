@@ -86,6 +86,7 @@ Public Class BasicAppTests
     Public Sub B5_PreviewPrintsHeaderAndFooterLines()
         Dim hf As Evdavik.Render.HeaderFooter = CType(Evdavik.GlobalRes.My.Settings.Item("Printing"), Evdavik.Render.HeaderFooter)
         hf.header(1) = "Seite &p von &n"
+        GotoTable()
         Using pd As Evdavik.Render.HeadedPrintDocument = app.PrintManager.CreatePrintDocument()
             ' Mono prints only with an installed printer: the page is drawn as PrintDocument.Print would.
             Dim bmp As New Bitmap(850, 1100)
@@ -96,13 +97,17 @@ Public Class BasicAppTests
             Dim e As New Drawing.Printing.PrintPageEventArgs(g, New Rectangle(100, 100, 650, 900), New Rectangle(0, 0, 850, 1100), Nothing)
             GetType(Drawing.Printing.PrintDocument).GetMethod("OnPrintPage", f).Invoke(pd, {e})
             g.Dispose()
-            Dim dunkel As Boolean = False
-            For x As Integer = 0 To bmp.Width - 1 Step 2
-                For y As Integer = 60 To 99
-                    If bmp.GetPixel(x, y).GetBrightness() < 0.5 AndAlso bmp.GetPixel(x, y).A > 0 Then dunkel = True
-                Next
-            Next
-            Assert.True(dunkel)
+            Dim dunkel = Function(von As Integer, bis As Integer) As Boolean
+                             For x As Integer = 0 To bmp.Width - 1 Step 2
+                                 For y As Integer = von To bis
+                                     If bmp.GetPixel(x, y).GetBrightness() < 0.5 AndAlso bmp.GetPixel(x, y).A > 0 Then Return True
+                                 Next
+                             Next
+                             Return False
+                         End Function
+            Assert.True(dunkel(60, 99))
+            ' The table, a child control of the page "Tabelle", lies within the margins.
+            Assert.True(dunkel(100, 999))
         End Using
         Assert.Equal("Seite 2 von 3", Evdavik.Render.HeaderFooter.Expand("Seite &p von &n", 2, 3, "", "", Date.Now, Date.Now))
     End Sub
