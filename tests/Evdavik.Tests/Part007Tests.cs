@@ -189,6 +189,8 @@ namespace Evdavik.Tests
             rc.add(r1, 1);
             rc.add(r2, 2);
             new RadioCollectionStyler<int>(rc).SetStyle(new StyleData(kind.Style, wahl));
+            wurzel.Style[wahl] = 2;
+            Assert.False(r1.Checked);
             Reflect.Call(r2, "OnMouseClick", new MouseEventArgs(MouseButtons.Left, 1, 1, 10, 0));
             Assert.Equal(2, kind.Style[wahl]);
 

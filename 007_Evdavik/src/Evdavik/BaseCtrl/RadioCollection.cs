@@ -93,17 +93,13 @@ namespace Evdavik.BaseCtrl
 		public T check {
 			set {
 				RadioButton b = null;
-				// The null guard avoids a Dictionary null-key exception. A null or unknown value
-				// unchecks every button.
+				// The null guard avoids a Dictionary null-key exception. Only the value's button
+				// stays checked, so a null or unknown value unchecks every button.
 				if (!object.ReferenceEquals(value, null)) {
 						list.TryGetValue(value, out b);
 				}
-				if (!Information.IsNothing(b)) {
-					b.Checked = true;
-				} else {
-					foreach (KeyValuePair<T,RadioButton> p in list) {
-						p.Value.Checked = false;
-					}
+				foreach (KeyValuePair<T,RadioButton> p in list) {
+					p.Value.Checked = object.ReferenceEquals(p.Value, b);
 				}
 			}
 			get {
