@@ -143,6 +143,25 @@ namespace Evdavik.Tests
             return wurzel;
         }
 
+        /// <summary>Shows c on a form and runs open, which opens a styler's menu; the keys are pressed in that menu.</summary>
+        static void InMenu(Control c, Action open, params Keys[] keys)
+        {
+            using (Form form = new Form())
+            {
+                form.Controls.Add(c);
+                form.Show();
+                c.BeginInvoke((MethodInvoker)delegate
+                {
+                    foreach (Keys k in keys)
+                    {
+                        System.Windows.Forms.Message m = System.Windows.Forms.Message.Create(c.Handle, 0x100, (IntPtr)k, IntPtr.Zero);
+                        c.PreProcessMessage(ref m);
+                    }
+                });
+                open();
+            }
+        }
+
         [Fact]
         public void TextStylerShowsInheritedValueStoresEditAndResets()
         {
@@ -166,6 +185,15 @@ namespace Evdavik.Tests
             Assert.Null(kind.Style[farbe]);
             Assert.Equal("gelb", box.Text);
             Assert.True(box.Font.Italic);
+
+            // a combo's red corner opens the same menu on MouseUp (Mono's ComboBox raises no MouseClick)
+            StyledComboBox combo = new StyledComboBox();
+            combo.Items.AddRange(new object[] { "rot", "gelb" });
+            new ComboBoxStyler(combo).SetStyle(new StyleData(kind.Style, farbe));
+            kind.Style[farbe] = "rot";
+            InMenu(combo, () => Reflect.Call(combo, "OnMouseUp", new MouseEventArgs(MouseButtons.Left, 1, combo.Width - 20, 2, 0)), Keys.Down, Keys.Return);
+            Assert.Null(kind.Style[farbe]);
+            Assert.Equal("gelb", combo.SelectedItem);
         }
 
         [Fact]

@@ -19,6 +19,10 @@ namespace Evdavik.Styles
             owner.Validating += new CancelEventHandler(owner_Validating);
             (owner as StyledComboBox).SelectionChangeCommitted += new EventHandler(ComboBoxStyler_SelectionChangeCommitted);
             (m_owner as StyledComboBox).InternalPaint += OnPaint;
+            // Mono's ComboBox raises no MouseClick, so the red corner's menu opens on MouseUp,
+            // which Mono and .NET both raise; MouseClick is unhooked so .NET opens it only once.
+            owner.MouseClick -= OnMouseClick;
+            owner.MouseUp += OnMouseClick;
         }
 
         void ComboBoxStyler_SelectionChangeCommitted(object sender, EventArgs e)
