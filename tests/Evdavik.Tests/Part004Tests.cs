@@ -270,21 +270,27 @@ namespace Evdavik.Tests
                 Assert.Same(c, grid.Rows[0].Cells[0].Value);
                 Assert.Equal(4, c.FixedValue);
                 Assert.Equal(4.0, grid.Rows[1].Cells[0].Value);
-                // a click on the cell's drop-down button opens the picker at once
-                var t = new Timer() { Interval = 200 };
-                t.Tick += delegate
+                // a click on the cell's drop-down button opens the picker at once, also when the
+                // cell is in edit already (Mono puts it there before the click), and leaves no request
+                foreach (string pick in new[] { "dreieck", "normal" })
                 {
-                    t.Stop();
-                    Form dd = Application.OpenForms.Cast<Form>().FirstOrDefault(f => f != form && f.Visible);
-                    if (dd == null) return;
-                    All(dd).OfType<ListBox>().First().SelectedItem = "dreieck";
-                    dd.Hide();
-                };
-                t.Start();
-                Reflect.Call(grid.Rows[0].Cells[0], "OnMouseDown",
-                    new DataGridViewCellMouseEventArgs(0, 0, grid.Columns[0].Width - 5, 5, new MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)));
-                for (int i = 0; i < 100 && t.Enabled; i++) { Application.DoEvents(); System.Threading.Thread.Sleep(10); }
-                Assert.Equal("dreieck", c.Picked);
+                    var t = new Timer() { Interval = 200 };
+                    t.Tick += delegate
+                    {
+                        t.Stop();
+                        Form dd = Application.OpenForms.Cast<Form>().FirstOrDefault(f => f != form && f.Visible);
+                        if (dd == null) return;
+                        All(dd).OfType<ListBox>().First().SelectedItem = pick;
+                        dd.Hide();
+                    };
+                    t.Start();
+                    Reflect.Call(grid.Rows[0].Cells[0], "OnMouseDown",
+                        new DataGridViewCellMouseEventArgs(0, 0, grid.Columns[0].Width - 5, 5, new MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)));
+                    for (int i = 0; i < 100 && t.Enabled; i++) { Application.DoEvents(); System.Threading.Thread.Sleep(10); }
+                    Assert.Equal(pick, c.Picked);
+                }
+                Assert.True(grid.IsCurrentCellInEditMode);
+                Assert.False((bool)typeof(CabinetCell).GetField("m_DropImmediatly", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(grid.Rows[0].Cells[0]));
                 Assert.Throws<InvalidCastException>(() => col.CellTemplate = new DataGridViewTextBoxCell());
             }
             finally

@@ -188,7 +188,12 @@ namespace Evdavik.Distribution
                 // clicked.
                 if (DataGridView.CurrentCellAddress != new Point( e.ColumnIndex, e.RowIndex ))
                     DataGridView.CurrentCell = DataGridView.Rows[e.RowIndex].Cells[e.ColumnIndex];
-                m_DropImmediatly = true;
+                // BeginEdit does nothing on a cell in edit (Mono puts a clicked cell there before
+                // this mouse-down), so its editing control takes the request directly.
+                if (DataGridView.IsCurrentCellInEditMode)
+                    ((CabinetTextGridControl)DataGridView.EditingControl).DropImmediatly( true );
+                else
+                    m_DropImmediatly = true;
                 m_pressed = true;
                 DataGridView.Capture = true;
                 DataGridView.InvalidateCell( this );

@@ -60,11 +60,12 @@ namespace Evdavik.Distribution
         }
 
         /// <summary>
-        /// Öffnet beim nächsten Anzeigen gleich das Drop-down.
+        /// Öffnet gleich das Drop-down, oder beim nächsten Anzeigen.
         /// </summary>
         public void DropImmediatly(bool drop)
         {
             m_drop = drop;
+            DropIfRequested();
         }
 
         private void DropIfRequested()
