@@ -221,6 +221,9 @@ namespace Evdavik.Tests
             Assert.False(r1.Checked);
             Reflect.Call(r2, "OnMouseClick", new MouseEventArgs(MouseButtons.Left, 1, 1, 10, 0));
             Assert.Equal(2, kind.Style[wahl]);
+            // a click on the marker opens the menu and leaves the buttons as they were (Mono's click toggles the button)
+            InMenu(r1, () => { Reflect.Call(r1, "OnClick", EventArgs.Empty); Reflect.Call(r1, "OnMouseClick", new MouseEventArgs(MouseButtons.Left, 1, r1.Width - 2, 1, 0)); }, Keys.Escape);
+            Assert.False(r1.Checked);
 
             StyledTextBox tb = new StyledTextBox();
             new SinglePercentStyler(tb).SetStyle(new StyleData(kind.Style, wert));

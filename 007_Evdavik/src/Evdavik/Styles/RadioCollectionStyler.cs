@@ -45,6 +45,9 @@ namespace Evdavik.Styles
         {
             if (InfoRegion.IsVisible(e.Location))
             {
+                // Mono's RadioButton toggles itself on a click even with AutoCheck off, so the
+                // buttons are set back to the shown value.
+                SetData(m_data.Value);
                 ContextMenu m = MyContextMenu;
                 m.MenuItems["SetDefaultValue"].Enabled = !m_data.stylevalue.inherited;
                 m.Show((Control)sender, new Point(m_owner.Buttons.First().Size.Width, 0));
