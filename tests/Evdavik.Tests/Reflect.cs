@@ -1,5 +1,9 @@
 using System;
 using System.Reflection;
+using Xunit;
+
+// WinForms under Mono is not safe with test classes on two UI threads at once.
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
 
 namespace Evdavik.Tests
 {
