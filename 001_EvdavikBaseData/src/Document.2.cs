@@ -454,7 +454,7 @@ namespace Evdavik.BaseData
                             return (m as MethodInfo).Invoke(r, null);
                         }
                         else
-                            if (args.Count == 2 && (m as MethodInfo).GetParameters().Length == 1)
+                            if (args.Count > 1 && (m as MethodInfo).GetParameters().Length == 1)
                             {
                                 parm = ItemParameterResolve(r, m as MethodInfo, args[1]);
                                 args.RemoveRange(0, 2);

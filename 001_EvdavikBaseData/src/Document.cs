@@ -245,7 +245,7 @@ namespace Evdavik.BaseData
 				get
 				{
 					if (m_dataobject!=null) return m_dataobject;
-					else if (String.IsNullOrEmpty(m_xmlrepresentation)) {
+					else if (!String.IsNullOrEmpty(m_xmlrepresentation)) {
 						m_dataobject = XmlConverter.XMLToObject(m_xmlrepresentation, DataType);
 						// AutoCreate applies only when conversion yields null; AfterLoadObject
 						// then runs for loaded and created objects alike.

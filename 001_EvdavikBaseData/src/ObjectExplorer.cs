@@ -66,7 +66,7 @@ namespace Evdavik.BaseData
 						{
 							args.RemoveAt(0);
 							return (mi as MethodInfo).Invoke(r, null);
-						} else if ((args.Count==2) && ((mi as MethodInfo).GetParameters().Length == 1))
+						} else if ((args.Count>1) && ((mi as MethodInfo).GetParameters().Length == 1))
 						{
 							o = Extension.ItemParameterResolve(r, mi as MethodInfo, args[1]);
 							args.RemoveAt(0);

@@ -38,9 +38,16 @@ namespace Evdavik.BaseData
 			
 			if (m_label!=null)
 			{
-				// An empty text hides the label.
-				m_label.Visible = !string.IsNullOrEmpty(msg.text);
-				m_label.Text = msg.text;
+				// An empty text hides the label; like the progress, it is marshalled to the UI
+				// thread when it arrives from a worker thread.
+				MethodInvoker show = delegate {
+					m_label.Visible = !string.IsNullOrEmpty(msg.text);
+					m_label.Text = msg.text;
+				};
+				if (m_label.Owner!=null && m_label.Owner.InvokeRequired)
+					m_label.Owner.BeginInvoke(show);
+				else
+					show();
 			}
 			
 			if (m_bar!=null && msg!=null)

@@ -254,6 +254,15 @@ namespace Evdavik.Tests
             StatusMessages.RegisterProvider(status);
             status.Say("Rechne");
             Assert.Equal("Rechne", ((StatusStrip)panels.BottomToolStripPanel.Controls[0]).Items[0].Text);
+            Exception fehler = null;
+            Control.CheckForIllegalCrossThreadCalls = true;
+            System.Threading.Thread rechner = new System.Threading.Thread(() => { try { status.Say("Fertig"); } catch (Exception e) { fehler = e; } });
+            rechner.Start();
+            rechner.Join();
+            Control.CheckForIllegalCrossThreadCalls = false;
+            Application.DoEvents();
+            Assert.Null(fehler);
+            Assert.Equal("Fertig", ((StatusStrip)panels.BottomToolStripPanel.Controls[0]).Items[0].Text);
             w.Close();
             StatusMessages.RegisterStatusStrip(null, null);
         }
