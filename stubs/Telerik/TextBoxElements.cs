@@ -14,9 +14,12 @@ namespace Telerik.WinControls
 {
     public class TextChangingEventArgs : CancelEventArgs
     {
-        internal TextChangingEventArgs()
+        internal TextChangingEventArgs(string newValue)
         {
+            NewValue = newValue;
         }
+
+        public string NewValue { get; }
     }
 
     public delegate void TextChangingEventHandler(object sender, TextChangingEventArgs e);
@@ -71,7 +74,7 @@ namespace Telerik.WinControls.UI
                     textBox.Text = value;
                     return;
                 }
-                if (value == text || !Changing()) return;
+                if (value == text || !Changing(value)) return;
                 text = value;
                 TextChanged?.Invoke(this, EventArgs.Empty);
             }
@@ -103,9 +106,9 @@ namespace Telerik.WinControls.UI
             if (e.Handled) e.SuppressKeyPress = true;
         }
 
-        bool Changing()
+        bool Changing(string newText)
         {
-            var args = new TextChangingEventArgs();
+            var args = new TextChangingEventArgs(newText);
             TextChanging?.Invoke(this, args);
             return !args.Cancel;
         }
@@ -113,7 +116,7 @@ namespace Telerik.WinControls.UI
         void TextBox_TextChanged(object sender, EventArgs e)
         {
             if (reverting) return;
-            if (!Changing())
+            if (!Changing(textBox.Text))
             {
                 reverting = true;
                 int caret = Math.Max(0, textBox.SelectionStart - 1);

@@ -66,7 +66,7 @@ namespace Risikoaggregation.Tests
             }
 
             Assert.All(Fenster.Schluessel, k => Assert.DoesNotContain(Distributions.GetSafe(k), vorher));
-            Assert.Equal(Resources.distBinNormal, Program.TranslateDistribution["normalbinomial"]);
+            Assert.Equal(Resources.ResourceManager.GetString("distBinNormal", new CultureInfo("en-US")), Program.TranslateDistribution["normalbinomial"]);
             Assert.Equal("en-US", kultur);
             Assert.Equal("Risikoaggregation - r1-start.xml", titel);
             Assert.Equal("Start", Program.CurrentDocument.Projekt(0).Name);
@@ -129,6 +129,11 @@ namespace Risikoaggregation.Tests
 
                 w.Form.ZeileLoeschen(g);
                 Assert.Equal(new[] { "A" }, inv.Zahlungen.Select(z => z.Name));
+
+                var owner = new CabinetDropDownElement();
+                new CabinetEditorBoxContentElement(owner).Text = "3";
+                Assert.Equal("3", owner.Value);
+                new CabinetEditorBoxContentElement().Text = "3";
             }
         }
 

@@ -65,7 +65,7 @@ namespace BrineVel
         {
             foreach (DistributionParameter p in this.Parameter)
             {
-                if (double.TryParse(((RadTextBoxControlElement)rec.First(x => x.Name == p.Name)).Text, System.Globalization.NumberStyles.Number, NumberFormatInfo.CurrentInfo, out double val))
+                if (double.TryParse(((RadTextBoxControlElement)rec.First(x => x.Name == p.Name)).Text, System.Globalization.NumberStyles.Number | System.Globalization.NumberStyles.AllowExponent, NumberFormatInfo.CurrentInfo, out double val))
                 {
                     if (p.Faktor != null)
 					{

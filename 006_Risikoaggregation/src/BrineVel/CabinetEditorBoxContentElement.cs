@@ -70,10 +70,13 @@ namespace BrineVel
 
         private void TextBoxItem_TextChanging(object sender, TextChangingEventArgs e)
         {
-            // Sets the box's Text on the owner. The owner's CancelValueChanging then decides
-            // whether the text change goes ahead.
-            owner.Value = this.Text;
-            e.Cancel = owner.CancelValueChanging;
+            // Sets the box's new text on the owner, if it has one. The owner's
+            // CancelValueChanging then decides whether the text change goes ahead.
+            if (owner != null)
+            {
+                owner.Value = e.NewValue;
+                e.Cancel = owner.CancelValueChanging;
+            }
         }
 
         protected override void PaintOverride(Telerik.WinControls.Paint.IGraphics screenRadGraphics, Rectangle clipRectangle, float angle, SizeF scale, bool useRelativeTransformation)

@@ -29,16 +29,16 @@ namespace Risikoaggregation
             get { return this.package; }
             set
             {
-                // Assign first: the Text writes below fire the TextChanged handlers, which parse
-                // the text back into this package.
-                this.package = value;
+                // Unset first: the Text writes below fire the TextChanged handlers, which leave a
+                // missing package alone, so showing the values does not change them.
+                this.package = null;
                 this.boxEigenkapital.Text = value.eigenkapital.ToString("#,###.##");
                 // The box shows a percent and the package stores a fraction. The format rounds to
-                // two decimals and the handler writes that back, so 0.29825 is stored again as
-                // 0.2983. A zero shows as an empty box.
+                // two decimals for display only. A zero shows as an empty box.
                 this.boxCEShare.Text = (value.CEShare*100).ToString("#,###.##");
                 this.boxBilanzsumme.Text = value.bilanzsumme.ToString("#,###.##");
                 this.boxSteuersatz.Text = (value.steuersatz*100).ToString("#,###.##");
+                this.package = value;
                 // Clears results left over from the previous package.
                 this.SetResults(String.Empty, String.Empty, String.Empty);
             }
@@ -55,13 +55,13 @@ namespace Risikoaggregation
         }
 
         /// <summary>
-        /// Text that does not parse leaves the stored value unchanged. Package must be set before
-        /// any text parses.
+        /// Text that does not parse, or that comes while no package is set, leaves the stored
+        /// value unchanged.
         /// </summary>
         private void boxEigenkapital_TextChanged(object sender, EventArgs e)
         {
             double temp;
-            if (double.TryParse(this.boxEigenkapital.Text, out temp))
+            if (package != null && double.TryParse(this.boxEigenkapital.Text, out temp))
             {
                 package.eigenkapital = temp;
             }
@@ -70,7 +70,7 @@ namespace Risikoaggregation
         private void boxBilanzsumme_TextChanged(object sender, EventArgs e)
         {
             double temp;
-            if (double.TryParse(this.boxBilanzsumme.Text, out temp))
+            if (package != null && double.TryParse(this.boxBilanzsumme.Text, out temp))
             {
                 package.bilanzsumme = temp;
             }
@@ -79,7 +79,7 @@ namespace Risikoaggregation
         private void boxCEAbschlag_TextChanged(object sender, EventArgs e)
         {
             double temp;
-            if (double.TryParse(this.boxCEShare.Text, out temp))
+            if (package != null && double.TryParse(this.boxCEShare.Text, out temp))
             {
                 package.CEShare = temp / 100;
             }
@@ -88,7 +88,7 @@ namespace Risikoaggregation
         private void boxSteuersatz_TextChanged(object sender, EventArgs e)
         {
             double temp;
-            if (double.TryParse(this.boxSteuersatz.Text, out temp))
+            if (package != null && double.TryParse(this.boxSteuersatz.Text, out temp))
             {
                 package.steuersatz = temp/100;
             }

@@ -30,21 +30,6 @@ namespace Risikoaggregation
             Distributions.Register(new BinomialDreieck());
             Distributions.Register(new BinomialNormal());
 
-            // The names are read from resources once here, before the culture switch below, so a
-            // later culture change does not update them.
-            TranslateDistribution = new Dictionary<string, string>
-            {
-                {"fix", Risikoaggregation.Properties.Resources.distKonstant},
-                {"dreieck", Risikoaggregation.Properties.Resources.distDreieck},
-                {"uniform", Risikoaggregation.Properties.Resources.distGleichverteilt},
-                {"normal", Risikoaggregation.Properties.Resources.distNormal},
-
-                {"fixbinomial", Risikoaggregation.Properties.Resources.distBinomial},
-                {"dreieckbinomial", Risikoaggregation.Properties.Resources.distBinDreieck},
-                {"uniformbinomial", Risikoaggregation.Properties.Resources.distBinGleich},
-                {"normalbinomial", Risikoaggregation.Properties.Resources.distBinNormal}
-            };
-
             // These must run before any window is created; SetCompatibleTextRenderingDefault
             // throws once a window exists.
             Application.EnableVisualStyles();
@@ -69,6 +54,21 @@ namespace Risikoaggregation
                 default:
                     break;
             }
+
+            // The names are read from resources once here, after the culture switch above, so they
+            // come in the chosen language; a later culture change does not update them.
+            TranslateDistribution = new Dictionary<string, string>
+            {
+                {"fix", Risikoaggregation.Properties.Resources.distKonstant},
+                {"dreieck", Risikoaggregation.Properties.Resources.distDreieck},
+                {"uniform", Risikoaggregation.Properties.Resources.distGleichverteilt},
+                {"normal", Risikoaggregation.Properties.Resources.distNormal},
+
+                {"fixbinomial", Risikoaggregation.Properties.Resources.distBinomial},
+                {"dreieckbinomial", Risikoaggregation.Properties.Resources.distBinDreieck},
+                {"uniformbinomial", Risikoaggregation.Properties.Resources.distBinGleich},
+                {"normalbinomial", Risikoaggregation.Properties.Resources.distBinNormal}
+            };
 
             // The culture must be set before this call so the main form is built with localized
             // resources.
