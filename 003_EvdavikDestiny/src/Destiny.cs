@@ -511,6 +511,8 @@ namespace Evdavik.Destiny
 			public IEnumerable<AllocationSkill> GetSkill(IDispensation disp)
 			{
 				List<AllocationSkill> skills = new List<AllocationSkill>();
+				// PerPeriodDistinct generations are drawn only by their own range (see Start), not in this chain.
+				List<SampleGeneration> generations = this.generations.Where(x => x.drawing.type != DrawingType.PerPeriodDistinct).ToList();
 
 				AllocationType incnextflags = AllocationType.Drawing;
 				for (int i = 0; i < generations.Count; i++)

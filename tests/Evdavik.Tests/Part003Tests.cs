@@ -125,6 +125,23 @@ namespace Evdavik.Tests
             Assert.Contains("[0]*[1]", dump);
         }
 
+        // PerPeriod generations followed by PerPeriodDistinct ranges: each range only in its periods
+        [Fact]
+        public void DestinyDrawsDistinctRangesOnlyInTheirPeriods()
+        {
+            var d = new DestinyLife();
+            int x = d.RegisterD(new Constant(1), new D.Drawing(D.DrawingType.PerPeriod), "x");
+            d.GetDispenser(x).AddSchaden(new Constant(5), AllocationType.Drawing, new D.Drawing(D.DrawingType.PerPeriodDistinct) { fromperiod = 0, toperiod = 1 });
+            d.GetDispenser(x).AddSchaden(new Constant(7), AllocationType.Drawing, new D.Drawing(D.DrawingType.PerPeriodDistinct) { fromperiod = 2, toperiod = 2 });
+            d.Start(1, 3);
+            var rp = new RandomParameter(0);
+            d.CreateDispensation(rp, rp, 3);
+            d.StartLoop(rp);
+            var werte = new double[3];
+            for (rp.Period = 0; rp.Period < 3; rp.Period++) { d.StartPeriod(rp); werte[rp.Period] = rp[x]; }
+            Assert.Equal(new double[] { 5, 5, 7 }, werte);
+        }
+
         [Fact]
         public void IndexedProductRejectsUnregisteredDispenser()
         {
