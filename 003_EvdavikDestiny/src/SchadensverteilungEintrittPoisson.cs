@@ -15,9 +15,9 @@ namespace Evdavik.Destiny
 		public SchadensverteilungEintrittPoisson(IDistribution s,double lkl)
 		{
 			m_schaden=s;
-			// A lambda at or below 1 is rejected.
-			if (lkl<=1.0)
-				throw new ArgumentException("Poisson-Eintrittswahrscheinlichkeit <=1");
+			// A lambda at or below 0 is rejected; any positive rate, also one below 1, is valid.
+			if (lkl<=0.0)
+				throw new ArgumentException("Poisson-Eintrittswahrscheinlichkeit <=0");
 			m_zufall=new PoissonRandom(lkl);
 		}
 		/// <summary>

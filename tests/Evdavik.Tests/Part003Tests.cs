@@ -41,6 +41,7 @@ namespace Evdavik.Tests
             // Poisson count of single losses of 1 (shared default generator: wide tolerance)
             Assert.InRange(Mean(new SchadensverteilungEintrittPoisson(new Constant(1), 4), 20000), 3.9, 4.1);
             Assert.InRange(Mean(new SchadensverteilungEintrittPoisson(new Constant(1), 1200), 2000), 1196, 1204);
+            Assert.InRange(Mean(new SchadensverteilungEintrittPoisson(new Constant(1), 0.3), 20000), 0.28, 0.32);
         }
 
         // Draw(p) gives the quantile; Constant gives its value
