@@ -357,6 +357,7 @@ namespace Evdavik.Tests
             Assert.Equal(new[] { "name", "wert" }, back.checkedcolumns);
             Assert.Equal("100", back.Filter.content);
             Assert.Null(all.GetItem("andere"));
+            Assert.Empty(new ColumnCollection(StringComparer.InvariantCultureIgnoreCase).ColumnsByName(new[] { "name" }));
         }
     }
 }

@@ -33,8 +33,8 @@ namespace Evdavik.Commands
       {
         ColumnDefinition cd;
         // Keys are trimmed before lookup, and unknown names are skipped silently, so the result
-        // can be shorter than the input.
-        if (Dictionary.TryGetValue(key.Trim(), out cd))
+        // can be shorter than the input. The dictionary is only made by the first Add.
+        if (Dictionary != null && Dictionary.TryGetValue(key.Trim(), out cd))
           yield return cd;
       }
     }
