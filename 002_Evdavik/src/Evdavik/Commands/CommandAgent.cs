@@ -198,7 +198,14 @@ namespace Evdavik.Commands
             }
             public override bool Checked
             {
-                get { return m_item.Pressed; }
+                get
+                {
+                    if (m_item is ToolStripMenuItem)
+                        return ((ToolStripMenuItem)m_item).Checked;
+                    if (m_item is ToolStripButton)
+                        return ((ToolStripButton)m_item).Checked;
+                    return m_item.Pressed;
+                }
                 set
                 {
                     // Only ToolStripMenuItem and ToolStripButton carry a check state; other item
