@@ -111,6 +111,7 @@ namespace PagedFrameC {
       if (disposing && components != null) {
         components.Dispose();
       }
+      Resources.ResourceCultureChanged -= new EmptyEventHandler(TranslateMenu);
       base.Dispose(disposing);
     }
 
