@@ -250,6 +250,7 @@ namespace Evdavik.Commands
                     z.Name = zs.NameBox.Text;
                     m_target.SaveArea(z);
                 }
+                zs.Dispose();
             }
         }
 
@@ -263,6 +264,7 @@ namespace Evdavik.Commands
                 zo.things = m_target.NamedAreas.Names;
                 if (zo.ShowDialog() == DialogResult.OK)
                     m_target.NamedAreas.SortAndDelete(zo.things);
+                zo.Dispose();
             }
         }
 
@@ -300,6 +302,8 @@ namespace Evdavik.Commands
                             // raised to 0.1.
                             m_target.Zoom = Math.Min(m_maxvalue, Math.Max(m_minvalue, value));
                             m_setting = false;
+                            // typed in the drop-down's text box, not the combo box: the combo box takes the new zoom too
+                            OnZoomChanged(this, EventArgs.Empty);
                         }
                     }
                 }
