@@ -139,8 +139,9 @@ namespace Evdavik.Destiny
         /* the Normal CDF */
         public static double pnorm(double x)
         {
-            // Infinite arguments map directly to 0 or 1. NaN is not caught here and falls through
-            // the branches.
+            // Infinite arguments map directly to 0 or 1; NaN is returned as it is.
+            if (double.IsNaN(x))
+                return x;
             if (double.IsInfinity(x))
             {
                 if (x < 0)
@@ -290,7 +291,9 @@ namespace Evdavik.Destiny
         public static double pnorm_checked(double x)
         {
             // Same algorithm as pnorm written as inline Horner polynomials; infinite input trips a
-            // debug assertion first.
+            // debug assertion first, NaN is returned as it is.
+            if (double.IsNaN(x))
+                return x;
             if (double.IsInfinity(x))
             {
                 Debug.Assert(false);
