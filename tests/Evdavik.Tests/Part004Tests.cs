@@ -270,6 +270,11 @@ namespace Evdavik.Tests
                 Assert.Same(c, grid.Rows[0].Cells[0].Value);
                 Assert.Equal(4, c.FixedValue);
                 Assert.Equal(4.0, grid.Rows[1].Cells[0].Value);
+                grid.AllowUserToAddRows = true;
+                grid.CurrentCell = grid.Rows[2].Cells[0];
+                Assert.True(grid.BeginEdit(true));
+                Assert.Equal(0.0, ((CabinetTextGridControl)grid.EditingControl).EditedValue.DoubleValue);
+                grid.CancelEdit();
                 // a click on the cell's drop-down button opens the picker at once, also when the
                 // cell is in edit already (Mono puts it there before the click), and leaves no request
                 foreach (string pick in new[] { "dreieck", "normal" })

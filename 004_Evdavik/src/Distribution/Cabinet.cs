@@ -57,10 +57,11 @@ namespace Evdavik.Distribution
                 CabinetValue = value as Cabinet;
                 DoubleValue = double.NaN;
             }
-            else if (value is double)
+            // An empty cell (a new row's empty string, null or DBNull) starts at zero, as it is shown.
+            else if (value is double || value == null || value is DBNull || value as string == string.Empty)
             {
                 CabinetValue = null;
-                DoubleValue = (double)value;
+                DoubleValue = value is double ? (double)value : 0.0;
             }
             else throw new ArgumentException( "not cabinet or double" );
         }
