@@ -526,16 +526,16 @@ namespace Evdavik.BaseData
             }
         }
         /// <summary>
-        /// Must match the root name XmlSerializer uses, honoring XmlRoot, then XmlType, then the
-        /// serializer's own name (the class name, "ArrayOfX" for a list of X).
+        /// Must match the root name XmlSerializer uses, honoring XmlRoot, then XmlType, each where
+        /// it sets a name, then the serializer's own name (the class name, "ArrayOfX" for a list of X).
         /// </summary>
         static public string XMLTypeName(Type T)
         { // Typename for XML may be overridden
             var attr = T.GetCustomAttributes(typeof(System.Xml.Serialization.XmlRootAttribute), false);
-            if (attr.Length != 0)
+            if (attr.Length != 0 && !string.IsNullOrEmpty((attr[0] as System.Xml.Serialization.XmlRootAttribute).ElementName))
                 return (attr[0] as System.Xml.Serialization.XmlRootAttribute).ElementName;
             attr = T.GetCustomAttributes(typeof(System.Xml.Serialization.XmlTypeAttribute), false);
-            if (attr.Length != 0)
+            if (attr.Length != 0 && !string.IsNullOrEmpty((attr[0] as System.Xml.Serialization.XmlTypeAttribute).TypeName))
                 return (attr[0] as System.Xml.Serialization.XmlTypeAttribute).TypeName;
             return new System.Xml.Serialization.XmlReflectionImporter().ImportTypeMapping(T).ElementName;
         }

@@ -316,6 +316,9 @@ namespace Evdavik.Tests
             }
         }
 
+        [XmlType(Namespace = "urn:x")]
+        public class Plain { public double A; }
+
         [Fact]
         public void E10_DynXmlKeepsAMixedList()
         {
@@ -328,6 +331,8 @@ namespace Evdavik.Tests
             var doc = new XmlDocument();
             doc.LoadXml(sw.ToString());
             Assert.Equal(new[] { "Other", "Fix", "Triangular" }, doc.DocumentElement.ChildNodes.Cast<XmlNode>().Select(x => x.Name));
+            var spec = new UniversalSpec(typeof(Plain));
+            Assert.Equal(2, ((Plain)spec.Load(spec.Save(new Plain() { A = 2 }))).A);
         }
 
         [Fact]

@@ -28,19 +28,19 @@ namespace Evdavik.DynXML
         }
 
         /// <summary>
-        /// Element name comes from XmlType's TypeName first, then XmlRoot's ElementName, else the
-        /// bare class name.
+        /// Element name comes from XmlType's TypeName first, then XmlRoot's ElementName, each where
+        /// set, else the bare class name.
         /// </summary>
         public UniversalSpec( System.Type type )
         {
             this.type = type;
             object[] attribs = type.GetCustomAttributes( typeof( XmlTypeAttribute ), false );
-            if (attribs.Length != 0)
+            if (attribs.Length != 0 && !string.IsNullOrEmpty( ( attribs[0] as XmlTypeAttribute ).TypeName ))
                 this.elementname = ( attribs[0] as XmlTypeAttribute ).TypeName;
             else
             {
                 attribs = type.GetCustomAttributes( typeof( XmlRootAttribute ), false );
-                if (attribs.Length != 0)
+                if (attribs.Length != 0 && !string.IsNullOrEmpty( ( attribs[0] as XmlRootAttribute ).ElementName ))
                     this.elementname = ( attribs[0] as XmlRootAttribute ).ElementName;
                 else
                     this.elementname = type.Name;
