@@ -140,6 +140,8 @@ namespace Evdavik.Tests
                 "<Normal><Name>normal</Name><ew>200</ew><stdabw>0.1</stdabw></Normal><Picked>dreieck</Picked></Cabinet>");
             Assert.Equal(4, ((IllustrateDreieck)back.PickedIllustration).Mod);
             Assert.Equal(0.1, ((IllustrateNormal)back.GetIllustration("normal", false)).DevRelative);
+            back = Load("<Cabinet><Normal><Name>normal</Name><Absolute>true</Absolute><ew>200</ew><stdabw>0.1</stdabw></Normal></Cabinet>");
+            Assert.Equal(20, ((IllustrateNormal)back.GetIllustration("normal", false)).GetDevAbsolute(), 9);
         }
 
         [Fact]

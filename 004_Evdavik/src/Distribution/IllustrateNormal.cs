@@ -150,7 +150,7 @@ namespace Evdavik.Distribution
 				// leaves the spread unchanged.
 				if (value != null && value.Length == 1 && double.TryParse(value[0].InnerText, NumberStyles.Float, NumberFormatInfo.InvariantInfo, out l))
 				{
-					DevRelative = (Absolute ? ew * l : l);
+					if (Absolute) DevAbsolute = ew * l; else DevRelative = l;
 				}
 			}
 		}
