@@ -15,6 +15,7 @@ namespace Evdavik.Distribution
         public EditControl()
         {
             Resources.ResourceCultureChanged += OnCultureChanged;
+            Disposed += delegate { Resources.ResourceCultureChanged -= OnCultureChanged; };
         }
 
         protected virtual void OnCultureChanged()

@@ -19,6 +19,7 @@ namespace Evdavik.Distribution
          InitializeComponent();
          // Lokalisierung
          Resources.ResourceCultureChanged += OnCultureChanged;
+         Disposed += delegate { Resources.ResourceCultureChanged -= OnCultureChanged; };
          // Fills the labels now; the event only covers later culture changes.
          OnCultureChanged();
       }

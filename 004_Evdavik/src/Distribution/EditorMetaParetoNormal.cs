@@ -21,6 +21,7 @@ namespace Evdavik.Distribution
          InitializeComponent();
          // Lokalisierung
          Resources.ResourceCultureChanged += OnCultureChanged;
+         Disposed += delegate { Resources.ResourceCultureChanged -= OnCultureChanged; };
          OnCultureChanged();
       }
 
