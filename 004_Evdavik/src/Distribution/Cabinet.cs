@@ -135,8 +135,8 @@ namespace Evdavik.Distribution
             ctrl.DropImmediatly( m_DropImmediatly );
             m_DropImmediatly = false;
             ctrl.EditedValue = new CabinetOrDouble( Value, rowIndex );
-            // A handler is added each time editing starts and never removed, so it may run several
-            // times per cell change.
+            // Removed first, so a cell edited again keeps a single handler.
+            this.DataGridView.CurrentCellChanged -= new EventHandler( DataGridView_CurrentCellChanged );
             this.DataGridView.CurrentCellChanged += new EventHandler( DataGridView_CurrentCellChanged );
         }
 
@@ -448,10 +448,11 @@ namespace Evdavik.Distribution
         public double SingleValue
         {
             get { return m_singlevalue; }
-            // Writes the field directly, so the old Cabinet's PropertyChanged handler stays
-            // attached and the control is not invalidated.
+            // Writes the field directly after unsubscribing the old Cabinet; the control is not
+            // invalidated.
             set
             {
+                if (m_Cabinet != null) m_Cabinet.PropertyChanged -= new System.ComponentModel.PropertyChangedEventHandler( myCabinet_PropertyChanged );
                 m_Cabinet = null;
                 m_singlevalue = value;
                 _CheckBox.Visible = false;
@@ -511,9 +512,10 @@ namespace Evdavik.Distribution
                 {
                     if (value.PickedFactory != null)
                     {
-                        g.DrawString( "00",
-                            new Font( "Arial", 8.25f ), Brushes.Black,
-                              new PointF( r.Left, r.Top ) );
+                        using (Font f = new Font( "Arial", 8.25f ))
+                            g.DrawString( "00",
+                                f, Brushes.Black,
+                                  new PointF( r.Left, r.Top ) );
                     }
                 }
             }
