@@ -90,10 +90,12 @@ Public Class DetailPanel1
                         GoTo erfolg
                     Else
                         currentcontrol = c
-                        c = Nothing
+                        Continue Do
                     End If
                 End If
             Next
+            ' No child holds the focus (the panel itself has it): no control to ask for help.
+            Exit Do
         Loop
 erfolg:
         If IsNothing(focusedcontrol) Then Exit Sub

@@ -131,6 +131,14 @@ Public Class BasicAppTests
         app.Help.helpfile = "hilfe.chm"
         Assert.True(contents.Enabled)
         app.Help.helpfile = ""
+        ' Help on the focused detail panel with no page shown returns.
+        Using f As New Form, p As New DetailPanel1(Nothing)
+            f.Controls.Add(p)
+            f.Show()
+            p.Focus()
+            Dim hilfe As Reflection.MethodInfo = GetType(DetailPanel1).GetMethod("DetailPanel_HelpRequested", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            Assert.True(Threading.Tasks.Task.Run(Sub() hilfe.Invoke(p, {p, New HelpEventArgs(Point.Empty)})).Wait(5000))
+        End Using
     End Sub
 
     <Fact>
