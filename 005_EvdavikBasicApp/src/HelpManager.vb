@@ -73,6 +73,9 @@ Public Class HelpManager
             End If
         End If
 
+        ' Without a selected node, or from another sender, there is no node to show help for.
+        If node Is Nothing Then Exit Sub
+
         If String.IsNullOrEmpty(page) Then
             ' Only attributes declared directly on the node's class count, because inherit is
             ' False.

@@ -139,6 +139,9 @@ Public Class BasicAppTests
             Dim hilfe As Reflection.MethodInfo = GetType(DetailPanel1).GetMethod("DetailPanel_HelpRequested", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
             Assert.True(Threading.Tasks.Task.Run(Sub() hilfe.Invoke(p, {p, New HelpEventArgs(Point.Empty)})).Wait(5000))
         End Using
+        ' Help with no node selected shows nothing and throws nothing.
+        app.TreeView.SelectedNode = Nothing
+        app.Help.OnTreeViewHelpRequested(app.MW, New HelpEventArgs(Point.Empty))
     End Sub
 
     <Fact>
