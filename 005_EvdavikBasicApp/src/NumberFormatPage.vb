@@ -17,8 +17,6 @@ Public Class NumberFormatPage
             ListBox1.Items.Add(nf.GetLabel(c.name))
         Next
         AddHandler form.ApplyClicked, AddressOf OnApply
-        ListBox1.SelectedIndex = 0 ' Murks: Important to set the first currency as current one
-        ' else we later lose information for that first one
         With Evdavik.GlobalRes.Localized.Strings
 		    Me.Text = .Item("Settings.Numberformats")
 		    Me.LCurrency.Text = .Item("Settings.Currency")
@@ -31,6 +29,9 @@ Public Class NumberFormatPage
 		    ExponentBox.Items.Add(.Item("Number.TExponent"))
             ExponentBox.Items.Add(.Item("Number.MExponent"))
         End With
+        ListBox1.SelectedIndex = 0 ' Murks: Important to set the first currency as current one
+        ' else we later lose information for that first one; after the exponent list is refilled,
+        ' so its choice is not cleared
     End Sub
 
     Protected Sub SetCurreny(ByVal currency As currency)

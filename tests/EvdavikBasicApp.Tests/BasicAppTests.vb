@@ -70,7 +70,7 @@ Public Class BasicAppTests
             CType(fo.Controls.Find("MaximumMRU", True)(0), NumericUpDown).Value = 2
             CType(fo.Controls.Find("HeaderLeft", True)(0), TextBox).Text = "&f"
             Dim nf As New teldarel.common.NumberFormats
-            nf.Add(New teldarel.common.currency)
+            nf.Add(New teldarel.common.currency With {.exponent = 3})
             fo.TabControl1.TabPages.Add(New TabbedControl(New NumberFormatPage(fo, nf)))
             CType(fo.Controls.Find("CurrencyText", True)(0), TextBox).Text = "CHF"
             fo.Show()
@@ -78,6 +78,7 @@ Public Class BasicAppTests
             Assert.Equal(2, app.DocumentHandler.recentfiles.maxfiles)
             Assert.Equal("&f", CType(Evdavik.GlobalRes.My.Settings.Item("Printing"), Evdavik.Render.HeaderFooter).header(0))
             Assert.Equal("CHF", nf.currency.text)
+            Assert.Equal(3, nf.currency.exponent)
         End Using
         app.DocumentHandler.recentfiles.maxfiles = 4
     End Sub
