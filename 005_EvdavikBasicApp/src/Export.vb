@@ -16,11 +16,11 @@ Public Class Export
                     Dim tables As Render.TableRenderInfo() = NavBase.Program.Instance.CurrentNode.GetTables()
                     If tables.Length > 0 Then
                         Dim Info As ExportInfo = Nothing
-                        ' The first table starts the export; its returned info lets later tables
-                        ' append to the same export. Empty tables are skipped.
+                        ' The first table with rows starts the export; the returned info lets later
+                        ' tables append to the same export. Empty tables are skipped.
                         If tables(0).GetTable().rows.Count > 0 Then Info = ExportTable(g, tables(0).GetTable())
                         For i As Integer = 1 To tables.Length - 1
-                            If tables(i).GetTable().rows.Count > 0 Then ExportTable(Info, g, tables(i).GetTable())
+                            If tables(i).GetTable().rows.Count > 0 Then Info = ExportTable(Info, g, tables(i).GetTable())
                         Next
                     End If
                 End If

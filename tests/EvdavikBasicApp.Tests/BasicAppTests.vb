@@ -122,6 +122,15 @@ Public Class BasicAppTests
         Assert.Equal("Jahr", xl.ActiveSheet.Cells(1, 1).Value)
         Assert.Equal(2024, xl.ActiveSheet.Cells(2, 1).Value)
         Assert.Equal(1.5, xl.ActiveSheet.Cells(2, 2).Value)
+        ' A first table without rows leaves the later ones in one export, one below the other.
+        Dim seite As New Evdavik.Render.RenderedForm
+        For Each t As DataTable In {New DataTable, app.CurrentNode.GetTables()(0).GetTable(), app.CurrentNode.GetTables()(0).GetTable()}
+            seite.Controls.Add(New Evdavik.Elements.Table.TableView With {.Table = t})
+        Next
+        app.TreeView.Nodes(0).Nodes.Add(New FormNode("Tabellen", seite))
+        CType(app.TreeView.Nodes(0), FormNode).GotoNode(app.TreeView.Nodes(0).Nodes(1).FullPath)
+        app.Commands("ExcelExport").Handler.Invoke(Nothing, EventArgs.Empty)
+        Assert.Equal("Jahr", Excel.Application.Last.ActiveSheet.Cells(4, 1).Value)
     End Sub
 
     <Fact>
