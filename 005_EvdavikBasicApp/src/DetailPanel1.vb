@@ -142,9 +142,12 @@ erfolg:
         Dim e As New System.Windows.Forms.PaintEventArgs(g, clipRect)
         Me.OnPaintBackground(e)
         Me.OnPaint(e)
-        InvokePaint(Me, e)
+        ' Each child is drawn once at its place, with the controls inside it (heading and page).
         For Each c As Control In Me.Controls
-            InvokePaint(c, e)
+            Using bmp As New Bitmap(Math.Max(1, c.Width), Math.Max(1, c.Height))
+                PrintManager.Zeichne(c, bmp, Point.Empty)
+                g.DrawImage(bmp, c.Location)
+            End Using
         Next
     End Sub
 End Class

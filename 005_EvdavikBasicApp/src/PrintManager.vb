@@ -62,7 +62,7 @@ Public Class PrintManager
     ''' <summary>
     ''' Zeichnet c an p in bmp, samt der untergeordneten Controls: die malt DrawToBitmap unter Mono nicht mit.
     ''' </summary>
-    Private Shared Sub Zeichne(ByVal c As Control, ByVal bmp As Bitmap, ByVal p As Point)
+    Friend Shared Sub Zeichne(ByVal c As Control, ByVal bmp As Bitmap, ByVal p As Point)
         c.DrawToBitmap(bmp, New Rectangle(p, c.Size))
         If Type.GetType("Mono.Runtime") Is Nothing Then Return
         For i As Integer = c.Controls.Count - 1 To 0 Step -1

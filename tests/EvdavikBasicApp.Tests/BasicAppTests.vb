@@ -26,6 +26,11 @@ Public Class BasicAppTests
         Assert.True(app.Navigator.Step(-1))
         Assert.Equal("Start", app.CurrentNode.Text)
         Assert.Same(app.CurrentNode, app.TreeView.SelectedNode)
+        ' The detail panel paints the heading inside its table.
+        Using p As New DetailPanel1(New Label With {.BackColor = Color.Black}), bmp As New Bitmap(146, 146), g As Graphics = Graphics.FromImage(bmp)
+            p.PaintToGraphic(g, New Rectangle(0, 0, 146, 146))
+            Assert.Equal(Color.Black.ToArgb(), bmp.GetPixel(20, 10).ToArgb())
+        End Using
     End Sub
 
     <Fact>
