@@ -103,12 +103,10 @@ erfolg:
         currentcontrol = focusedcontrol
         Dim helpattributes As Object() = New Object() {}
         Do While Not (currentcontrol Is Nothing) And helpattributes.Length = 0 And helpfile = ""
-            ' After this loop, focusedcontrol is the control where the walk stopped, not
-            ' necessarily the one with focus.
-            focusedcontrol = currentcontrol
+            ' focusedcontrol stays the control with focus; the attributes name it.
             helpattributes = currentcontrol.GetType().GetCustomAttributes(GetType(Evdavik.BaseCtrl.HelpAttribute), False)
-            If TypeOf (focusedcontrol) Is IHelpPage Then
-                helpfile = CType(focusedcontrol, IHelpPage)(String.Empty)
+            If TypeOf (currentcontrol) Is IHelpPage Then
+                helpfile = CType(currentcontrol, IHelpPage)(String.Empty)
             End If
             currentcontrol = currentcontrol.Parent
         Loop
