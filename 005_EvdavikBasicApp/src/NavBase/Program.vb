@@ -127,7 +127,7 @@ Namespace Global.NavBase
                 CType(m_mainwindow, PagedFrameC.PagedFrameWindow).Commands = Commands
                 CType(m_mainwindow, PagedFrameC.PagedFrameWindow).Favourites = New HistNav.FavoriteFolder("Lesezeichen")
                 AddHandler m_mainwindow.Load, AddressOf OnMainWindowLoad
-                AddHandler m_mainwindow.Closing, AddressOf OnClosing
+                AddHandler m_mainwindow.FormClosing, AddressOf OnClosing
 
                 AddHandler m_mainwindow.HelpRequested, AddressOf Help.OnTreeViewHelpRequested
             End Set
@@ -135,9 +135,10 @@ Namespace Global.NavBase
 
         ''' <summary>
         ''' With SaveOnExit the document is saved without asking. Otherwise the close is cancelled
-        ''' when CanDiscard returns False.
+        ''' when CanDiscard returns False. On Application.Exit, RequestExit has done so already.
         ''' </summary>
         Protected Shared Sub OnClosing(sender As Object, args As CancelEventArgs)
+            If CType(args, FormClosingEventArgs).CloseReason = CloseReason.ApplicationExitCall Then Return
             If Instance.DocumentHandler.SaveOnExit Then
                 Instance.DocumentHandler.CmdFileSave()
             Else
