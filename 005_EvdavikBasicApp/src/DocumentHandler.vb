@@ -246,6 +246,7 @@ Public Class DocumentHandler
                 If Not OpenReadOnly And Not m.CanWrite Then
                     If Message.Box(String.Format(Localized.Strings.Item("FileOpenReadonly"), filename), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then
                         m.Close(True)
+                        m_MainWindow.EndWaitCursor()
                         Exit Sub
                     End If
                 End If
