@@ -335,6 +335,7 @@ Public Class DocumentHandler
                 If m_stream Is Nothing Then
                     dest = filetype.CreateStream(filename, False, FileMode.Create)
                     If Not dest.CanWrite Then
+                        dest.Close(True)
                         Message.Box("FileSaveFailed")
                         Return False
                     End If
@@ -345,6 +346,7 @@ Public Class DocumentHandler
                     Else
                         dest = filetype.CreateStream(filename, False, FileMode.Create)
                         If Not dest.CanWrite Then
+                            dest.Close(True)
                             Message.Box("FileSaveFailed")
                             Return False
                         End If
