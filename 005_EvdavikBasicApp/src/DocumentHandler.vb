@@ -323,10 +323,10 @@ Public Class DocumentHandler
             Return d = DialogResult.Yes
         End If
         Dim res As Boolean = False
+        Dim s As Stream = Nothing
         Try
             m_MainWindow.BeginWaitCursor()
             If filetype Is Nothing OrElse TypeOf filetype Is GenericFileType Then filetype = FindFileType(filename)
-            Dim s As Stream
             ' Under lockfile a held stream with the same name is reused. For a new name, the
             ' new stream must be writable before the old one is closed, so a failure keeps the
             ' old lock.
@@ -379,6 +379,8 @@ Public Class DocumentHandler
             m_MainWindow.EndWaitCursor()
             m_MainWindow.HideSplash()
             ErrorHandler.ReportError(New IO.IOException(filename, ex))
+            ' Without lockfile the stream opened for writing is closed after a failure as well.
+            If Not lockfile AndAlso s IsNot Nothing Then s.Close()
         Finally
             m_MainWindow.EndWaitCursor()
         End Try
