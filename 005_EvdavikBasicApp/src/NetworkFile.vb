@@ -284,10 +284,11 @@ Public Class EncryptedNetworkFile
         If m_crpt IsNot Nothing Then
             Try
                 m_crpt.FlushFinalBlock()
-            Catch ex As Exception
-
+            Catch ex As Exception When Not m_crpt.CanWrite
+                ' Only a read stream's final block is of no use here; a write error is passed on.
+            Finally
+                m_crpt = Nothing
             End Try
-            m_crpt = Nothing
         End If
         m_base.Close(bPhysical)
     End Sub
