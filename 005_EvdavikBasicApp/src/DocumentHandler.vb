@@ -362,8 +362,6 @@ Public Class DocumentHandler
                 s = dest.Open(True)
             End If
             m_DocumentStreamer.DoFileWrite(m_CurrentDocument.Document, s, filename)
-            ' Marks the document saved before the stream is finished below.
-            OnSuccessfullSave(New FileInfo(filename), filetype)
             If Not Me.lockfile Then
                 s.Close()
                 If BaseStream IsNot Nothing Then BaseStream.Close(True)
@@ -374,6 +372,8 @@ Public Class DocumentHandler
                 BaseStream.CutLength()
                 BaseStream.Close(False)
             End If
+            ' Marks the document saved once the stream is finished, so a failing close leaves it unsaved.
+            OnSuccessfullSave(New FileInfo(filename), filetype)
             res = True
         Catch ex As Exception
             m_MainWindow.EndWaitCursor()
