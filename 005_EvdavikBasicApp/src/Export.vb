@@ -4,11 +4,12 @@ Imports Evdavik.ErrorHandler
 
 Public Class Export
 	Public Shared Sub CmdExcelExport()
+		Dim g As System.Drawing.Graphics = Nothing
 		Try
 			NavBase.Program.Instance.BeginWaitCursor()
 			' Without a current node nothing is exported.
 			If Not NavBase.Program.Instance.CurrentNode Is Nothing Then
-                Dim g As System.Drawing.Graphics = NavBase.Program.MainWindow.CreateGraphics()
+                g = NavBase.Program.MainWindow.CreateGraphics()
                 If NavBase.Program.Instance.CurrentNode.IsTableSelected Then
                     ExportTable(g, NavBase.Program.Instance.CurrentNode.GetSelectedTable())
                 Else
@@ -25,13 +26,13 @@ Public Class Export
                     End If
                 End If
 
-                g.Dispose()
 			End If
 		Catch ex As Exception
 			ReportError(ex)
 		Finally
-            ' Runs on success and error, so the wait cursor is always restored.
+            ' Runs on success and error, so the wait cursor is always restored and the graphics released.
             NavBase.Program.Instance.EndWaitCursor()
+            If g IsNot Nothing Then g.Dispose()
 		End Try
 
 	End Sub
