@@ -36,22 +36,22 @@ Public Class HeaderStrip
 
 
         If Not String.IsNullOrEmpty(Me.AppName) Then
-            Using f As New Font("Verdana", 8.25, FontStyle.Bold)
+            Using f As New Font("Verdana", 8.25, FontStyle.Bold), b As New SolidBrush(m_AppNameForeground)
                 Dim stringSize As SizeF = e.Graphics.MeasureString(Me.AppName, f)
 
                 ' Right-aligned with a 5 pixel margin. For example, a width of 380 and a text
                 ' width of 100 place the text at x 275.
                 e.Graphics.DrawString(Me.AppName, f,
-                New SolidBrush(m_AppNameForeground),
+                b,
                 Me.ClientSize.Width - stringSize.Width - 5,
                               0)
             End Using
         End If
 
 
-        Using f As New Font("Verdana", 10, FontStyle.Bold)
+        Using f As New Font("Verdana", 10, FontStyle.Bold), b As New SolidBrush(m_HeaderForeground)
             e.Graphics.DrawString(m_HeaderText, f,
-                New SolidBrush(m_HeaderForeground),
+                b,
                 16,
                               16)
         End Using
