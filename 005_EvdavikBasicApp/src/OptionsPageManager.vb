@@ -59,6 +59,7 @@ Public Class OptionsPageManager
         Else
             RaiseEvent OptionsCancel()
         End If
+        fo.Dispose()
 
     End Sub
 
@@ -90,6 +91,7 @@ Public Class OptionsPageManager
         Else
             RaiseEvent OptionsCancel()
         End If
+        fo.Dispose()
 
     End Sub
 
