@@ -9,6 +9,8 @@ Partial Class FormStart
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If
+            ' Load attached the culture handler to the global event.
+            If disposing Then RemoveHandler GlobalRes.Resources.ResourceCultureChanged, AddressOf OnResourceCultureChanged
         Finally
             MyBase.Dispose(disposing)
         End Try
