@@ -379,8 +379,14 @@ Public Class DocumentHandler
             m_MainWindow.EndWaitCursor()
             m_MainWindow.HideSplash()
             ErrorHandler.ReportError(New IO.IOException(filename, ex))
-            ' Without lockfile the stream opened for writing is closed after a failure as well.
-            If Not lockfile AndAlso s IsNot Nothing Then s.Close()
+            ' Without lockfile the stream opened for writing is closed after a failure as well; a
+            ' close that fails again (a full disk) has been reported above.
+            If Not lockfile AndAlso s IsNot Nothing Then
+                Try
+                    s.Close()
+                Catch
+                End Try
+            End If
         Finally
             m_MainWindow.EndWaitCursor()
         End Try
