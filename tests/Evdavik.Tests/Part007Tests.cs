@@ -338,13 +338,13 @@ namespace Evdavik.Tests
 
         class Baumansicht : DragDropTreeView
         {
-            public void Ziehe(TreeNode n, TreeNode ziel, int y)
+            public void Ziehe(TreeNode n, TreeNode ziel, int y, DragDropEffects erwartet = DragDropEffects.Move)
             {
                 Point p = PointToScreen(new Point(ziel.Bounds.Left + 5, y));
                 DragEventArgs e = new DragEventArgs(new DataObject("graph.risiko.xml", n), 0, p.X, p.Y, DragDropEffects.Move, DragDropEffects.None);
                 OnDragOver(e);
                 OnDragDrop(e);
-                Assert.Equal(DragDropEffects.Move, e.Effect);
+                Assert.Equal(erwartet, e.Effect);
             }
         }
 
@@ -364,6 +364,9 @@ namespace Evdavik.Tests
                 Assert.Equal(new[] { a, b, c }, tv.Nodes.Cast<object>());
                 tv.Ziehe(a, b, b.Bounds.Top + b.Bounds.Height / 2);
                 Assert.Same(b, a.Parent);
+                Assert.Equal(new[] { b, c }, tv.Nodes.Cast<object>());
+                // a node dropped on its own edge stays where it is
+                tv.Ziehe(c, c, c.Bounds.Top + 1, DragDropEffects.None);
                 Assert.Equal(new[] { b, c }, tv.Nodes.Cast<object>());
             }
         }
