@@ -322,7 +322,7 @@ namespace Evdavik.Tests
         }
 
         // E16
-        class Baumknoten : TreeNode, IDragData, IDropTargetSibling, IDropTarget
+        class Baumknoten : TreeNode, IDragData, IDropTargetSibling, IDropTarget, IDragSource
         {
             public Baumknoten(string t) : base(t) { }
             public Color DTBackColor { get; set; }
@@ -334,6 +334,9 @@ namespace Evdavik.Tests
             public void DropInside(DropData d) { ((TreeNode)d.element).Remove(); d.SourceDeleted = true; Nodes.Add((TreeNode)d.element); }
             public void ParentInsertChildAfter(DropData d) { }
             public void ParentInsertChildBefore(DropData d) { }
+            public IDataObject CreateDragData() { return null; }
+            public void DeleteSource() { Remove(); }
+            public DragDropEffects GetAllowedEffects() { return DragDropEffects.Move; }
         }
 
         class Baumansicht : DragDropTreeView
@@ -368,6 +371,16 @@ namespace Evdavik.Tests
                 // a node dropped on its own edge stays where it is
                 tv.Ziehe(c, c, c.Bounds.Top + 1, DragDropEffects.None);
                 Assert.Equal(new[] { b, c }, tv.Nodes.Cast<object>());
+                // a node taken into another tree leaves the first tree no source to delete after the drag
+                Baumansicht tv2 = new Baumansicht { Dock = DockStyle.Left };
+                f.Controls.Add(tv2);
+                Baumknoten d = new Baumknoten("d");
+                tv2.Nodes.Add(d);
+                FieldInfo quelle = typeof(DragDropTreeView).GetField("m_dragsource", BindingFlags.NonPublic | BindingFlags.Instance | BindingFlags.Static);
+                quelle.SetValue(tv, c);
+                tv2.Ziehe(c, d, d.Bounds.Top + d.Bounds.Height / 2);
+                Assert.Same(d, c.Parent);
+                Assert.Null(quelle.GetValue(tv));
             }
         }
     }

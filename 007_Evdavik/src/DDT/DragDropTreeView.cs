@@ -16,7 +16,8 @@ namespace DDT
         protected enum dropaction { none = 0, before = 1, inside = 2, after = 3 }
         protected dropaction m___dropaction;
         protected IDragDropNode m___droptarget;
-        protected IDragSource m_dragsource;
+        // One drag at a time: the source is shared, so a drop into another tree clears it as well.
+        protected static IDragSource m_dragsource;
 
         public DragDropTreeView()
             : base()
@@ -78,8 +79,8 @@ namespace DDT
                         ((IDropTargetSibling)this.DropTarget).DragDropParent().ParentInsertChildAfter(drop);
                     }
                     // Once the element has been detached here, clearing the source keeps
-                    // OnItemDrag from calling DeleteSource on a node already taken out of its old
-                    // place.
+                    // OnItemDrag, in whichever tree the drag began, from calling DeleteSource on a
+                    // node already taken out of its old place.
                     if (drop.SourceDeleted)
                     {
                         m_dragsource = null;
