@@ -324,6 +324,7 @@ namespace Evdavik.Tests
         // E16
         class Baumknoten : TreeNode, IDragData, IDropTargetSibling, IDropTarget, IDragSource
         {
+            public Baumknoten() { }
             public Baumknoten(string t) : base(t) { }
             public Color DTBackColor { get; set; }
             public Rectangle DTBounds { get { return Bounds; } }
@@ -371,6 +372,10 @@ namespace Evdavik.Tests
                 // a node dropped on its own edge stays where it is
                 tv.Ziehe(c, c, c.Bounds.Top + 1, DragDropEffects.None);
                 Assert.Equal(new[] { b, c }, tv.Nodes.Cast<object>());
+                // a copy leaves the node and inserts its clone
+                tv.ParentInsertChildAfter(new DropData(c, DragDropEffects.Copy, b));
+                Assert.Equal(new[] { "b", "c", "c" }, tv.Nodes.Cast<TreeNode>().Select(n => n.Text));
+                Assert.Same(c, tv.Nodes[2]);
                 // a node taken into another tree leaves the first tree no source to delete after the drag
                 Baumansicht tv2 = new Baumansicht { Dock = DockStyle.Left };
                 f.Controls.Add(tv2);

@@ -205,13 +205,16 @@ namespace DDT
         }
         /// <summary>
         /// Detaches the dragged node from wherever it sits, from its parent node or from the tree
-        /// root, and marks the source as gone so it is not deleted a second time.
+        /// root, and marks the source as gone so it is not deleted a second time. A copy leaves the
+        /// node in place and hands on a clone of it instead.
         /// </summary>
         protected void PrepareMove(DropData drop)
         {
             TreeNode element = ((TreeNode)drop.element);
+            if (drop.dragdropeffect == DragDropEffects.Copy && element != null)
+                drop.element = (IDragData)element.Clone();
             // If the element was already detached, it is not removed again.
-            if (!drop.SourceDeleted && element != null)
+            else if (!drop.SourceDeleted && element != null)
             {
                 if ((element.Parent != null))
                 {
