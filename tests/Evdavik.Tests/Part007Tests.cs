@@ -185,6 +185,11 @@ namespace Evdavik.Tests
             Assert.Null(kind.Style[farbe]);
             Assert.Equal("gelb", box.Text);
             Assert.True(box.Font.Italic);
+            // a value set nowhere shows an empty box, which is left without storing anything
+            Style leer = new Style("Leer");
+            styler.SetStyle(new StyleData(kind.Style, leer));
+            Reflect.Call(box, "OnValidating", new CancelEventArgs());
+            Assert.Null(kind.Style[leer]);
 
             // a combo's red corner opens the same menu on MouseUp (Mono's ComboBox raises no MouseClick)
             StyledComboBox combo = new StyledComboBox();

@@ -94,8 +94,8 @@ namespace Evdavik.Styles
         protected override void GetData(ref bool Cancel)
         {
             // Only a changed text is stored, so tabbing through a box does not turn an inherited
-            // value into an override.
-            if (m_data.Value.ToString() != m_owner.Text)
+            // value into an override; a null value counts as the empty text SetData shows.
+            if (Convert.ToString(m_data.Value) != m_owner.Text)
             {
                 m_data.Value = m_owner.Text;
                 UpdateFont();
