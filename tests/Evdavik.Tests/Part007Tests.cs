@@ -199,6 +199,14 @@ namespace Evdavik.Tests
             InMenu(combo, () => Reflect.Call(combo, "OnMouseUp", new MouseEventArgs(MouseButtons.Left, 1, combo.Width - 20, 2, 0)), Keys.Down, Keys.Return);
             Assert.Null(kind.Style[farbe]);
             Assert.Equal("gelb", combo.SelectedItem);
+            // an inherited number equal to the selected item stays inherited when the combo validates
+            Style zahl = new Style("Zahl");
+            wurzel.Style[zahl] = 2;
+            StyledComboBox zahlen = new StyledComboBox();
+            zahlen.Items.AddRange(new object[] { 1, 2 });
+            new ComboBoxStyler(zahlen).SetStyle(new StyleData(kind.Style, zahl));
+            Reflect.Call(zahlen, "OnValidating", new CancelEventArgs());
+            Assert.Null(kind.Style[zahl]);
         }
 
         [Fact]

@@ -78,8 +78,8 @@ namespace Evdavik.Styles
         }
         protected override void GetData(ref bool Cancel)
         {
-            // Reference comparison: an equal but different boxed object still counts as a change.
-            if ((m_data.Value) != (m_owner as StyledComboBox).SelectedItem)
+            // Value comparison: an equal but different boxed object is no change.
+            if (!Equals(m_data.Value, (m_owner as StyledComboBox).SelectedItem))
             {
                 m_data.Value = (m_owner as StyledComboBox).SelectedItem;
                 UpdateFont();
