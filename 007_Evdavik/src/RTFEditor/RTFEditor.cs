@@ -106,7 +106,8 @@ namespace RTFEditor
             // With mixed fonts the style falls back to Regular.
             FontStyle style = TextBox.SelectionFont != null ? TextBox.SelectionFont.Style : FontStyle.Regular;
             string name = m_FontName.Text;
-            float size = float.Parse(m_FontSize.Text);
+            // Superscript and subscript text stays 4 points below the size the combo shows.
+            float size = float.Parse(m_FontSize.Text) - (TextBox.SelectionCharOffset != 0 ? 4 : 0);
             TextBox.SelectionFont = new Font(name, size, style);
             TextBox.Focus();
         }
