@@ -279,6 +279,9 @@ namespace Evdavik.Tests
                 g.DrawToBitmap(bmp, new Rectangle(0, 0, 200, 100));
                 Color c = bmp.GetPixel(g.RowHeadersWidth + 60, g.ColumnHeadersHeight + 3);
                 Assert.True(c.B > c.R + 50);
+                // a data row paints its cells' background
+                Rectangle zelle = g.GetCellDisplayRectangle(1, 2, false);
+                Assert.Equal(g.DefaultCellStyle.BackColor.ToArgb(), bmp.GetPixel(zelle.Right - 3, zelle.Top + 3).ToArgb());
             }
         }
 

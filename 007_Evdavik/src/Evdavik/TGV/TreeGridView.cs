@@ -276,9 +276,9 @@ namespace Evdavik.TGV {
 
         protected override void OnRowPrePaint(DataGridViewRowPrePaintEventArgs e) {
             base.OnRowPrePaint(e);
-            // The background is not painted here, so the group row's own fill in OnRowPostPaint is
-            // what shows.
-            e.PaintParts &= ~DataGridViewPaintParts.Background;
+            // A group row's background is not painted here, so its own fill in OnRowPostPaint is
+            // what shows; data rows paint theirs.
+            if (IsGroupTitleRow(e.RowIndex)) e.PaintParts &= ~DataGridViewPaintParts.Background;
         }
 
         protected override void Dispose(bool disposing) {
