@@ -38,6 +38,11 @@ namespace Evdavik.Tests
                 c.DrawToBitmap(bmp, new Rectangle(0, 0, 50, 50));
                 Assert.Equal(Color.Red.ToArgb(), bmp.GetPixel(25, 25).ToArgb());
             }
+            // a disposed control no longer hangs on the static background event
+            BaseControl weg = new BaseControl();
+            weg.Dispose();
+            Delegate ev = (Delegate)typeof(BaseControl).GetField("DefaultBackgroundChanged", BindingFlags.NonPublic | BindingFlags.Static).GetValue(null);
+            Assert.True(ev == null || Array.TrueForAll(ev.GetInvocationList(), d => d.Target != weg));
         }
 
         [Fact]

@@ -10,6 +10,7 @@ namespace Evdavik.BaseCtrl
             {
                 components.Dispose();
             }
+            DefaultBackgroundChanged -= OnDefaultBackgroundChanged;
             base.Dispose(disposing);
         }
 

@@ -82,8 +82,8 @@ namespace Evdavik.BaseCtrl
 	            BackgroundImage = defaultbackground;
             }
 
-            // The static event keeps a reference to every instance, so each one repaints whenever
-            // the background image or gradient colours change.
+            // The static event keeps a reference to every instance until it is disposed, so each
+            // one repaints whenever the background image or gradient colours change.
             DefaultBackgroundChanged += OnDefaultBackgroundChanged;
         }
 
