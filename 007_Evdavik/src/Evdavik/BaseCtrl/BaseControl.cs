@@ -142,13 +142,12 @@ namespace Evdavik.BaseCtrl
                     // The 100x400 brush is anchored at AutoScrollPosition so the gradient moves
                     // with scrolled content. TileFlipXY mirrors each 400-pixel band, so the
                     // colours run from-to-from without a hard edge.
-                    Brush b = new System.Drawing.Drawing2D.LinearGradientBrush(new Rectangle(AutoScrollPosition.X, AutoScrollPosition.Y, 100, 400),
+                    using (Brush b = new System.Drawing.Drawing2D.LinearGradientBrush(new Rectangle(AutoScrollPosition.X, AutoScrollPosition.Y, 100, 400),
                         color1, color2, LinearGradientMode.Vertical)
                     {
                         GammaCorrection = true,
                         WrapMode = System.Drawing.Drawing2D.WrapMode.TileFlipXY
-                    };
-
+                    })
                     pevent.Graphics.FillRectangle(b, pevent.ClipRectangle);
                 }
 
