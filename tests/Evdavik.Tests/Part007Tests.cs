@@ -229,6 +229,10 @@ namespace Evdavik.Tests
             cb.Checked = true;
             Reflect.Call(cb, "OnValidating", new CancelEventArgs());
             Assert.Equal(true, kind.Style[an]);
+            // a click on the marker of an inherited value opens the menu and leaves the box as it was
+            kind.Style[an] = null;
+            InMenu(cb, () => { Reflect.Call(cb, "OnClick", EventArgs.Empty); Reflect.Call(cb, "OnMouseClick", new MouseEventArgs(MouseButtons.Left, 1, cb.Width - 2, 1, 0)); }, Keys.Escape);
+            Assert.False(cb.Checked);
 
             RadioCollection<int> rc = new RadioCollection<int>();
             RadioButton r1 = new RadioButton(), r2 = new RadioButton();
@@ -251,6 +255,13 @@ namespace Evdavik.Tests
             Assert.Equal(0.25f, kind.Style[wert]);
             Reflect.Call(tb, "OnValidating", new CancelEventArgs());
             Assert.Equal("25", tb.Text);
+            // the single box stores a float, which the next validation reads again
+            StyledTextBox sb = new StyledTextBox();
+            new SingleStyler(sb).SetStyle(new StyleData(kind.Style, wert));
+            sb.Text = "3";
+            Reflect.Call(sb, "OnValidating", new CancelEventArgs());
+            Reflect.Call(sb, "OnValidating", new CancelEventArgs());
+            Assert.Equal(3f, kind.Style[wert]);
         }
 
         // E13
