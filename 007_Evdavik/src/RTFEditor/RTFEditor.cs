@@ -352,7 +352,8 @@ namespace RTFEditor
             // colour and overwrites the previous one.
             Image bm = btn.Image;
             Graphics gr = Graphics.FromImage(bm);
-            gr.FillRectangle(new SolidBrush(newColor), 0, 12, 16, 4);
+            using (SolidBrush b = new SolidBrush(newColor))
+                gr.FillRectangle(b, 0, 12, 16, 4);
             gr.Dispose();
             btn.Image = bm;
             btn.Invalidate();
@@ -364,8 +365,7 @@ namespace RTFEditor
         /// </summary>
         private void m_ForeColor_DropDownOpening(object sender, EventArgs e)
         {
-            ColorDialog cd = new ColorDialog();
-            
+            using (ColorDialog cd = new ColorDialog())
             if (cd.ShowDialog() == DialogResult.OK)
             {
                 StandardTextColor = cd.Color;
@@ -375,8 +375,7 @@ namespace RTFEditor
 
         private void m_BackColor_DropDownOpening(object sender, EventArgs e)
         {
-            ColorDialog cd = new ColorDialog();
-            
+            using (ColorDialog cd = new ColorDialog())
             if (cd.ShowDialog() == DialogResult.OK)
             {
                 StandardBackColor = cd.Color;
