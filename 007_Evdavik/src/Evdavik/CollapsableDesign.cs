@@ -151,9 +151,7 @@ namespace Evdavik
 			FrameRect.Y += c.HeaderRectangle.Height;
 			FrameRect.Width -= 1;
 			FrameRect.Height -= c.HeaderRectangle.Height;
-			// This path is not disposed here, unlike the header path.
-			GraphicsPath p = rr.Path(FrameRect);
-			
+			using (GraphicsPath p = rr.Path(FrameRect))
 			using (Pen p1 = new Pen(Color.FromArgb(64, Color.Blue)))
 			{
 				e.Graphics.DrawPath( p1, p );

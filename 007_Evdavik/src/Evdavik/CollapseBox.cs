@@ -157,7 +157,9 @@ namespace Evdavik
                 else
                     SF.FormatFlags |= StringFormatFlags.NoWrap;
 
-                e.Graphics.DrawString(Text, new Font("Arial", 8.25f), Brushes.White, new RectangleF(CollapseIconRectangle.Right + 3, HeaderRectangle.Top, HeaderRectangle.Width, HeaderRectangle.Height), SF);
+                using (Font f = new Font("Arial", 8.25f))
+                    e.Graphics.DrawString(Text, f, Brushes.White, new RectangleF(CollapseIconRectangle.Right + 3, HeaderRectangle.Top, HeaderRectangle.Width, HeaderRectangle.Height), SF);
+                SF.Dispose();
             }
         }
 
