@@ -29,9 +29,11 @@ namespace Evdavik.Styles
                 list.Add(new Point(m_owner.Width - 7 - 0, 0));
                 list.Add(new Point(m_owner.Width, 0));
                 list.Add(new Point(m_owner.Width, 7));
-                System.Drawing.Drawing2D.GraphicsPath path = new System.Drawing.Drawing2D.GraphicsPath();
-                path.AddPolygon(list.ToArray());
-                return new Region(path);
+                using (System.Drawing.Drawing2D.GraphicsPath path = new System.Drawing.Drawing2D.GraphicsPath())
+                {
+                    path.AddPolygon(list.ToArray());
+                    return new Region(path);
+                }
             }
         }
 
@@ -60,7 +62,8 @@ namespace Evdavik.Styles
 
         protected override void OnMouseClick(object sender, MouseEventArgs e)
         {
-            if (InfoRegion.IsVisible(e.Location))
+            using (Region r = InfoRegion)
+            if (r.IsVisible(e.Location))
             {
                 (m_owner as CheckBox).Checked = !(m_owner as CheckBox).Checked;
                 ContextMenu m = MyContextMenu;

@@ -188,7 +188,8 @@ namespace Evdavik.Styles
         /// </summary>
         protected void OnMouseMove(object sender, System.Windows.Forms.MouseEventArgs e)
         {
-            if (InfoRegion.IsVisible(e.Location))
+            using (Region r = InfoRegion)
+            if (r.IsVisible(e.Location))
                 m_owner.Cursor = Cursors.Arrow;
             else
                 m_owner.Cursor = DefaultCursor;
@@ -202,7 +203,8 @@ namespace Evdavik.Styles
         {
             // Draws the triangle over the finished text box; it is called from InternalPaint after
             // the base paint.
-            e.Graphics.FillRegion(Brushes.Red, InfoRegion);
+            using (Region r = InfoRegion)
+                e.Graphics.FillRegion(Brushes.Red, r);
         }
 
     }

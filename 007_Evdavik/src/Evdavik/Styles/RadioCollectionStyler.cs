@@ -38,12 +38,14 @@ namespace Evdavik.Styles
             // Only the first button draws the marker, and Buttons.First() throws on an empty
             // collection.
             if (sender.Equals(m_owner.Buttons.First()))
-                e.Graphics.FillRegion(Brushes.Red, InfoRegion);
+                using (Region r = InfoRegion)
+                    e.Graphics.FillRegion(Brushes.Red, r);
         }
 
         void button_MouseClick(object sender, MouseEventArgs e)
         {
-            if (InfoRegion.IsVisible(e.Location))
+            using (Region r = InfoRegion)
+            if (r.IsVisible(e.Location))
             {
                 // Mono's RadioButton toggles itself on a click even with AutoCheck off, so the
                 // buttons are set back to the shown value.
@@ -69,9 +71,11 @@ namespace Evdavik.Styles
                 list.Add(new Point(m_owner.Buttons.First().Width - 7 - 0, 0));
                 list.Add(new Point(m_owner.Buttons.First().Width, 0));
                 list.Add(new Point(m_owner.Buttons.First().Width, 7));
-                System.Drawing.Drawing2D.GraphicsPath path = new System.Drawing.Drawing2D.GraphicsPath();
-                path.AddPolygon(list.ToArray());
-                return new Region(path);
+                using (System.Drawing.Drawing2D.GraphicsPath path = new System.Drawing.Drawing2D.GraphicsPath())
+                {
+                    path.AddPolygon(list.ToArray());
+                    return new Region(path);
+                }
             }
         }
 

@@ -58,10 +58,12 @@ namespace Evdavik.Styles
                     points.Add(new System.Drawing.Point(m_owner.Width, 0));
                     points.Add(new System.Drawing.Point(m_owner.Width, 10));
                 }
-                System.Drawing.Drawing2D.GraphicsPath gp = new System.Drawing.Drawing2D.GraphicsPath();
-                gp.AddPolygon(points.ToArray());
+                using (System.Drawing.Drawing2D.GraphicsPath gp = new System.Drawing.Drawing2D.GraphicsPath())
+                {
+                    gp.AddPolygon(points.ToArray());
 
-                return new Region(gp);
+                    return new Region(gp);
+                }
             }
         }
 
@@ -79,7 +81,8 @@ namespace Evdavik.Styles
 
         protected override void OnMouseClick(object sender, System.Windows.Forms.MouseEventArgs e)
         {
-            if (InfoRegion.IsVisible(e.Location))
+            using (Region r = InfoRegion)
+            if (r.IsVisible(e.Location))
                 MyContextMenu.Show(m_owner, MenuLocation);
         }
         protected override void SetData(object value)
