@@ -113,8 +113,9 @@ namespace DDT
             Point TargetPoint = this.PointToClient(new Point(drgevent.X, drgevent.Y));
             TreeNode TargetNode = this.GetNodeAt(TargetPoint);
             // The dragged node is no target for itself nor for any node of its own subtree.
+            IDragData dragged = FromDragData(drgevent.Data);
             for (TreeNode n = TargetNode; n != null; n = n.Parent)
-                if (n == drgevent.Data.GetData("graph.risiko.xml")) TargetNode = null;
+                if ((object)n == dragged) TargetNode = null;
             // The previous target is cleared on each move first, so a stale highlight never
             // survives when the pointer leaves a node or lands on one that refuses the data.
             this.SetDropTarget(null, DragDropTreeView.dropaction.none);
