@@ -491,9 +491,10 @@ namespace Evdavik.BaseData
                 if (ElementType.IsArray)
                     throw new InvalidOperationException("unsupported type for deserialization");
                 var xmlser = new System.Xml.Serialization.XmlSerializer(ElementType);
-                // Rewraps the inner XML in the root name the serializer expects, undoing
-                // ObjectToXML dropping it.
-                var strrd = new StringReader(string.Format("<?xml version=\"1.0\" encoding=\"utf-8\"?><{0}>{1}</{0}>", XMLTypeName(ElementType), xml));
+                // Rewraps the inner XML in the root name and namespace the serializer expects,
+                // undoing ObjectToXML dropping it.
+                var strrd = new StringReader(string.Format("<?xml version=\"1.0\" encoding=\"utf-8\"?><{0} xmlns=\"{2}\">{1}</{0}>", XMLTypeName(ElementType), xml,
+                    new System.Xml.Serialization.XmlReflectionImporter().ImportTypeMapping(ElementType).Namespace));
                 var readr = new XmlTextReader(strrd);
                 return xmlser.Deserialize(readr);
             }

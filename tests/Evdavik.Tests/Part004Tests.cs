@@ -277,6 +277,16 @@ namespace Evdavik.Tests
                 Assert.True(grid.BeginEdit(true));
                 Assert.Equal(0.0, ((CabinetTextGridControl)grid.EditingControl).EditedValue.DoubleValue);
                 grid.CancelEdit();
+                // a null or DBNull value is shown and edited as zero, like the new row's empty one
+                foreach (object leer in new object[] { null, DBNull.Value })
+                {
+                    grid.Rows[1].Cells[0].Value = leer;
+                    Assert.Equal(new currency().format(0.0), grid.Rows[1].Cells[0].FormattedValue);
+                    grid.CurrentCell = grid.Rows[1].Cells[0];
+                    Assert.True(grid.BeginEdit(true));
+                    Assert.Equal(0.0, ((CabinetTextGridControl)grid.EditingControl).EditedValue.DoubleValue);
+                    grid.CancelEdit();
+                }
                 // a click on the cell's drop-down button opens the picker at once, also when the
                 // cell is in edit already (Mono puts it there before the click), and leaves no request
                 foreach (string pick in new[] { "dreieck", "normal" })
@@ -321,6 +331,9 @@ namespace Evdavik.Tests
         [XmlType(Namespace = "urn:x")]
         public class Plain { public double A; }
 
+        [XmlRoot(Namespace = "urn:x")]
+        public class PlainRoot { public double A; }
+
         [Fact]
         public void E10_DynXmlKeepsAMixedList()
         {
@@ -335,6 +348,8 @@ namespace Evdavik.Tests
             Assert.Equal(new[] { "Other", "Fix", "Triangular" }, doc.DocumentElement.ChildNodes.Cast<XmlNode>().Select(x => x.Name));
             var spec = new UniversalSpec(typeof(Plain));
             Assert.Equal(2, ((Plain)spec.Load(spec.Save(new Plain() { A = 2 }))).A);
+            var root = new UniversalSpec(typeof(PlainRoot));
+            Assert.Equal(3, ((PlainRoot)root.Load(root.Save(new PlainRoot() { A = 3 }))).A);
         }
 
         [Fact]

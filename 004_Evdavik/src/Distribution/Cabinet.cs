@@ -95,7 +95,7 @@ namespace Evdavik.Distribution
 
         /// <summary>
         /// Only the "currency" format is handled here; once it exists, any value other than a
-        /// double, a Cabinet or an empty string throws.
+        /// double, a Cabinet, an empty string, null or DBNull throws.
         /// </summary>
         protected override object GetFormattedValue( object value, int rowIndex, ref DataGridViewCellStyle cellStyle,
             TypeConverter valueTypeConverter, TypeConverter formattedValueTypeConverter, DataGridViewDataErrorContexts context )
@@ -106,8 +106,8 @@ namespace Evdavik.Distribution
                 {
                     currency format = m_nfc["currency"];
                     // The empty string is what DefaultNewRowValue gives, so a new row shows as
-                    // zero.
-                    if (value == string.Empty) value = 0.0;
+                    // zero; so does a null or DBNull value.
+                    if (value == null || value is DBNull || value as string == string.Empty) value = 0.0;
                     if (value is double)
                         return format.format((double)value);
                     if (value is Cabinet)
