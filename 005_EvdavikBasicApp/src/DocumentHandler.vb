@@ -324,6 +324,7 @@ Public Class DocumentHandler
         End If
         Dim res As Boolean = False
         Dim s As Stream = Nothing
+        Dim dest As IBaseStream = Nothing
         Try
             m_MainWindow.BeginWaitCursor()
             If filetype Is Nothing OrElse TypeOf filetype Is GenericFileType Then filetype = FindFileType(filename)
@@ -331,7 +332,6 @@ Public Class DocumentHandler
             ' new stream must be writable before the old one is closed, so a failure keeps the
             ' old lock.
             If lockfile Then
-                Dim dest As IBaseStream
                 If m_stream Is Nothing Then
                     dest = filetype.CreateStream(filename, False, FileMode.Create)
                     If Not dest.CanWrite Then
@@ -357,7 +357,6 @@ Public Class DocumentHandler
                 If Not m_stream.CanSave Then Return False
                 s = m_stream.Open(True)
             Else
-                Dim dest As IBaseStream
                 dest = filetype.CreateStream(filename, False, FileMode.Create)
                 s = dest.Open(True)
             End If
@@ -380,10 +379,17 @@ Public Class DocumentHandler
             m_MainWindow.HideSplash()
             ErrorHandler.ReportError(New IO.IOException(filename, ex))
             ' Without lockfile the stream opened for writing is closed after a failure as well; a
-            ' close that fails again (a full disk) has been reported above.
+            ' close that fails again (a full disk) has been reported above. Such a close (an
+            ' encrypted stream's final block) may leave the file open, so the file is closed too.
             If Not lockfile AndAlso s IsNot Nothing Then
                 Try
                     s.Close()
+                Catch
+                End Try
+            End If
+            If Not lockfile AndAlso dest IsNot Nothing Then
+                Try
+                    dest.Close(True)
                 Catch
                 End Try
             End If

@@ -11,6 +11,8 @@ Partial Public Class PrintHeaderPage : Inherits System.Windows.Forms.UserControl
             If Not (components Is Nothing) Then
                 components.Dispose()
             End If
+            ' OnLoad attached the culture handler to the global event.
+            RemoveHandler GlobalRes.Resources.ResourceCultureChanged, AddressOf OnCultureChanged
         End If
         MyBase.Dispose(disposing)
     End Sub

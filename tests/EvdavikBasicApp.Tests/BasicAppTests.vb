@@ -47,7 +47,38 @@ Public Class BasicAppTests
         app.DocumentHandler.DoFileOpen(file, False, Nothing)
         Assert.Equal("Müller & Co", app.CurrentDocument("Name"))
         Assert.Equal(file, app.DocumentHandler.recentfiles.MostRecent())
+        ' A save that fails on a full disk is reported and still closes the file.
+        Dim voll As New VolleDatei
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               Dim box As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f IsNot app.MW AndAlso f.Visible)
+                               If box IsNot Nothing Then t.Stop() : box.Close()
+                           End Sub
+        t.Start()
+        Assert.False(app.DocumentHandler.DoFileSave(Temp(".tsx"), voll))
+        t.Stop()
+        Assert.False(voll.Platte.CanWrite)
     End Sub
+
+    ''' <summary>An encrypted file type on a disk that takes only its 8 header bytes.</summary>
+    Private Class VolleDatei
+        Inherits FileType
+        Public ReadOnly Platte As New VollePlatte
+        Public Sub New()
+            MyBase.New("Voll", ".tsx", False)
+        End Sub
+        Public Overrides Function CreateStream(Filename As String, OpenReadOnly As Boolean, mode As FileMode) As IBaseStream
+            Return New EncryptedNetworkFile(New MemoryFile(Platte))
+        End Function
+    End Class
+
+    Private Class VollePlatte
+        Inherits MemoryStream
+        Public Overrides Sub Write(buffer() As Byte, offset As Integer, count As Integer)
+            If Position + count > 8 Then Throw New IOException("Kein Platz")
+            MyBase.Write(buffer, offset, count)
+        End Sub
+    End Class
 
     <Fact>
     Public Sub B3_AllFourFileTypesReadBackWhatTheyWrote()
@@ -70,6 +101,7 @@ Public Class BasicAppTests
 
     <Fact>
     Public Sub B4_OptionsDialogAppliesItsPages()
+        Dim firma As Label
         Using fo As New FormOptions
             app.OptionsPageManager.OnAddOptions(fo.TabControl1, fo)
             CType(fo.Controls.Find("MaximumMRU", True)(0), NumericUpDown).Value = 2
@@ -79,12 +111,19 @@ Public Class BasicAppTests
             fo.TabControl1.TabPages.Add(New TabbedControl(New NumberFormatPage(fo, nf)))
             CType(fo.Controls.Find("CurrencyText", True)(0), TextBox).Text = "CHF"
             fo.Show()
+            fo.TabControl1.SelectedIndex = 1
+            Application.DoEvents()
+            firma = CType(fo.Controls.Find("Company", True)(0), Label)
             fo.ApplyButton.PerformClick()
             Assert.Equal(2, app.DocumentHandler.recentfiles.maxfiles)
             Assert.Equal("&f", CType(Evdavik.GlobalRes.My.Settings.Item("Printing"), Evdavik.Render.HeaderFooter).header(0))
             Assert.Equal("CHF", nf.currency.text)
             Assert.Equal(3, nf.currency.exponent)
         End Using
+        ' The closed dialog's print page no longer follows culture changes.
+        firma.Text = ""
+        Evdavik.GlobalRes.Resources.Culture = Evdavik.GlobalRes.Resources.Culture
+        Assert.Equal("", firma.Text)
         app.DocumentHandler.recentfiles.maxfiles = 4
     End Sub
 
