@@ -57,13 +57,21 @@ namespace Evdavik.Distribution
                 CabinetValue = value as Cabinet;
                 DoubleValue = double.NaN;
             }
-            // An empty cell (a new row's empty string, null or DBNull) starts at zero, as it is shown.
-            else if (value is double || value == null || value is DBNull || value as string == string.Empty)
+            // An empty cell starts at zero, as it is shown.
+            else if (value is double || IsEmpty( value ))
             {
                 CabinetValue = null;
                 DoubleValue = value is double ? (double)value : 0.0;
             }
             else throw new ArgumentException( "not cabinet or double" );
+        }
+
+        /// <summary>
+        /// An empty cell: a new row's empty string, null or DBNull; it is shown and edited as zero.
+        /// </summary>
+        public static bool IsEmpty( object value )
+        {
+            return value == null || value is DBNull || value as string == string.Empty;
         }
     }
 
@@ -107,7 +115,7 @@ namespace Evdavik.Distribution
                     currency format = m_nfc["currency"];
                     // The empty string is what DefaultNewRowValue gives, so a new row shows as
                     // zero; so does a null or DBNull value.
-                    if (value == null || value is DBNull || value as string == string.Empty) value = 0.0;
+                    if (CabinetOrDouble.IsEmpty( value )) value = 0.0;
                     if (value is double)
                         return format.format((double)value);
                     if (value is Cabinet)
