@@ -126,20 +126,20 @@ namespace Evdavik.BaseData
 				//copy readingmemberlist for unknown extensions
 				if (readingmemberlist!=null)
 				{
-					bool copy;
+					bool known;
 					foreach (ExtensionMember em in readingmemberlist)
 					{
 						// Read entries whose xmlname matches a current spec (ignoring case) are
 						// dropped, because the spec is rewritten below with current library data.
-						copy = false;
+						known = false;
 						foreach (MemberSpecification spec in specs)
 							if (string.Compare(spec.ExternalName,em.xmlname,true)==0)
 						{
-							copy = true;
+							known = true;
 							break;
 						}
 						
-						if (!copy) r.Add(em);
+						if (!known) r.Add(em);
 					}
 				}
 				
