@@ -21,7 +21,7 @@ namespace Evdavik.BaseData
         /// <summary>
         /// Builds a member from a specification; the caller decides whether it is added to Member.
         /// </summary>
-        IDocumentMember CreateMember(IDocumentMemberSpecification specifiation);
+        IDocumentMember CreateMember(IDocumentMemberSpecification specification);
 
         string DocumentName { get; }
     }

@@ -120,12 +120,12 @@ namespace Evdavik.BaseData
 			get { return m_member; }
 		}
 
-		IDocumentMember IDocument.CreateMember(IDocumentMemberSpecification specifiation)
+		IDocumentMember IDocument.CreateMember(IDocumentMemberSpecification specification)
 		{
-			return DoCreateMember(specifiation);
+			return DoCreateMember(specification);
 		}
 		
-		protected abstract IDocumentMember DoCreateMember(IDocumentMemberSpecification specifiation);
+		protected abstract IDocumentMember DoCreateMember(IDocumentMemberSpecification specification);
 
 		[XmlIgnore]
 		public string DocumentName { get { return m_name; } }
