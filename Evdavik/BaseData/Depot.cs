@@ -24,8 +24,8 @@ namespace Evdavik.BaseData
 				if (!m_content.ContainsKey(key) && RequestDepotContent!=null)
 					RequestDepotContent(key);
 					
-				object a;
-				if (m_content.TryGetValue(key,out a)) return a;
+				object content;
+				if (m_content.TryGetValue(key,out content)) return content;
 				else return null;
 			}
 			set { m_content[key] = value; }

@@ -18,7 +18,7 @@ namespace Evdavik.BaseData
 		{
 			// Reading an absent key returns null instead of throwing, so null means either unset
 			// or stored null.
-			get { object a; if (m_attributes.TryGetValue(key,out a)) return a; else return null; }
+			get { object attribute; if (m_attributes.TryGetValue(key,out attribute)) return attribute; else return null; }
 			set { m_attributes[key] = value; }
 		}
 	}
