@@ -261,9 +261,9 @@ namespace Evdavik.Commands
                 ZoomOrganize zo = new ZoomOrganize();
                 // The dialog edits the list of names; on OK the target reorders its areas and
                 // drops the ones no longer listed.
-                zo.things = m_target.NamedAreas.Names;
+                zo.names = m_target.NamedAreas.Names;
                 if (zo.ShowDialog() == DialogResult.OK)
-                    m_target.NamedAreas.SortAndDelete(zo.things);
+                    m_target.NamedAreas.SortAndDelete(zo.names);
                 zo.Dispose();
             }
         }

@@ -4,12 +4,12 @@ using System.Windows.Forms;
 namespace Evdavik.Commands
 {
     /// <summary>
-    /// Lets the user reorder and delete the names of the saved view areas. things holds the names
+    /// Lets the user reorder and delete the names of the saved view areas. names holds them
     /// in their new order after every change; ZoomAgent reads it when the dialog closes with OK.
     /// </summary>
     public class ZoomOrganize : Form
     {
-        public string[] things;
+        public string[] names;
 
         private ListBox m_list;
 
@@ -56,8 +56,8 @@ namespace Evdavik.Commands
         protected override void OnLoad(EventArgs e)
         {
             base.OnLoad(e);
-            if (things != null)
-                m_list.Items.AddRange(things);
+            if (names != null)
+                m_list.Items.AddRange(names);
         }
 
         private void MoveItem(int step)
@@ -81,8 +81,8 @@ namespace Evdavik.Commands
 
         private void Store()
         {
-            things = new string[m_list.Items.Count];
-            m_list.Items.CopyTo(things, 0);
+            names = new string[m_list.Items.Count];
+            m_list.Items.CopyTo(names, 0);
         }
     }
 }

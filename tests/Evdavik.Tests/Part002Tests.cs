@@ -304,7 +304,7 @@ namespace Evdavik.Tests
             Assert.Equal(new[] { "Bilanz", "GuV" }, target.NamedAreas.Names);
             Assert.Equal(3F, target.NamedAreas.Areas[0].Width);
 
-            OnDialog<ZoomOrganize>(f => f.things = new[] { "guv", "Unbekannt" });
+            OnDialog<ZoomOrganize>(f => f.names = new[] { "guv", "Unbekannt" });
             CommandAgent.Main["ZoomOrganize"].Handler(null, EventArgs.Empty);
             Assert.Equal(new[] { "GuV" }, target.NamedAreas.Names);
 
