@@ -53,17 +53,17 @@ namespace HistNav
             {
                 // Unhook from the previous stack first, or it would keep changing the button
                 // states after it is replaced.
-                if (m_target != null) m_target.Modified -= OnUndostackModified;
+                if (m_target != null) m_target.Modified -= OnNavigatorModified;
                 m_target = value;
                 backward.Navigator = value;
                 forward.Navigator = value;
                 
                 if(m_target!=null)
                 {
-                    m_target.Modified += OnUndostackModified;
+                    m_target.Modified += OnNavigatorModified;
                     // Called once straight away so the Backward and Forward buttons match the new
                     // stack before it next changes.
-                    OnUndostackModified(m_target, m_target.Current);
+                    OnNavigatorModified(m_target, m_target.Current);
                 }
             }
         }
@@ -79,7 +79,7 @@ namespace HistNav
             favourites.SetButton(toolFavourites, treeview);
         }
 
-        private void OnUndostackModified(NavigatorStack nav, INavigateTarget newnode)
+        private void OnNavigatorModified(NavigatorStack nav, INavigateTarget newnode)
         {
             CommandAgent.Main["Backward"].Enabled = nav.CanBackward;
             CommandAgent.Main["Forward"].Enabled = nav.CanForward;
