@@ -13,7 +13,7 @@ namespace PagedFrameC {
   public class PagedFrameWindow: Form {
     private NavigatorStack m_Navigator;
     private FavoriteFolder m_Favorites;
-		private FavNavAgent fn;
+		private FavNavAgent m_FavNav;
     protected internal StatusStrip StatusStrip1;
     internal ToolStripContainer ToolStripContainer1;
     internal ToolStripMenuItem FileNewMenu;
@@ -166,7 +166,7 @@ namespace PagedFrameC {
         if (m_Navigator != null)
           throw new InvalidOperationException("Can set Navigator only once");
         m_Navigator = value;
-        if (fn != null) fn.Navigator = value;
+        if (m_FavNav != null) m_FavNav.Navigator = value;
       }
     }
     public FavoriteFolder Favourites {
@@ -175,12 +175,12 @@ namespace PagedFrameC {
         if (m_Favorites != null)
           throw new InvalidOperationException("Can set Navigator only once");
         m_Favorites = value;
-				fn = new FavNavAgent ();
+				m_FavNav = new FavNavAgent ();
 				// The agent takes the navigator as it is at this moment; a navigator assigned
 				// later is passed on by the Navigator setter.
-				fn.Navigator = m_Navigator;
-				fn.Initialize(BackwardTool, ForwardTool, FavouritesTool, TreeView1);
-				fn.SetFavourites(value);
+				m_FavNav.Navigator = m_Navigator;
+				m_FavNav.Initialize(BackwardTool, ForwardTool, FavouritesTool, TreeView1);
+				m_FavNav.SetFavourites(value);
       }
     }
 
