@@ -285,7 +285,7 @@ namespace PagedFrameC {
     }
     private void InitializeComponent() {
       components = new System.ComponentModel.Container();
-      System.ComponentModel.ComponentResourceManager Resources = new System.ComponentModel.ComponentResourceManager(typeof(PagedFrameWindow));
+      System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(PagedFrameWindow));
       StatusStrip1 = new StatusStrip();
       ToolStripContainer1 = new ToolStripContainer();
       SplitContainer1 = new SplitContainer();
@@ -556,7 +556,7 @@ namespace PagedFrameC {
       // FileNewTool
       // 
       FileNewTool.DisplayStyle = ToolStripItemDisplayStyle.Image;
-      FileNewTool.Image = (Image)Resources.GetObject("FileNewTool.Image");
+      FileNewTool.Image = (Image)resources.GetObject("FileNewTool.Image");
       FileNewTool.ImageTransparentColor = System.Drawing.Color.Magenta;
       FileNewTool.Name = "FileNewTool";
       FileNewTool.Size = new System.Drawing.Size(23, 22);
@@ -566,7 +566,7 @@ namespace PagedFrameC {
       // FileOpenTool
       // 
       FileOpenTool.DisplayStyle = ToolStripItemDisplayStyle.Image;
-      FileOpenTool.Image = (Image)Resources.GetObject("FileOpenTool.Image");
+      FileOpenTool.Image = (Image)resources.GetObject("FileOpenTool.Image");
       FileOpenTool.ImageTransparentColor = System.Drawing.Color.Magenta;
       FileOpenTool.Name = "FileOpenTool";
       FileOpenTool.Size = new System.Drawing.Size(23, 22);
@@ -576,7 +576,7 @@ namespace PagedFrameC {
       // FileSaveTool
       // 
       FileSaveTool.DisplayStyle = ToolStripItemDisplayStyle.Image;
-      FileSaveTool.Image = (Image)Resources.GetObject("FileSaveTool.Image");
+      FileSaveTool.Image = (Image)resources.GetObject("FileSaveTool.Image");
       FileSaveTool.ImageTransparentColor = System.Drawing.Color.Magenta;
       FileSaveTool.Name = "FileSaveTool";
       FileSaveTool.Size = new System.Drawing.Size(23, 22);
@@ -586,7 +586,7 @@ namespace PagedFrameC {
       // PrintTool
       // 
       PrintTool.DisplayStyle = ToolStripItemDisplayStyle.Image;
-      PrintTool.Image = (Image)Resources.GetObject("PrintTool.Image");
+      PrintTool.Image = (Image)resources.GetObject("PrintTool.Image");
       PrintTool.ImageScaling = ToolStripItemImageScaling.None;
       PrintTool.ImageTransparentColor = System.Drawing.Color.Magenta;
       PrintTool.Name = "PrintTool";
@@ -597,7 +597,7 @@ namespace PagedFrameC {
       // PrintPreviewTool
       // 
       PrintPreviewTool.DisplayStyle = ToolStripItemDisplayStyle.Image;
-      PrintPreviewTool.Image = (Image)Resources.GetObject("PrintPreviewTool.Image");
+      PrintPreviewTool.Image = (Image)resources.GetObject("PrintPreviewTool.Image");
       PrintPreviewTool.ImageTransparentColor = System.Drawing.Color.Magenta;
       PrintPreviewTool.Name = "PrintPreviewTool";
       PrintPreviewTool.Size = new System.Drawing.Size(23, 22);
@@ -612,7 +612,7 @@ namespace PagedFrameC {
       // RefreshTool
       // 
       RefreshTool.DisplayStyle = ToolStripItemDisplayStyle.Image;
-      RefreshTool.Image = (Image)Resources.GetObject("RefreshTool.Image");
+      RefreshTool.Image = (Image)resources.GetObject("RefreshTool.Image");
       RefreshTool.ImageTransparentColor = System.Drawing.Color.Magenta;
       RefreshTool.Name = "RefreshTool";
       RefreshTool.Size = new System.Drawing.Size(23, 22);
@@ -622,7 +622,7 @@ namespace PagedFrameC {
       // BackwardTool
       // 
       BackwardTool.DisplayStyle = ToolStripItemDisplayStyle.Image;
-      BackwardTool.Image = (Image)Resources.GetObject("BackwardTool.Image");
+      BackwardTool.Image = (Image)resources.GetObject("BackwardTool.Image");
       BackwardTool.ImageScaling = ToolStripItemImageScaling.None;
       BackwardTool.ImageTransparentColor = System.Drawing.Color.Magenta;
       BackwardTool.Name = "BackwardTool";
@@ -633,7 +633,7 @@ namespace PagedFrameC {
       // ForwardTool
       // 
       ForwardTool.DisplayStyle = ToolStripItemDisplayStyle.Image;
-      ForwardTool.Image = (Image)Resources.GetObject("ForwardTool.Image");
+      ForwardTool.Image = (Image)resources.GetObject("ForwardTool.Image");
       ForwardTool.ImageScaling = ToolStripItemImageScaling.None;
       ForwardTool.ImageTransparentColor = System.Drawing.Color.Magenta;
       ForwardTool.Name = "ForwardTool";
@@ -644,7 +644,7 @@ namespace PagedFrameC {
       // FavouritesTool
       // 
       FavouritesTool.DisplayStyle = ToolStripItemDisplayStyle.Image;
-      FavouritesTool.Image = (Image)Resources.GetObject("FavouritesTool.Image");
+      FavouritesTool.Image = (Image)resources.GetObject("FavouritesTool.Image");
       FavouritesTool.ImageScaling = ToolStripItemImageScaling.None;
       FavouritesTool.ImageTransparentColor = System.Drawing.Color.Magenta;
       FavouritesTool.Name = "FavouritesTool";
@@ -661,7 +661,7 @@ namespace PagedFrameC {
       // 
       toolZoomMenu.DisplayStyle = ToolStripItemDisplayStyle.Image;
       toolZoomMenu.DropDownItems.AddRange(new ToolStripItem[] { toolZoomIn2, toolZoomOut2, toolStripSeparator8, toolZoomPagewidth, toolZoomWholePage, toolStripSeparator7, toolZoom400, toolZoom300, toolZoom200, toolZoom150, toolZoom100, toolZoom75, toolZoom50, toolZoom25, toolZoomCustom });
-      toolZoomMenu.Image = (Image)Resources.GetObject("toolZoomMenu.Image");
+      toolZoomMenu.Image = (Image)resources.GetObject("toolZoomMenu.Image");
       toolZoomMenu.ImageTransparentColor = System.Drawing.Color.Magenta;
       toolZoomMenu.Name = "toolZoomMenu";
       toolZoomMenu.Size = new System.Drawing.Size(32, 22);
@@ -758,7 +758,7 @@ namespace PagedFrameC {
       // ExportExcelTool
       // 
       ExportExcelTool.DisplayStyle = ToolStripItemDisplayStyle.Image;
-      ExportExcelTool.Image = (Image)Resources.GetObject("ExportExcelTool.Image");
+      ExportExcelTool.Image = (Image)resources.GetObject("ExportExcelTool.Image");
       ExportExcelTool.ImageTransparentColor = System.Drawing.Color.Magenta;
       ExportExcelTool.Name = "ExportExcelTool";
       ExportExcelTool.Size = new System.Drawing.Size(23, 22);
@@ -766,7 +766,7 @@ namespace PagedFrameC {
       // 
       // ImageList1
       // 
-      ImageList1.ImageStream = (ImageListStreamer)Resources.GetObject("ImageList1.ImageStream");
+      ImageList1.ImageStream = (ImageListStreamer)resources.GetObject("ImageList1.ImageStream");
       ImageList1.TransparentColor = System.Drawing.Color.Transparent;
       ImageList1.Images.SetKeyName(0, "eins");
       ImageList1.Images.SetKeyName(1, "zwei");
