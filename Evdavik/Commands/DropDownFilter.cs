@@ -89,8 +89,8 @@ namespace Evdavik.Commands
                 if (FC.columnsBox.SelectedItem == null)
                     return null;
 
-                FilterColumn colum = (FilterColumn)FC.columnsBox.SelectedItem;
-                return new FilterContent() { column = colum.id, content = FC.filterBox.Text };
+                FilterColumn selected = (FilterColumn)FC.columnsBox.SelectedItem;
+                return new FilterContent() { column = selected.id, content = FC.filterBox.Text };
             }
             set
             {
