@@ -562,8 +562,7 @@ namespace HistNav
                 return false;
             else
             {
-                object obj = FromDragData(data);
-                return obj != null;
+                return FromDragData(data) != null;
             }
         }
 
@@ -588,8 +587,7 @@ namespace HistNav
         {
             // The node itself is put in the data object, so a drop moves this exact node and its
             // item.
-            DataObject dao = new DataObject(formatname, this);
-            return dao;
+            return new DataObject(formatname, this);
         }
 
         public void DeleteSource()
