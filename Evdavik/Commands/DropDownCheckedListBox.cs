@@ -48,9 +48,9 @@ namespace Evdavik.Commands
             if (m_client == null)
                 throw new System.InvalidProgramException("call to UpdateClient before CreateClient");
 
-            ((m_client as CheckedListBox).Items).Clear();
+            (m_client as CheckedListBox).Items.Clear();
             foreach (KeyValuePair<string, T> pair in m_list)
-                ((m_client as CheckedListBox).Items).Add(pair.Key);
+                (m_client as CheckedListBox).Items.Add(pair.Key);
         }
 
         public List<T> CheckedItems
