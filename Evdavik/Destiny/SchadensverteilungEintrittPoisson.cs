@@ -12,13 +12,13 @@ namespace Evdavik.Destiny
 	{
 		protected readonly IDistribution m_schaden;
 		protected readonly PoissonRandom m_zufall;
-		public SchadensverteilungEintrittPoisson(IDistribution s,double lkl)
+		public SchadensverteilungEintrittPoisson(IDistribution schaden,double lambda)
 		{
-			m_schaden=s;
+			m_schaden=schaden;
 			// A lambda at or below 0 is rejected; any positive rate, also one below 1, is valid.
-			if (lkl<=0.0)
+			if (lambda<=0.0)
 				throw new ArgumentException("Poisson-Eintrittswahrscheinlichkeit <=0");
-			m_zufall=new PoissonRandom(lkl);
+			m_zufall=new PoissonRandom(lambda);
 		}
 		/// <summary>
 		/// Gets a value that specifies whether only a single damage
@@ -33,15 +33,15 @@ namespace Evdavik.Destiny
 
 		public override double Draw()
 		{
-			int lkl;
+			int anzahl;
 			// The Poisson generator is shared across threads, so the count is drawn under its
 			// lock. The single-loss draws are not locked here.
 			lock (m_zufall)
-				lkl=m_zufall.Next();
+				anzahl=m_zufall.Next();
 
 			double sum=0;
 			// With post-decrement, a count of 3 gives exactly three draws. A count of 0 returns 0.
-			while (lkl-->0)
+			while (anzahl-->0)
 				sum+=m_schaden.Draw();
 			return sum;
 		}
@@ -59,9 +59,9 @@ namespace Evdavik.Destiny
 				if (sa.Competence.thread==rp.thread)
 					return sa;
 
-			MultiSampler rg=new MultiSampler(new Competence() { thread=rp.thread});
-			m_sample.Add((ISampler)rg);
-			return rg;
+			MultiSampler sampler=new MultiSampler(new Competence() { thread=rp.thread});
+			m_sample.Add(sampler);
+			return sampler;
 		}
 		/// <summary>
 		/// Gets a value indicating whether [is simple].
@@ -74,17 +74,17 @@ namespace Evdavik.Destiny
 
 		public override void DrawSample(IDispensation param)
 		{
-			MultiSampler rg=param.CurrentPoll.RandomSample[Index] as MultiSampler;
+			MultiSampler sampler=param.CurrentPoll.RandomSample[Index] as MultiSampler;
 
-			int lkl;
+			int anzahl;
 			lock (m_zufall)
-				lkl=m_zufall.Next();
+				anzahl=m_zufall.Next();
 			// Each step gets a new array of single losses, filled from the last slot down. A count
 			// of 0 leaves an empty array.
-			rg.numbers=new double[lkl];
+			sampler.numbers=new double[anzahl];
 
-			while (lkl-->0)
-				rg.numbers[lkl]=m_schaden.Draw();
+			while (anzahl-->0)
+				sampler.numbers[anzahl]=m_schaden.Draw();
 
 		}
 
