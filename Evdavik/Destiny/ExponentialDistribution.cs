@@ -20,7 +20,7 @@ namespace Evdavik.Destiny
         /// Cached -1/lambda so NextDouble avoids a division per draw; it must be refreshed whenever
         /// lambda changes.
         /// </summary>
-        private double helper1;
+        private double negativeMean;
 
         #region Properties
 
@@ -108,13 +108,13 @@ namespace Evdavik.Destiny
         /// <returns>true if the value can be assigned, false if not.</returns>
         public bool IsValidLambda(double value)
         {
-            return (value > 0.0) ? true : false;
+            return value > 0.0;
         }
 
         private void UpdateHelpers()
         {
-            // Example: lambda = 2 gives helper1 = -0.5, so a mean draw of 1/lambda = 0.5.
-            this.helper1 = -1.0 / lambda;
+            // Example: lambda = 2 gives negativeMean = -0.5, so a mean draw of 1/lambda = 0.5.
+            this.negativeMean = -1.0 / lambda;
         }
         /// <summary>
         /// This is the actual random number generator. It generates pseudo random numbers
@@ -126,7 +126,7 @@ namespace Evdavik.Destiny
             // Inverse-transform sampling: -ln(1-U)/lambda. Using 1-U keeps the argument of Log
             // above zero when the generator returns 0. Example: U = 0.5, lambda = 2 gives ln 2 / 2
             // ≈ 0.347.
-            return helper1 * Math.Log(1.0 - this.Generator.NextDouble());
+            return negativeMean * Math.Log(1.0 - this.Generator.NextDouble());
         }
 
         #region IDistribution-Member
