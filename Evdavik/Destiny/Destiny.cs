@@ -638,9 +638,7 @@ namespace Evdavik.Destiny
 			m_stream = new System.IO.FileStream(m_filename, System.IO.FileMode.Create, System.IO.FileAccess.Write);
 			m_writer = new System.IO.BinaryWriter(m_stream);
 
-			var dumpinfo = Destiny.SerializeInfo;
-
-			m_writer.Write(dumpinfo);
+			m_writer.Write(Destiny.SerializeInfo);
 
 			// Marker byte written between the header string and the data block.
 			m_writer.Write((byte)26);
