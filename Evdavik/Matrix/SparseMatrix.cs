@@ -53,11 +53,11 @@ namespace Evdavik.Matrix
                 m_korrelationen.Clear();
                 if (value != null)
                 {
-                    foreach (var obj in value)
+                    foreach (var wert in value)
                     {
-                        if (obj.col1 != null & obj.col2 != null)
+                        if (wert.col1 != null & wert.col2 != null)
                         {
-                            this[obj.col1, obj.col2] = obj.__content__;
+                            this[wert.col1, wert.col2] = wert.__content__;
                         }
                     }
                 }
