@@ -121,7 +121,7 @@ namespace Evdavik.Destiny
         public static double dnorm(double x)
         {
             // Standard normal density; for example dnorm(0) ≈ 0.3989.
-            return norm.M_1_SQRT_2PI * Math.Exp(-0.5 * x * x); ;
+            return norm.M_1_SQRT_2PI * Math.Exp(-0.5 * x * x);
         }
         /* the Normal DichteFunction */
         public static double dnorm(double x, double mu, double sigma)
