@@ -318,13 +318,13 @@ namespace Evdavik.Destiny
                 {
                     if (zBetrag > EpsilonHalbe)
                     {
-                        double a1;
-                        double alpha2;
-                        a1 = x * x;
-                        alpha2 = (((a[4] * a1 + a[0]) * a1 + a[1]) * a1 + a[2]) * a1 + a[3];
-                        double a5;
-                        a5 = (((a1 + b[0]) * a1 + b[1]) * a1 + b[2]) * a1 + b[3];
-                        return x * alpha2 / a5 + .5;
+                        double xsq;
+                        double xnum;
+                        xsq = x * x;
+                        xnum = (((a[4] * xsq + a[0]) * xsq + a[1]) * xsq + a[2]) * xsq + a[3];
+                        double xden;
+                        xden = (((xsq + b[0]) * xsq + b[1]) * xsq + b[2]) * xsq + b[3];
+                        return x * xnum / xden + .5;
                     }
                     else
                     {
