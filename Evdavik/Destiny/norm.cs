@@ -341,15 +341,13 @@ namespace Evdavik.Destiny
                     double xnum;
                     double xden;
                     xsq = Math.Floor(zBetrag * SIXTEN) / SIXTEN;
-                    // Despite its name, xden holds the numerator polynomial (c coefficients) and
-                    // xnum the denominator (d coefficients); the ratio is the same as in pnorm.
-                    xden = (((((((c8 * zBetrag + c0) * zBetrag + c1) * zBetrag + c2) * zBetrag + c3) * zBetrag + c4) * zBetrag + c5) * zBetrag + c6) * zBetrag + c7;
-                    xnum = ((((((((zBetrag + d[0]) * zBetrag + d[1]) * zBetrag + d[2]) * zBetrag + d[3]) * zBetrag + d[4]) * zBetrag + d[5]) * zBetrag + d[6]) * zBetrag + d[7]);
+                    xnum = (((((((c8 * zBetrag + c0) * zBetrag + c1) * zBetrag + c2) * zBetrag + c3) * zBetrag + c4) * zBetrag + c5) * zBetrag + c6) * zBetrag + c7;
+                    xden = ((((((((zBetrag + d[0]) * zBetrag + d[1]) * zBetrag + d[2]) * zBetrag + d[3]) * zBetrag + d[4]) * zBetrag + d[5]) * zBetrag + d[6]) * zBetrag + d[7]);
                     minna = xsq * xsq * 0.5;
                     // The sign is already folded in, so Math.Exp(absDifferenz) equals exp(-(|x|^2
                     // - xsq^2)/2).
                     absDifferenz = (xsq - zBetrag) * (zBetrag + xsq) * 0.5;
-                    res = Math.Exp(-minna) * Math.Exp(absDifferenz) * xden / xnum;
+                    res = Math.Exp(-minna) * Math.Exp(absDifferenz) * xnum / xden;
                     if (x > 0)
                         return 1 - res;
                     else
