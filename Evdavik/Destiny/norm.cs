@@ -203,11 +203,11 @@ namespace Evdavik.Destiny
                             // Splitting x^2/2 into xsq^2/2 plus a remainder keeps exp accurate
                             // where x^2 would lose low bits.
                             xsq = Math.Floor(xabs * SIXTEN) / SIXTEN;
-                            double minna;
+                            double halfSquare;
                             double xabs2; // von __|x|-xsq| entstanden, da die ABS Funktion da doppelt
                             xabs2 = Math.Abs((xabs - xsq) * (xabs + xsq));
-                            minna = xsq * xsq * 0.5;
-                            result = Math.Exp(-minna) * Math.Exp(-xabs2 * 0.5) * result;
+                            halfSquare = xsq * xsq * 0.5;
+                            result = Math.Exp(-halfSquare) * Math.Exp(-xabs2 * 0.5) * result;
                             complement = 1 - result;
                             // The computed tail is P(Z <= -|x|), so for positive x result and
                             // complement are swapped.
@@ -238,11 +238,11 @@ namespace Evdavik.Destiny
                                 // Uses signed x rather than |x|. For negative x the floor rounds
                                 // away from zero, and the product below stays exact either way.
                                 xsq = Math.Floor(x * SIXTEN) / SIXTEN;
-                                double minna;
+                                double halfSquare;
                                 double xabs2;
                                 xabs2 = (x - xsq) * (x + xsq);
-                                minna = xsq * xsq * 0.5;
-                                result = Math.Exp(-minna) * Math.Exp(-xabs2 * 0.5) * result;
+                                halfSquare = xsq * xsq * 0.5;
+                                result = Math.Exp(-halfSquare) * Math.Exp(-xabs2 * 0.5) * result;
                                 complement = 1 - result;
                                 if (x > 0)
                                 {
@@ -310,7 +310,7 @@ namespace Evdavik.Destiny
                 double res;
                 double zBetrag;
                 double absDifferenz;
-                double minna;
+                double halfSquare;
 
 
                 zBetrag = Math.Abs(x);
@@ -343,11 +343,11 @@ namespace Evdavik.Destiny
                     xsq = Math.Floor(zBetrag * SIXTEN) / SIXTEN;
                     xnum = (((((((c8 * zBetrag + c0) * zBetrag + c1) * zBetrag + c2) * zBetrag + c3) * zBetrag + c4) * zBetrag + c5) * zBetrag + c6) * zBetrag + c7;
                     xden = ((((((((zBetrag + d[0]) * zBetrag + d[1]) * zBetrag + d[2]) * zBetrag + d[3]) * zBetrag + d[4]) * zBetrag + d[5]) * zBetrag + d[6]) * zBetrag + d[7]);
-                    minna = xsq * xsq * 0.5;
+                    halfSquare = xsq * xsq * 0.5;
                     // The sign is already folded in, so Math.Exp(absDifferenz) equals exp(-(|x|^2
                     // - xsq^2)/2).
                     absDifferenz = (xsq - zBetrag) * (zBetrag + xsq) * 0.5;
-                    res = Math.Exp(-minna) * Math.Exp(absDifferenz) * xnum / xden;
+                    res = Math.Exp(-halfSquare) * Math.Exp(absDifferenz) * xnum / xden;
                     if (x > 0)
                         return 1 - res;
                     else
@@ -369,8 +369,8 @@ namespace Evdavik.Destiny
                     zehirsch = (M_1_SQRT_2PI - zehirsch) / zBetrag;
                     xsq = Math.Floor(x * SIXTEN) / SIXTEN;
                     absDifferenz = (x - xsq) * (x + xsq);
-                    minna = xsq * xsq * 0.5;
-                    zehirsch = Math.Exp(-minna) * Math.Exp(-absDifferenz * 0.5) * zehirsch;
+                    halfSquare = xsq * xsq * 0.5;
+                    zehirsch = Math.Exp(-halfSquare) * Math.Exp(-absDifferenz * 0.5) * zehirsch;
                     if (x > 0)
                         return 1 - zehirsch;
                     else
