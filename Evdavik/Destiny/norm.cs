@@ -355,26 +355,26 @@ namespace Evdavik.Destiny
                 }//END IF
 
                 /* else  |x| > sqrt(32) */
-                double zehirsch;
+                double tail;
                 if (zBetrag < 50)
                 {
-                    zehirsch = 0.0e0;
+                    tail = 0.0e0;
                     double xsq;
                     double xnum;
                     double xden;
                     xsq = 1.0 / (x * x);
                     xnum = ((((p5 * xsq + p0) * xsq + p1) * xsq + p2) * xsq + p3) * xsq + p4;
                     xden = ((((xsq + q0) * xsq + q1) * xsq + q2) * xsq + q3) * xsq + q4;
-                    zehirsch = xsq * xnum / xden;
-                    zehirsch = (M_1_SQRT_2PI - zehirsch) / zBetrag;
+                    tail = xsq * xnum / xden;
+                    tail = (M_1_SQRT_2PI - tail) / zBetrag;
                     xsq = Math.Floor(x * SIXTEN) / SIXTEN;
                     absDifferenz = (x - xsq) * (x + xsq);
                     halfSquare = xsq * xsq * 0.5;
-                    zehirsch = Math.Exp(-halfSquare) * Math.Exp(-absDifferenz * 0.5) * zehirsch;
+                    tail = Math.Exp(-halfSquare) * Math.Exp(-absDifferenz * 0.5) * tail;
                     if (x > 0)
-                        return 1 - zehirsch;
+                        return 1 - tail;
                     else
-                        return zehirsch;
+                        return tail;
                 }
                 //  |x| > 50
                 if (x > 0)
