@@ -233,8 +233,8 @@ namespace Evdavik.Distribution
                 result = f.CreateIllustration();
                 m_distributions.Add(result);
                 if (result != null)
-                    (result as INotifyPropertyChanged).PropertyChanged += 
-                        new PropertyChangedEventHandler(Cabinet_PropertyChanged);
+                    result.PropertyChanged += 
+                        new PropertyChangedEventHandler(Illustration_PropertyChanged);
             }
             return result;
         }
@@ -254,7 +254,7 @@ namespace Evdavik.Distribution
             m_distributions.Add(ill);
         }
 
-        void Cabinet_PropertyChanged(object sender, PropertyChangedEventArgs e)
+        void Illustration_PropertyChanged(object sender, PropertyChangedEventArgs e)
         {
             // Passing false means this check never creates an illustration. Only changes of the
             // picked one are forwarded.
