@@ -128,8 +128,7 @@ namespace Evdavik.Distribution
 
         public override string ToString()
         {
-            var converter = new CabinetConverter();
-            return converter.ConvertToString(this);
+            return new CabinetConverter().ConvertToString(this);
         }
 
         [XmlIgnore]

@@ -334,7 +334,7 @@ namespace Evdavik.Distribution
                 else
                 {
                     if (m_numberformat.TryParse( (string)value, out d ))
-                        return new Cabinet() { FixedValue = d }; ;
+                        return new Cabinet() { FixedValue = d };
                 }
             }
             else
@@ -488,8 +488,7 @@ namespace Evdavik.Distribution
         {
             try
             {
-                CabinetUITypeEditor cuite = new CabinetUITypeEditor();
-                cuite.EditValue( _EditorService, Cabinet );
+                new CabinetUITypeEditor().EditValue( _EditorService, Cabinet );
                 _CheckBox.CheckState = CheckState.Unchecked;
             }
             catch( Exception e)

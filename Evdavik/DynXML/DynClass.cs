@@ -85,8 +85,7 @@ namespace Evdavik.DynXML
         {
             if (content.GetType() == this.type)
             {
-                XmlElement node = XmlConverter.ObjectToXMLElement(content, elementname, false);
-                return node;
+                return XmlConverter.ObjectToXMLElement(content, elementname, false);
             }
             else
                 return null;
