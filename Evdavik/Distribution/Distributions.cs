@@ -141,7 +141,7 @@ namespace Evdavik.Distribution
                     // The height is the normal density at the drawn x, using the same mean and
                     // deviation. NaN heights are skipped so they never reach the chart.
                     double y = norm.dnorm(x, normal.ew, normal.GetDevAbsolute());
-                    if(!double.IsNaN(y) && !double.IsNaN(y))
+                    if(!double.IsNaN(y))
                         s.Points.AddXY(x, y);
                 }
             }
@@ -234,7 +234,7 @@ namespace Evdavik.Distribution
                 {
                     x = n.Draw((p == 0.0 ? 0.00001 : (p >= 1.0 ? 0.99999 : p)));
                     double y = n.Dichte(x);
-                    if (!double.IsNaN(y) && !double.IsNaN(y))
+                    if (!double.IsNaN(y))
                         s.Points.AddXY(x, y);
                 }
             }
