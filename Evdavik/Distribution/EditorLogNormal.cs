@@ -23,9 +23,9 @@ namespace Evdavik.Distribution
 
         protected override void OnCultureChanged()
         {
-            var Text = Localized.Strings;
-            LHoehe.Text = Text["Szenario.Normal.EW"];
-            LStreuung.Text = Text["Szenario.Normal.StdAbw"];
+            var loc = Localized.Strings;
+            LHoehe.Text = loc["Szenario.Normal.EW"];
+            LStreuung.Text = loc["Szenario.Normal.StdAbw"];
         }
 
         public override void SetParameter(Illustration value, NumberFormatCluster nfc)
