@@ -145,12 +145,12 @@ namespace Evdavik.Distribution
 			get { return null; }
 			set
 			{
-				double l;
+				double stdabw;
 				// Only a single element holding an invariant-culture number is used. Anything else
 				// leaves the spread unchanged.
-				if (value != null && value.Length == 1 && double.TryParse(value[0].InnerText, NumberStyles.Float, NumberFormatInfo.InvariantInfo, out l))
+				if (value != null && value.Length == 1 && double.TryParse(value[0].InnerText, NumberStyles.Float, NumberFormatInfo.InvariantInfo, out stdabw))
 				{
-					if (Absolute) DevAbsolute = ew * l; else DevRelative = l;
+					if (Absolute) DevAbsolute = ew * stdabw; else DevRelative = stdabw;
 				}
 			}
 		}
