@@ -34,7 +34,7 @@ Public Class NumberFormatPage
         ' so its choice is not cleared
     End Sub
 
-    Protected Sub SetCurreny(ByVal currency As currency)
+    Protected Sub SetCurrency(ByVal currency As currency)
         m_current = currency
         CurrencyText.Text = m_current.text
         Digits.SetIntValue(m_current.digits)
@@ -68,6 +68,6 @@ Public Class NumberFormatPage
 
     Private Sub ListBox1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListBox1.SelectedIndexChanged
         If Not m_current Is Nothing Then GetCurrency()
-        SetCurreny(nf.Formats(ListBox1.SelectedIndex))
+        SetCurrency(nf.Formats(ListBox1.SelectedIndex))
     End Sub
 End Class
