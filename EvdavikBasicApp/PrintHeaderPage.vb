@@ -63,7 +63,6 @@ Partial Public Class PrintHeaderPage : Inherits System.Windows.Forms.UserControl
             ' A missing value becomes an empty HeaderFooter, so the text boxes and OnApply always
             ' have an object.
             If headerfooter Is Nothing Then headerfooter = New HeaderFooter()
-            headerfooter = headerfooter
 
             HeaderLeft.Text = headerfooter.header(0)
             HeaderCenter.Text = headerfooter.header(1)
