@@ -113,13 +113,13 @@ Public Class DocumentHandler
         Dim found As FileType = Nothing
         Dim standard As FileType = Nothing
         For Each f As FileType In m_FileTypes
-            Dim B As String
+            Dim extension As String
             If String.IsNullOrEmpty(filename) Then
-                B = DefaultExtension
+                extension = DefaultExtension
             Else
-                B = Path.GetExtension(filename)
+                extension = Path.GetExtension(filename)
             End If
-            If String.Compare(B, f.Extension, True) = 0 Then found = f
+            If String.Compare(extension, f.Extension, True) = 0 Then found = f
             If String.Compare(DefaultExtension, f.Extension, True) = 0 Then standard = f
         Next
         Debug.Assert(standard IsNot Nothing)
@@ -561,9 +561,7 @@ Public Class DocumentHandler
     Public Overridable ReadOnly Property recentfiles() As RecentFileList
         Get
             If m_recentfiles Is Nothing Then
-                Dim o As Object
-                o = Evdavik.GlobalRes.My.Settings.Item("MRU")
-                m_recentfiles = CType(o, RecentFileList)
+                m_recentfiles = CType(Evdavik.GlobalRes.My.Settings.Item(RecentFileList.DefaultSettingsName), RecentFileList)
                 If m_recentfiles Is Nothing Then m_recentfiles = New RecentFileList : Evdavik.GlobalRes.My.Settings.Item(RecentFileList.DefaultSettingsName) = m_recentfiles
                 AddHandler m_recentfiles.FileClick, AddressOf Me.OnMRUClick
             End If
