@@ -602,11 +602,11 @@ Public MustInherit Class DocumentStreamer
     Public Overridable Function DoFileNew() As Object Implements IDocumentStreamer.DoFileNew
         Return CreateDocument()
     End Function
-    Public Overridable Function DoFileRead(ByVal str As System.IO.Stream, ByVal crn As IBaseStream) As Object Implements IDocumentStreamer.DoFileRead
+    Public Overridable Function DoFileRead(ByVal str As System.IO.Stream, ByVal file As IBaseStream) As Object Implements IDocumentStreamer.DoFileRead
         Dim doc As IDocument = CreateDocument()
         Dim x As XMLBasedDocument = CType(doc, XMLBasedDocument)
         ' No resolver, so external DTDs and entities are not fetched while loading.
-        x.Load(str, crn.FileName)
+        x.Load(str, file.FileName)
         x.LoadData()
         Return doc
     End Function

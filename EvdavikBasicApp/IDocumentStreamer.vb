@@ -3,6 +3,6 @@
 ''' </summary>
 Public Interface IDocumentStreamer
     Function DoFileNew() As Object
-    Function DoFileRead(ByVal str As System.IO.Stream, ByVal crn As IBaseStream) As Object
+    Function DoFileRead(ByVal str As System.IO.Stream, ByVal file As IBaseStream) As Object
     Sub DoFileWrite(ByVal document As Object, ByVal str As System.IO.Stream, ByVal filename As String)
 End Interface
