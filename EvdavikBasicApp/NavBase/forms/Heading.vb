@@ -66,24 +66,22 @@ Namespace Global.NavBase.forms
             RaiseEvent Home()
         End Sub
 
-        Private m_crn As Evdavik.Nodes.FormNode
+        Private m_current As Evdavik.Nodes.FormNode
         ''' <summary>
-        ''' The breadcrumb runs from the root down to the parent of crn. Example: for C under B
+        ''' The breadcrumb runs from the root down to the parent of current. Example: for C under B
         ''' under A, the path is A, B, and C's heading is shown as the title. A parent that is not a
         ''' FormNode makes DirectCast throw.
         ''' </summary>
-        Public Sub Updateheading(ByVal crn As Evdavik.Nodes.FormNode, ByVal doc As Evdavik.BaseData.IDocument)
+        Public Sub Updateheading(ByVal current As Evdavik.Nodes.FormNode, ByVal doc As Evdavik.BaseData.IDocument)
             Dim items As New List(Of KeyValuePair(Of String, Evdavik.Nodes.NodeID))
-            If crn Is Nothing Then
+            If current Is Nothing Then
                 heading() = ""
                 Me.hinweistext.Text = ""
             Else
-                heading() = crn.heading()
-                Dim infotext As String = crn.InfoText
+                heading() = current.heading()
+                hinweistext.Text = current.InfoText
 
-                hinweistext.Text = infotext
-
-                Dim node As Evdavik.Nodes.FormNode = crn
+                Dim node As Evdavik.Nodes.FormNode = current
                 Do
                     node = DirectCast(node.Parent, Evdavik.Nodes.FormNode)
                     If Not (node Is Nothing) Then
@@ -98,7 +96,7 @@ Namespace Global.NavBase.forms
 
 
             ' Kept so that path clicks navigate from the node shown.
-            Me.m_crn = crn
+            Me.m_current = current
         End Sub
 
 #Region "Farbeigenschaften"
@@ -197,9 +195,9 @@ Namespace Global.NavBase.forms
             Me.Invalidate()
         End Sub
         Protected Sub OnPathClicked(ByVal sender As Object, ByVal target As Evdavik.Nodes.NodeID)
-            If Not (m_crn Is Nothing) Then
+            If Not (m_current Is Nothing) Then
                 ' Clicks are ignored while no node is shown. Navigation goes by the target's name.
-                m_crn.GotoNode(target.name)
+                m_current.GotoNode(target.name)
             End If
         End Sub
 
