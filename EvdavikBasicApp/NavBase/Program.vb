@@ -2,9 +2,7 @@ Option Explicit On
 Option Strict On
 Imports Evdavik.BasicApp
 Imports Evdavik.BaseData
-Imports Render
 Imports Evdavik.GlobalRes
-Imports Render.Style
 
 Namespace Global.NavBase
     Public Class Program
@@ -222,7 +220,7 @@ Namespace Global.NavBase
         ''' </summary>
         Public Sub LoadAppSetup(setup As AppSetup)
             If setup.Modules IsNot Nothing Then
-                Dim li As New Evdavik.GlobalRes.ModuleLoader
+                Dim loader As New Evdavik.GlobalRes.ModuleLoader
                 Dim modules As New List(Of String)
                 For Each m In setup.Modules
                     modules.Add(m.assemblyname)
@@ -230,8 +228,8 @@ Namespace Global.NavBase
                 For Each a As Reflection.Assembly In AppDomain.CurrentDomain.GetAssemblies
                     modules.Add(a.GetName().Name)
                 Next
-                li.Load(modules.ToArray(), IO.Path.GetDirectoryName(Application.ExecutablePath))
-                li.SetLoader()
+                loader.Load(modules.ToArray(), IO.Path.GetDirectoryName(Application.ExecutablePath))
+                loader.SetLoader()
             End If
             If setup.Switches IsNot Nothing Then
                 For Each sw In setup.Switches
@@ -747,8 +745,8 @@ Namespace Global.NavBase
                     details.current = CType(newnode, Evdavik.Nodes.FormNode)
                     Dim fn As Evdavik.Nodes.FormNode = CType(newnode, Evdavik.Nodes.FormNode)
                     If fn IsNot Nothing Then
-                        heading.Updateheading(CType(newnode, Evdavik.Nodes.FormNode), CurrentDocument)
-                        UpdateCommands(CType(newnode, Evdavik.Nodes.FormNode))
+                        heading.Updateheading(fn, CurrentDocument)
+                        UpdateCommands(fn)
                         heading.apptitle = fn.AppTitle
                         heading.HomeImage = fn.HomeImage
 
