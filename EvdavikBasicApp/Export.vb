@@ -1,4 +1,3 @@
-Imports Commands
 Imports Evdavik.Elements.Table.excelexport
 Imports Evdavik.ErrorHandler
 
