@@ -36,7 +36,7 @@ Public Class FileHandlingOptions
         End Set
     End Property
     Public Event FileAutoSave()
-    Private Sub autosavetimer_ellapse(ByVal sender As Object, ByVal e As EventArgs) Handles autosavetimer.Tick
+    Private Sub autosavetimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles autosavetimer.Tick
         RaiseEvent FileAutoSave()
     End Sub
     Public ReOpenOnStart As Boolean

@@ -110,7 +110,7 @@ Public Partial Class FileOpenPage
            End Set
        End Property
 
-       Private Sub CheckBox2_CheckedChanged(sender As Object, e As EventArgs) Handles SaveSimResults.CheckedChanged
+       Private Sub SaveSimResults_CheckedChanged(sender As Object, e As EventArgs) Handles SaveSimResults.CheckedChanged
        End Sub
 
    End Class
