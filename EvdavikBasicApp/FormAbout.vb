@@ -32,19 +32,18 @@ Partial Public Class FormAbout
 		Me.Close()
 	End Sub
 
-    Public Delegate Sub ImpressumClickHandlder(ByVal sender As Form)
+    Public Delegate Sub ImpressumClickHandler(ByVal sender As Form)
 
     ''' <summary>
     ''' The form doesn't show the imprint itself; subscribers receive this form, e.g. to use it as
     ''' owner.
     ''' </summary>
-    Public Event ImpressumClick As ImpressumClickHandlder
+    Public Event ImpressumClick As ImpressumClickHandler
     Private Sub Impressum_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Impressum.Click
         RaiseEvent ImpressumClick(Me)
     End Sub
 
     Protected Overloads Sub OnBeforeLabelEdit(ByVal e As NodeLabelEditEventArgs)
-        Dim kv As Integer = 0
     End Sub
 
     Private Sub FormAbout_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
