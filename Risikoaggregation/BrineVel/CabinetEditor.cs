@@ -102,7 +102,7 @@ namespace BrineVel
             }
             else
                 par.Add(Resources.distPlanwert, "hoehe");
-            if (ill is Risikoaggregation.IBinonmial)
+            if (ill is Risikoaggregation.IBinomial)
                 par.Add(Resources.distEintrittsWkt, "EintrittsWkt").Faktor = 100;
             return par;
         }

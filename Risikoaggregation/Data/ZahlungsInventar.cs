@@ -103,7 +103,7 @@ namespace Risikoaggregation.Data
             if (z.IsSumme)
                 return false;
 
-            var illu = z.Distribution.PickedIllustration as IBinonmial;
+            var illu = z.Distribution.PickedIllustration as IBinomial;
 
             // Binomial items count only when their probability reaches the application setting
             // PlanungGrenze, not the package's PlanGrenze. With a limit of 0.5, an item at 0.4 is

@@ -61,7 +61,7 @@ namespace Evdavik.Distribution
 
         public override IDistribution CreateDistribution(Illustration fd)
         {
-            return new EintrittsDistribution(m_betrag.CreateDistribution(fd), ((IBinonmial)fd).EintrittsWkt);
+            return new EintrittsDistribution(m_betrag.CreateDistribution(fd), ((IBinomial)fd).EintrittsWkt);
         }
 
         public override Series SchemeChart(Illustration parameter)
@@ -128,7 +128,7 @@ namespace Evdavik.Distribution
     }
 
     [XmlType("FixBinomial")]
-    public class IllustrateFixBinomial : IllustrateFix, IBinonmial
+    public class IllustrateFixBinomial : IllustrateFix, IBinomial
     {
         private double m_wkt = 1;
         public double EintrittsWkt
@@ -143,7 +143,7 @@ namespace Evdavik.Distribution
     }
 
     [XmlType("UniformBinomial")]
-    public class IllustrateUniformBinomial : IllustrateUniform, IBinonmial
+    public class IllustrateUniformBinomial : IllustrateUniform, IBinomial
     {
         private double m_wkt = 1;
         public double EintrittsWkt
@@ -158,7 +158,7 @@ namespace Evdavik.Distribution
     }
 
     [XmlType("TriangularBinomial")]
-    public class IllustrateDreieckBinomial : IllustrateDreieck, IBinonmial
+    public class IllustrateDreieckBinomial : IllustrateDreieck, IBinomial
     {
         private double m_wkt = 1;
         public double EintrittsWkt
@@ -173,7 +173,7 @@ namespace Evdavik.Distribution
     }
 
     [XmlType("NormalBinomial")]
-    public class IllustrateNormalBinomial : IllustrateNormal, IBinonmial
+    public class IllustrateNormalBinomial : IllustrateNormal, IBinomial
     {
         private double m_wkt = 1;
         public double EintrittsWkt

@@ -3,7 +3,7 @@ namespace Risikoaggregation
     /// <summary>
     /// Exposes an occurrence probability through EintrittsWkt.
     /// </summary>
-    public interface IBinonmial
+    public interface IBinomial
     {
         /// <summary>
         /// Occurrence probability of the event.
