@@ -94,7 +94,7 @@ namespace Risikoaggregation.Data
 		/// The value used in the plan: the mode for a triangular distribution, otherwise the
 		/// expected value of the picked illustration.
 		/// </summary>
-		public double StrangeValue
+		public double Planwert
 		{
 			get
 			{

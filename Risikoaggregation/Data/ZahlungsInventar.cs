@@ -111,9 +111,9 @@ namespace Risikoaggregation.Data
             return illu == null || illu.EintrittsWkt >= Settings.Default.PlanungGrenze;
         }
 
-        public double Planwert => Zahlungen.Where(UseZahlung).Sum(z => z.StrangeValue);
+        public double Planwert => Zahlungen.Where(UseZahlung).Sum(z => z.Planwert);
 
-        public double PlanwertOperativ => Zahlungen.Where(UseZahlung).Where(z => z.Operativ).Sum(z => z.StrangeValue);
+        public double PlanwertOperativ => Zahlungen.Where(UseZahlung).Where(z => z.Operativ).Sum(z => z.Planwert);
 
         public void RemoveAt(int index)
         {
