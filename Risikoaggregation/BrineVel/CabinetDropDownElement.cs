@@ -13,14 +13,14 @@ namespace BrineVel
     {
         private object m_value;
 
-        public event ValueChangingEventHandler CalculatorValueChanging;
+        public event ValueChangingEventHandler CabinetValueChanging;
 
         public CabinetEditorContentElement EditorContentElement { get; private set; }
 
         public CabinetPopupContentElement PopupContentElement { get; private set; }
 
         /// <summary>
-        /// Set when the last value change was cancelled by a CalculatorValueChanging handler.
+        /// Set when the last value change was cancelled by a CabinetValueChanging handler.
         /// </summary>
         public bool CancelValueChanging { get; private set; }
 
@@ -52,7 +52,7 @@ namespace BrineVel
             set
             {
                 var e = new ValueChangingEventArgs(value, m_value);
-                CalculatorValueChanging?.Invoke(this, e);
+                CabinetValueChanging?.Invoke(this, e);
                 CancelValueChanging = e.Cancel;
                 if (e.Cancel)
                     return;

@@ -73,7 +73,7 @@ namespace BrineVel
             element.PopupContentElement.InitializeWithData(Cabinet);
             // Subscribed on every BeginEdit and removed in EndEdit, so each edit session has
             // exactly one handler.
-            element.CalculatorValueChanging += editorElement_CalculatorValueChanging;
+            element.CabinetValueChanging += editorElement_CabinetValueChanging;
             element.EditorContentElement.Focus();
         }
 
@@ -119,7 +119,7 @@ namespace BrineVel
             {
                 element.ClosePopup();
             }
-            element.CalculatorValueChanging -= this.editorElement_CalculatorValueChanging;
+            element.CabinetValueChanging -= this.editorElement_CabinetValueChanging;
             // Always reports success.
             return true;
         }
@@ -149,7 +149,7 @@ namespace BrineVel
         /// Passes the element's value change on to the grid's ValueChanging handlers. If any
         /// handler cancels, the element's change is cancelled too.
         /// </summary>
-        private void editorElement_CalculatorValueChanging(object sender, ValueChangingEventArgs e)
+        private void editorElement_CabinetValueChanging(object sender, ValueChangingEventArgs e)
         {
             ValueChangingEventArgs e2 = new ValueChangingEventArgs(e.NewValue, e.OldValue);
             this.OnValueChanging(e2);

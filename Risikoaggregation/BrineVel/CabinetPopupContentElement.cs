@@ -49,7 +49,7 @@ namespace BrineVel
             }
         }
 
-        public CabinetDropDownElement CalculatorElement => this.owningDropDown;
+        public CabinetDropDownElement DropDownElement => this.owningDropDown;
 
         /// <summary>
         /// Throws if layoutContainer is null, which it is whenever no LayoutParameter has been set.
@@ -89,7 +89,7 @@ namespace BrineVel
                 rle.SetValue(GridLayout.RowIndexProperty, y);
                 gridLayout.Children.Add(rle);
 
-                MyControl tb = new MyControl();
+                ParameterTextBox tb = new ParameterTextBox();
                 tb.Name = p.Name;
                 tb.StretchVertically = false;
                 tb.SetValue(GridLayout.ColumnIndexProperty, 1);
@@ -175,7 +175,7 @@ namespace BrineVel
         /// Text box that passes on only every other KeyPress: the first call is dropped and the
         /// second forwarded, and so on.
         /// </summary>
-        public class MyControl : RadTextBoxControlElement
+        public class ParameterTextBox : RadTextBoxControlElement
         {
             private bool useit;
             protected override void OnKeyPress(KeyPressEventArgs e)
