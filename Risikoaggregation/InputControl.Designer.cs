@@ -112,7 +112,7 @@ namespace Risikoaggregation
             this.boxCEShare.RootElement.ControlBounds = new System.Drawing.Rectangle(219, 55, 93, 20);
             this.boxCEShare.RootElement.StretchVertically = true;
             this.boxCEShare.TextAlign = System.Windows.Forms.HorizontalAlignment.Right;
-            this.boxCEShare.TextChanged += new System.EventHandler(this.boxCEAbschlag_TextChanged);
+            this.boxCEShare.TextChanged += new System.EventHandler(this.boxCEShare_TextChanged);
             // 
             // tableLayoutPanel1
             // 

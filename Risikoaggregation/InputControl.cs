@@ -76,7 +76,7 @@ namespace Risikoaggregation
             }
         }
 
-        private void boxCEAbschlag_TextChanged(object sender, EventArgs e)
+        private void boxCEShare_TextChanged(object sender, EventArgs e)
         {
             double temp;
             if (package != null && double.TryParse(this.boxCEShare.Text, out temp))
