@@ -83,16 +83,16 @@ namespace Risikoaggregation
             StringBuilder clipboard = new StringBuilder();
             for (int i = 0; i < tableLayoutPanel1.RowCount; i++)
             {
-                List<string> stroks = new List<string>();
+                List<string> cells = new List<string>();
                 for (int j = 0; j < tableLayoutPanel1.ColumnCount; j++)
                 {
                     // Cell (0,0) holds btnCopy, so its caption is not copied. Line breaks are
                     // flattened so that each table row stays one tab-separated clipboard line.
-                    if (i != 0 || j != 0) { stroks.Add(tableLayoutPanel1.GetControlFromPosition(j, i).Text?.Replace("\r\n", " ")); }
+                    if (i != 0 || j != 0) { cells.Add(tableLayoutPanel1.GetControlFromPosition(j, i).Text?.Replace("\r\n", " ")); }
                     else
-                    { stroks.Add(string.Empty); }
+                    { cells.Add(string.Empty); }
                 }
-                clipboard.AppendLine(string.Join("\t", stroks));
+                clipboard.AppendLine(string.Join("\t", cells));
             }
 
             Clipboard.SetText(clipboard.ToString());
