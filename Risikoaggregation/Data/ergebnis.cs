@@ -126,9 +126,9 @@ namespace Risikoaggregation.Data
         /// Mean profit after tax divided by RAC. A RAC of 0 yields infinity or NaN, and a missing
         /// quantile yields NaN.
         /// </summary>
-        public double RORAC(float alpha, bool USeDVar)
+        public double RORAC(float alpha, bool UseDVar)
         {
-            return GewinnNachSteuern.mw / RAC(alpha, USeDVar);
+            return GewinnNachSteuern.mw / RAC(alpha, UseDVar);
         }
 
     }
