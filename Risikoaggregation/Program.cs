@@ -20,7 +20,6 @@ namespace Risikoaggregation
         [STAThread]
         static void Main(string[] args)
         {
-            var distribution = Distributions.Registered;
             Distributions.Register(new Fix());
             Distributions.Register(new GleichverteilungInterval());
             Distributions.Register(new Normalverteilung());

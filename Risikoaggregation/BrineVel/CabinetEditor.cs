@@ -57,8 +57,7 @@ namespace BrineVel
             par.Add(Resources.distMinimum, "Min");
             par.Add(Resources.distPlanwert, "Mod");
             par.Add(Resources.distMaximum, "Max");
-            var editor = new CabinetEditorElement() { Parameter = par };
-            return editor; ;
+            return new CabinetEditorElement() { Parameter = par };
         }
 
         public override void BeginEdit()

@@ -129,8 +129,7 @@ namespace Risikoaggregation.Data
                     switch ((ZahlungsTyp)z.Id)
                     {
                         default:
-                            Zahlung einnahme = new Zahlung((ZahlungsTyp)z.Id, z.Name);
-                            Einnahmen.Add(einnahme);
+                            Einnahmen.Add(new Zahlung((ZahlungsTyp)z.Id, z.Name));
                             break;
                     }
                 }
@@ -140,8 +139,7 @@ namespace Risikoaggregation.Data
                     switch ((ZahlungsTyp)z.Id)
                     {
                         default:
-                            Zahlung ausgabe = new Zahlung((ZahlungsTyp)z.Id, z.Name);
-                            Ausgaben.Add(ausgabe);
+                            Ausgaben.Add(new Zahlung((ZahlungsTyp)z.Id, z.Name));
                             break;
                     }
                 }

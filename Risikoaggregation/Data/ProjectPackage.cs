@@ -82,8 +82,7 @@ namespace Risikoaggregation.Data
             // The currency format is added first and the "percent" format second. Currency and
             // Percent read these by name.
             m_formats.Add(new teldarel.common.currency());
-            var p = new teldarel.common.currency() { text = "%", digits = 1, exponent = -2, name = "percent" };
-            m_formats.Add(p);
+            m_formats.Add(new teldarel.common.currency() { text = "%", digits = 1, exponent = -2, name = "percent" });
         }
 
         /// <summary>

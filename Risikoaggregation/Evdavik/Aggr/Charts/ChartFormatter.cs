@@ -124,9 +124,8 @@ namespace Evdavik.Aggr.Charts
 			foreach (double d in yvalues)
 			{
 				xenum.MoveNext();
-				global::System.DateTime dx = xenum.Current;
 
-				int i = s.Points.AddXY(dx.ToOADate(), d);
+				int i = s.Points.AddXY(xenum.Current.ToOADate(), d);
 				// Infinite Y values are kept as points but marked empty, so they are drawn with
 				// the empty-point style rather than breaking the line.
 				if (double.IsInfinity(d))
