@@ -132,11 +132,11 @@ namespace BrineVel
             var size = availableSize;
             if (size.Width < owningDropDown.MinPopupWidth)
             {
-                size.Width = (float)owningDropDown.MinPopupWidth;
+                size.Width = owningDropDown.MinPopupWidth;
             }
             if (size.Height < owningDropDown.MinPopupHeight)
             {
-                size.Height = (float)owningDropDown.MinPopupHeight;
+                size.Height = owningDropDown.MinPopupHeight;
             }
 
             this.layoutContainer.Measure(size);

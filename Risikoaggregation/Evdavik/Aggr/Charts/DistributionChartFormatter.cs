@@ -69,7 +69,7 @@ namespace Evdavik.Aggr.Charts
 				{
 					// Clusters with a non-finite frequency or limit are skipped, so they add
 					// nothing to the running sum.
-					if ((c.frequence).IsNumber() && (c.lowerlimit).IsNumber() && (c.upperlimit).IsNumber())
+					if (c.frequence.IsNumber() && c.lowerlimit.IsNumber() && c.upperlimit.IsNumber())
 					{
 						kumsum += c.frequence;
 						// Example: frequencies 0.2, 0.5, 0.3 give points at 0.2, 0.7 and 1.0 on
@@ -141,8 +141,6 @@ namespace Evdavik.Aggr.Charts
 		/// </summary>
 		public void PlanUndMittelwert(ChartArea a, double planwert, double mittelwert)
 		{
-			var res = Evdavik.GlobalRes.Localized.Strings;
-
 			if (planwert.IsNumber())
 			{
 				AddLine(a, planwert, 0.6, Risikoaggregation.Properties.Resources.chartPlanwert);
@@ -249,8 +247,8 @@ namespace Evdavik.Aggr.Charts
 						mw = 0.00001;
 					}
 					s.Points.AddXY(mw, 1);
-					a.AxisX.Minimum = (double)(v.cluster[0].lowerlimit - 1);
-					a.AxisX.Maximum = (double)(v.cluster[0].upperlimit + 1);
+					a.AxisX.Minimum = v.cluster[0].lowerlimit - 1;
+					a.AxisX.Maximum = v.cluster[0].upperlimit + 1;
 					s.Points[0].ToolTip = string.Format("[{0:" + format + "}-{1:" + format + "}]={2:0.0%}", c.lowerlimit, c.upperlimit, c.frequence);
 					s["MinPixelPointWidth"] = "5";
 				}
@@ -302,17 +300,17 @@ namespace Evdavik.Aggr.Charts
 				{
 					// bReverseNiveau swaps which end of each band is taken from the lower quantile
 					// and which from the upper.
-					QuantilRange(a, 0, e[(1F - n99)].quantil, e[n99].quantil, ((1F - n99)).ToString("0.#%"), (n99).ToString("0.#%"));
+					QuantilRange(a, 0, e[1F - n99].quantil, e[n99].quantil, (1F - n99).ToString("0.#%"), n99.ToString("0.#%"));
 				}
-				QuantilRange(a, 1, e[(1F - n95)].quantil, e[n95].quantil, ((1F - n95)).ToString("0.#%"), (n95).ToString("0.#%"));
+				QuantilRange(a, 1, e[1F - n95].quantil, e[n95].quantil, (1F - n95).ToString("0.#%"), n95.ToString("0.#%"));
 			}
 			else
 			{
 				if (n99 != n95)
 				{
-					QuantilRange(a, 0, e[n99].quantil, e[(1F - n99)].quantil, (n99).ToString("0.#%"), ((1F - n99)).ToString("0.#%"));
+					QuantilRange(a, 0, e[n99].quantil, e[1F - n99].quantil, n99.ToString("0.#%"), (1F - n99).ToString("0.#%"));
 				}
-				QuantilRange(a, 1, e[n95].quantil, e[(1F - n95)].quantil, (n95).ToString("0.#%"), ((1F - n95)).ToString("0.#%"));
+				QuantilRange(a, 1, e[n95].quantil, e[1F - n95].quantil, n95.ToString("0.#%"), (1F - n95).ToString("0.#%"));
 			}
 
 			PlanUndMittelwert(a, planwert + hidden_dist, e.mw + hidden_dist);
