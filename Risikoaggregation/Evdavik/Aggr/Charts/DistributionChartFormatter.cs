@@ -29,25 +29,25 @@ namespace Evdavik.Aggr.Charts
 			a.MajorGrid.LineColor = global::System.Drawing.Color.LightGray;
 			a.IsMarginVisible = false;
 			a.LabelStyle.IsEndLabelVisible = true;
-			global::System.Windows.Forms.DataVisualization.Charting.Axis axis1 = area.AxisY;
-			axis1.MajorGrid.LineColor = global::System.Drawing.Color.LightGray;
-			axis1.MajorGrid.Enabled = false;
-			axis1.LabelStyle.Enabled = false;
-			axis1.ScaleBreakStyle.Enabled = true;
+			global::System.Windows.Forms.DataVisualization.Charting.Axis axisY = area.AxisY;
+			axisY.MajorGrid.LineColor = global::System.Drawing.Color.LightGray;
+			axisY.MajorGrid.Enabled = false;
+			axisY.LabelStyle.Enabled = false;
+			axisY.ScaleBreakStyle.Enabled = true;
 
-			global::System.Windows.Forms.DataVisualization.Charting.Axis axis = area.AxisY2;
+			global::System.Windows.Forms.DataVisualization.Charting.Axis axisY2 = area.AxisY2;
 
-			axis.MajorGrid.LineColor = global::System.Drawing.Color.LightGray;
-			axis.MajorGrid.Enabled = true;
-			axis.MajorGrid.Interval = 0.25;
+			axisY2.MajorGrid.LineColor = global::System.Drawing.Color.LightGray;
+			axisY2.MajorGrid.Enabled = true;
+			axisY2.MajorGrid.Interval = 0.25;
 
-			axis.LabelStyle.Format = "0%";
+			axisY2.LabelStyle.Format = "0%";
 
-			axis.MajorTickMark.Interval = 0.25;
-			axis.LabelStyle.Interval = 0.25;
-			axis.MajorTickMark.LineColor = global::System.Drawing.Color.LightGray;
-			axis.Maximum = 1;
-			axis.Minimum = 0;
+			axisY2.MajorTickMark.Interval = 0.25;
+			axisY2.LabelStyle.Interval = 0.25;
+			axisY2.MajorTickMark.LineColor = global::System.Drawing.Color.LightGray;
+			axisY2.Maximum = 1;
+			axisY2.Minimum = 0;
 
 		}
 
