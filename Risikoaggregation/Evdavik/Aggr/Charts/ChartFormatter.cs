@@ -107,9 +107,9 @@ namespace Evdavik.Aggr.Charts
 			Chart.Titles[0].Font = new Font("Trebuchet MS", 12F);
 		}
 
-		///summary
-		///Method to create and add a new Series to the chart
-		/// /summary
+		/// <summary>
+		/// Method to create and add a new Series to the chart
+		/// </summary>
 		public void CreateSeries(string seriesname, string serieslabel, string format, IEnumerable<DateTime> xvalues, IEnumerable<double> yvalues, Color color, bool smooth)
 		{
 			Series s = new Series(seriesname);
