@@ -19,7 +19,7 @@ namespace Risikoaggregation.Data
             return pp;
         }
 
-        public override object DoFileRead(Stream str, IBaseStream crn)
+        public override object DoFileRead(Stream str, IBaseStream file)
         {
             return serializer.Deserialize(str);
         }
