@@ -239,11 +239,11 @@ namespace Evdavik.BaseCtrl
         {
             get
             {
-                return fore;
+                return m_buttonforeground;
             }
             set
             {
-                fore = value;
+                m_buttonforeground = value;
                 OnPropertyChanged("ButtonForegroundColor");
             }
         }
@@ -254,11 +254,11 @@ namespace Evdavik.BaseCtrl
         {
             get
             {
-                return back;
+                return m_buttonbackground;
             }
             set
             {
-                back = value;
+                m_buttonbackground = value;
                 OnPropertyChanged("ButtonBackgroundColor");
             }
         }
@@ -290,26 +290,26 @@ namespace Evdavik.BaseCtrl
                 PropertyChanged(null, new System.ComponentModel.PropertyChangedEventArgs(propertyname));
         }
 
-        private static System.Drawing.Color back;
-        private static System.Drawing.Color fore;
+        private static System.Drawing.Color m_buttonbackground;
+        private static System.Drawing.Color m_buttonforeground;
         /// <summary>
         /// Background and DarkBackground begin with the same ARGB value.
         /// </summary>
-        private static System.Drawing.Color m_background = System.Drawing.Color.FromArgb(Convert.ToInt32(Convert.ToByte(255)), Convert.ToInt32(Convert.ToByte(185)), Convert.ToInt32(Convert.ToByte(233)), Convert.ToInt32(Convert.ToByte(22)));
+        private static System.Drawing.Color m_background = System.Drawing.Color.FromArgb(255, 185, 233, 22);
         private static NameColorCollection m_colors = new NameColorCollection();
-        private static System.Drawing.Color m_contrastbackground = System.Drawing.Color.FromArgb(Convert.ToInt32(Convert.ToByte(255)), Convert.ToInt32(Convert.ToByte(189)), Convert.ToInt32(Convert.ToByte(159)), Convert.ToInt32(Convert.ToByte(125)));
-        private static System.Drawing.Color m_darkbackground = System.Drawing.Color.FromArgb(Convert.ToInt32(Convert.ToByte(255)), Convert.ToInt32(Convert.ToByte(185)), Convert.ToInt32(Convert.ToByte(233)), Convert.ToInt32(Convert.ToByte(22)));
-        private static System.Drawing.Color m_darkcontrastbackground = System.Drawing.Color.FromArgb(Convert.ToInt32(Convert.ToByte(255)), Convert.ToInt32(Convert.ToByte(150)), Convert.ToInt32(Convert.ToByte(127)), Convert.ToInt32(Convert.ToByte(99)));
+        private static System.Drawing.Color m_contrastbackground = System.Drawing.Color.FromArgb(255, 189, 159, 125);
+        private static System.Drawing.Color m_darkbackground = System.Drawing.Color.FromArgb(255, 185, 233, 22);
+        private static System.Drawing.Color m_darkcontrastbackground = System.Drawing.Color.FromArgb(255, 150, 127, 99);
         private static System.Drawing.Color m_darkforeground = System.Drawing.Color.White;
         private static System.Drawing.Color m_foreground = System.Drawing.Color.White;
-        private static System.Drawing.Color m_lighterbackground = System.Drawing.Color.FromArgb(Convert.ToInt32(Convert.ToByte(255)), Convert.ToInt32(Convert.ToByte(205)), Convert.ToInt32(Convert.ToByte(245)), Convert.ToInt32(Convert.ToByte(235)));
+        private static System.Drawing.Color m_lighterbackground = System.Drawing.Color.FromArgb(255, 205, 245, 235);
         /// <summary>
         /// LighterContrastBackground and LightestContrastBackground begin with the same ARGB value.
         /// </summary>
-        private static System.Drawing.Color m_lightercontrastbackground = System.Drawing.Color.FromArgb(Convert.ToInt32(Convert.ToByte(255)), Convert.ToInt32(Convert.ToByte(227)), Convert.ToInt32(Convert.ToByte(204)), Convert.ToInt32(Convert.ToByte(150)));
+        private static System.Drawing.Color m_lightercontrastbackground = System.Drawing.Color.FromArgb(255, 227, 204, 150);
         private static System.Drawing.Color m_lighterforeground = System.Drawing.Color.Black;
-        private static System.Drawing.Color m_lightestbackground = System.Drawing.Color.FromArgb(Convert.ToInt32(Convert.ToByte(255)), Convert.ToInt32(Convert.ToByte(233)), Convert.ToInt32(Convert.ToByte(251)), Convert.ToInt32(Convert.ToByte(246)));
-        private static System.Drawing.Color m_lightestcontrastbackground = System.Drawing.Color.FromArgb(Convert.ToInt32(Convert.ToByte(255)), Convert.ToInt32(Convert.ToByte(227)), Convert.ToInt32(Convert.ToByte(204)), Convert.ToInt32(Convert.ToByte(150)));
+        private static System.Drawing.Color m_lightestbackground = System.Drawing.Color.FromArgb(255, 233, 251, 246);
+        private static System.Drawing.Color m_lightestcontrastbackground = System.Drawing.Color.FromArgb(255, 227, 204, 150);
         private static System.Drawing.Color m_lightestforeground = System.Drawing.Color.Black;
     }
 }
