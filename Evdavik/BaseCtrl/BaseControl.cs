@@ -31,11 +31,11 @@ namespace Evdavik.BaseCtrl
         {
             get
             {
-                return color1;
+                return m_fromcolor;
             }
             set
             {
-                color1 = value;
+                m_fromcolor = value;
 
                 if (DefaultBackgroundChanged != null)
                     DefaultBackgroundChanged();
@@ -47,11 +47,11 @@ namespace Evdavik.BaseCtrl
         {
             get
             {
-                return color2;
+                return m_tocolor;
             }
             set
             {
-                color2 = value;
+                m_tocolor = value;
 
                 if (DefaultBackgroundChanged != null)
                     DefaultBackgroundChanged();
@@ -64,8 +64,8 @@ namespace Evdavik.BaseCtrl
 
         protected bool m_lockpaint;
 
-        private static System.Drawing.Color color1;
-        private static System.Drawing.Color color2;
+        private static System.Drawing.Color m_fromcolor;
+        private static System.Drawing.Color m_tocolor;
 
         protected static System.Drawing.Image defaultbackground = null;
 
@@ -143,7 +143,7 @@ namespace Evdavik.BaseCtrl
                     // with scrolled content. TileFlipXY mirrors each 400-pixel band, so the
                     // colours run from-to-from without a hard edge.
                     using (Brush b = new System.Drawing.Drawing2D.LinearGradientBrush(new Rectangle(AutoScrollPosition.X, AutoScrollPosition.Y, 100, 400),
-                        color1, color2, LinearGradientMode.Vertical)
+                        m_fromcolor, m_tocolor, LinearGradientMode.Vertical)
                     {
                         GammaCorrection = true,
                         WrapMode = System.Drawing.Drawing2D.WrapMode.TileFlipXY
