@@ -3,8 +3,6 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
-using Microsoft.VisualBasic;
-using Microsoft.VisualBasic.CompilerServices;
 
 namespace Evdavik.BaseCtrl
 {
@@ -41,8 +39,8 @@ namespace Evdavik.BaseCtrl
 			c.Width = this.Width - 1;
 			this.Controls.Add(c);
 			// A titled separator takes 22 pixels, a plain one 10.
-			m_lineheight.Add(Conversions.ToInteger(Interaction.IIf(text != "", 22, 10)));
-			m_topposition += Conversions.ToInteger(Interaction.IIf(text != "", 22, 10));
+			m_lineheight.Add(text != "" ? 22 : 10);
+			m_topposition += text != "" ? 22 : 10;
 		}
 
 		public void Clear()
