@@ -27,14 +27,14 @@ namespace Evdavik.BaseCtrl
 
             //--Seteo el Texto en el Label
 
-            var _with1 = this.CreateGraphics();
+            var g = this.CreateGraphics();
 
             if (text != "")
             {
                 this.LabelControl.Visible = true;
                 this.LabelControl.Text = text;
                 this.Height = 20;
-                this.LabelControl.Width = System.Convert.ToInt32(System.Math.Round(_with1.MeasureString(this.LabelControl.Text, this.LabelControl.Font).Width + 5));
+                this.LabelControl.Width = System.Convert.ToInt32(System.Math.Round(g.MeasureString(this.LabelControl.Text, this.LabelControl.Font).Width + 5));
                 this.Panel1.Left = this.LabelControl.Width;
                 // Shrink by the label width so the right end stays put, e.g. 398 - 66 = 332.
                 this.Panel1.Width = this.Panel1.Width - this.LabelControl.Width;
@@ -42,7 +42,7 @@ namespace Evdavik.BaseCtrl
                 this.Panel1.Top = 9;
 
             }
-            _with1.Dispose();
+            g.Dispose();
             //----------------------------
 
 
