@@ -1,6 +1,5 @@
 using System.Collections.Specialized;
 using System.Drawing;
-using System.Runtime.CompilerServices;
 
 namespace Evdavik.BaseCtrl
 {
@@ -11,7 +10,7 @@ namespace Evdavik.BaseCtrl
 		public Color this[string name] {
 			set { this.BaseSet(name, value); }
 			get {
-				object color = RuntimeHelpers.GetObjectValue(this.BaseGet(name));
+				object color = this.BaseGet(name);
 				// An unknown name reads as Color.Empty, so it cannot be told apart from a stored
 				// Empty colour.
 				if (color == null) {
