@@ -78,9 +78,9 @@ namespace Evdavik.Styles
             if (sd == null)
                 throw new ArgumentNullException("SetStyle.sd");
             if (m_data != null)
-                ((BaseStyleClass)m_data.styleclass).StyleChanged -= styleclass_StyleChanged;
+                m_data.styleclass.StyleChanged -= styleclass_StyleChanged;
             m_data = sd;
-            ((BaseStyleClass)m_data.styleclass).StyleChanged += styleclass_StyleChanged;
+            m_data.styleclass.StyleChanged += styleclass_StyleChanged;
             UpdateFont();
             SetData(m_data.Value);
         }
@@ -101,14 +101,14 @@ namespace Evdavik.Styles
 
         private void SetDefaultValue(object sender, EventArgs e)
         {
-            ((BaseStyleClass)m_data.styleclass)[m_data.style] = null;
+            m_data.styleclass[m_data.style] = null;
             m_data.stylevalue.inherited = true;
             UpdateFont();
         }
 
         protected void InheritValue(object sender, EventArgs e)
         {
-            InheritValueRecursiv(((BaseStyleClass)m_data.styleclass).Owner);
+            InheritValueRecursiv(m_data.styleclass.Owner);
         }
 
         /// <summary>

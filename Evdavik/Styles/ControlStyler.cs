@@ -103,10 +103,10 @@ namespace Evdavik.Styles
                 throw new ArgumentNullException("SetStyle.sd");
 
             if (m_data != null)
-                ((BaseStyleClass)m_data.styleclass).StyleChanged -= styleclass_StyleChanged;
+                m_data.styleclass.StyleChanged -= styleclass_StyleChanged;
 
             m_data = sd;
-            ((BaseStyleClass)m_data.styleclass).StyleChanged += new StyleChangedHandler(styleclass_StyleChanged);
+            m_data.styleclass.StyleChanged += new StyleChangedHandler(styleclass_StyleChanged);
 
             // The font is set before the text so the italic inherited look matches the value
             // shown.
@@ -148,14 +148,14 @@ namespace Evdavik.Styles
         /// </summary>
         private void SetDefaultValue(object sender, System.EventArgs e)
         {
-            ((BaseStyleClass)m_data.styleclass)[m_data.style] = null;
+            m_data.styleclass[m_data.style] = null;
             m_data.stylevalue.inherited = true;
             UpdateFont();
         }
 
         protected void InheritValue(object sender, System.EventArgs e)
         {
-            InheritValueRecursiv(((BaseStyleClass)m_data.styleclass).Owner);
+            InheritValueRecursiv(m_data.styleclass.Owner);
         }
 
         /// <summary>

@@ -16,7 +16,7 @@ namespace Evdavik.Styles
         {
             this.styleclass = styleclass;
             this.style = style;
-            stylevalue = ((BaseStyleClass)styleclass).GetExtendedValue(style);
+            stylevalue = styleclass.GetExtendedValue(style);
         }
 
         public object Value 
@@ -29,7 +29,7 @@ namespace Evdavik.Styles
                     stylevalue.inherited = true;
                 else 
                 {
-                    ((BaseStyleClass)styleclass)[style] = value;
+                    styleclass[style] = value;
                     stylevalue.Value = value;
                     if (stylevalue.inherited)
                     {
@@ -42,7 +42,7 @@ namespace Evdavik.Styles
         public List<IStyleClass> AllValues()
         {
             List<IStyleClass> list = new List<IStyleClass>();
-            ((BaseStyleClass)styleclass).AllValues(style, list);
+            styleclass.AllValues(style, list);
             return list;
         }
         #endregion
