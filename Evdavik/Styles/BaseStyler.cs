@@ -115,14 +115,14 @@ namespace Evdavik.Styles
         /// Clears this style on every descendant in depth-first order; a null child list ends that
         /// branch.
         /// </summary>
-        protected void InheritValueRecursiv(IStyledObject tpoChilds)
+        protected void InheritValueRecursiv(IStyledObject parent)
         {
-            IEnumerable<IStyledObject> childs = tpoChilds.GetChilds();
+            IEnumerable<IStyledObject> childs = parent.GetChilds();
             if (childs == null) return;
-            foreach (IStyledObject tpostyled in childs)
+            foreach (IStyledObject child in childs)
             {
-                tpostyled.GetStyle()[m_data.style] = null;
-                InheritValueRecursiv(tpostyled);
+                child.GetStyle()[m_data.style] = null;
+                InheritValueRecursiv(child);
             }
         }
         #endregion

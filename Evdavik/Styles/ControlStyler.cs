@@ -162,14 +162,14 @@ namespace Evdavik.Styles
         /// Walks the whole child tree depth first and removes the override for this style on every
         /// descendant, leaving the owner's own value as it is.
         /// </summary>
-        protected void InheritValueRecursiv(IStyledObject tpoChilds)
+        protected void InheritValueRecursiv(IStyledObject parent)
         {
-            IEnumerable<IStyledObject> querry = tpoChilds.GetChilds();
+            IEnumerable<IStyledObject> childs = parent.GetChilds();
             // A null child list ends that branch.
-            if (querry == null)
+            if (childs == null)
                 return;
 
-            foreach (IStyledObject child in querry)
+            foreach (IStyledObject child in childs)
             {
                 child.GetStyle()[m_data.style] = null;
                 InheritValueRecursiv(child);
