@@ -38,9 +38,9 @@ namespace Evdavik.Styles
         {
             // Validation goes through GetData, which never sets Cancel, so validation never fails
             // here.
-            bool dummie = e.Cancel;
-            GetData(ref dummie);
-            e.Cancel = dummie;
+            bool cancel = e.Cancel;
+            GetData(ref cancel);
+            e.Cancel = cancel;
         }
 
         protected override Region InfoRegion
@@ -99,7 +99,7 @@ namespace Evdavik.Styles
         protected override void WndProc(ref System.Windows.Forms.Message m) {
             if(!DesignMode) {
                 //WM_PAINT oder WM_NCPAINT oder WM_ERASEBKGND
-                if(m.Msg == 0x0F || m.Msg == 0x85 || m.Msg == 0x0014) {
+                if(m.Msg == (int)ApiMessages.WM_PAINT || m.Msg == (int)ApiMessages.WM_NCPAINT || m.Msg == (int)ApiMessages.WM_ERASEBKGND) {
                     // The default and base handling run first, so the overlay is drawn on top of
                     // the finished control and the message is not processed a second time.
                     DefWndProc(ref m);
