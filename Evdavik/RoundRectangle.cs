@@ -81,15 +81,15 @@ namespace Evdavik {
             if ((Edges & Edge.Top) != 0)
                 path.AddLine(Rect.Left + ((Rounds & Round.LeftTop) != 0 ? r : 0), Rect.Top, Rect.Right - ((Rounds & Round.RightTop) != 0 ? r : 0), Rect.Top);
             if ((Rounds & Round.RightTop) != 0)
-                path.AddArc(Rect.Right - 0 - 2 * r, Rect.Top, r * 2, r * 2, 270, 90);
+                path.AddArc(Rect.Right - 2 * r, Rect.Top, r * 2, r * 2, 270, 90);
             if ((Edges & Edge.Right) != 0)
-                path.AddLine(Rect.Right - 0, Rect.Top + ((Rounds & Round.RightTop) != 0 ? r : 0), Rect.Right - 0, Rect.Bottom - ((Rounds & Round.RightBottom) != 0 ? r : 0));
+                path.AddLine(Rect.Right, Rect.Top + ((Rounds & Round.RightTop) != 0 ? r : 0), Rect.Right, Rect.Bottom - ((Rounds & Round.RightBottom) != 0 ? r : 0));
             if ((Rounds & Round.RightBottom) != 0)
-                path.AddArc(Rect.Right - 0 - 2 * r, Rect.Bottom - 0 - 2 * r, r * 2, r * 2, 0, 90);
+                path.AddArc(Rect.Right - 2 * r, Rect.Bottom - 2 * r, r * 2, r * 2, 0, 90);
             if ((Edges & Edge.Bottom) != 0)
-                path.AddLine(Rect.Right - ((Rounds & Round.RightBottom) != 0 ? r : 0), Rect.Bottom - 0, Rect.Left + ((Rounds & Round.LeftBottom) != 0 ? r : 0), Rect.Bottom - 0);
+                path.AddLine(Rect.Right - ((Rounds & Round.RightBottom) != 0 ? r : 0), Rect.Bottom, Rect.Left + ((Rounds & Round.LeftBottom) != 0 ? r : 0), Rect.Bottom);
             if ((Rounds & Round.LeftBottom) != 0)
-                path.AddArc(Rect.Left, Rect.Bottom - 0 - 2 * r, r * 2, r * 2, 90, 90);
+                path.AddArc(Rect.Left, Rect.Bottom - 2 * r, r * 2, r * 2, 90, 90);
             if ((Edges & Edge.Left) != 0)
                 path.AddLine(Rect.Left, Rect.Bottom - ((Rounds & Round.LeftBottom) != 0 ? r : 0), Rect.Left, Rect.Top + ((Rounds & Round.LeftTop) != 0 ? r : 0));
 

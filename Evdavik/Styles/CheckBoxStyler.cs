@@ -26,7 +26,7 @@ namespace Evdavik.Styles
                 List<Point> list = new List<Point>();
                 // A 7-pixel triangle in the top-right corner, which is both the painted marker and
                 // the click target.
-                list.Add(new Point(m_owner.Width - 7 - 0, 0));
+                list.Add(new Point(m_owner.Width - 7, 0));
                 list.Add(new Point(m_owner.Width, 0));
                 list.Add(new Point(m_owner.Width, 7));
                 using (System.Drawing.Drawing2D.GraphicsPath path = new System.Drawing.Drawing2D.GraphicsPath())

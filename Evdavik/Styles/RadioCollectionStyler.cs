@@ -68,7 +68,7 @@ namespace Evdavik.Styles
             get
             {
                 List<Point> list = new List<Point>();
-                list.Add(new Point(m_owner.Buttons.First().Width - 7 - 0, 0));
+                list.Add(new Point(m_owner.Buttons.First().Width - 7, 0));
                 list.Add(new Point(m_owner.Buttons.First().Width, 0));
                 list.Add(new Point(m_owner.Buttons.First().Width, 7));
                 using (System.Drawing.Drawing2D.GraphicsPath path = new System.Drawing.Drawing2D.GraphicsPath())
