@@ -92,19 +92,19 @@ namespace Evdavik
 	
 	public class RoundCollapsableDesign : CollapsableDesign
 	{
-		RoundRectangle rr;
-		RoundRectangle rh;
+		RoundRectangle m_frame;
+		RoundRectangle m_header;
 		
 		public RoundCollapsableDesign()
 		{
-			rr = new RoundRectangle();
-			rr.Radius = 10f;
-			rr.Rounds = RoundRectangle.Round.LeftBottom | RoundRectangle.Round.RightBottom;
-			rr.Edges = RoundRectangle.Edge.Left | RoundRectangle.Edge.Right | RoundRectangle.Edge.Bottom;
+			m_frame = new RoundRectangle();
+			m_frame.Radius = 10f;
+			m_frame.Rounds = RoundRectangle.Round.LeftBottom | RoundRectangle.Round.RightBottom;
+			m_frame.Edges = RoundRectangle.Edge.Left | RoundRectangle.Edge.Right | RoundRectangle.Edge.Bottom;
 
-			rh = new RoundRectangle();
-			rh.Radius = 10f;
-			rh.Rounds = RoundRectangle.Round.LeftTop | RoundRectangle.Round.RightTop;
+			m_header = new RoundRectangle();
+			m_header.Radius = 10f;
+			m_header.Rounds = RoundRectangle.Round.LeftTop | RoundRectangle.Round.RightTop;
 			
 		}
 		
@@ -114,11 +114,11 @@ namespace Evdavik
 			// box; when expanded it joins the frame square.
 			if((state&CollapseBox.CollapseBoxState.collapsed)!=0)
 			{
-				rh.Rounds |= RoundRectangle.Round.LeftBottom | RoundRectangle.Round.RightBottom;
+				m_header.Rounds |= RoundRectangle.Round.LeftBottom | RoundRectangle.Round.RightBottom;
 			}
 			else
 			{
-				rh.Rounds &= ~(RoundRectangle.Round.LeftBottom | RoundRectangle.Round.RightBottom);
+				m_header.Rounds &= ~(RoundRectangle.Round.LeftBottom | RoundRectangle.Round.RightBottom);
 			}
 
 			
@@ -138,7 +138,7 @@ namespace Evdavik
 				c1 = Color.DarkGray;
 				c2 = Color.LightGray;
 			}
-			using (GraphicsPath p = rh.Path(c.HeaderRectangle)) 
+			using (GraphicsPath p = m_header.Path(c.HeaderRectangle)) 
 			using (Brush b = new LinearGradientBrush(new Point(0, 0), new Point(0, 50), c1, c2 ))
 					e.Graphics.FillPath( b, p );
 		}
@@ -151,7 +151,7 @@ namespace Evdavik
 			FrameRect.Y += c.HeaderRectangle.Height;
 			FrameRect.Width -= 1;
 			FrameRect.Height -= c.HeaderRectangle.Height;
-			using (GraphicsPath p = rr.Path(FrameRect))
+			using (GraphicsPath p = m_frame.Path(FrameRect))
 			using (Pen p1 = new Pen(Color.FromArgb(64, Color.Blue)))
 			{
 				e.Graphics.DrawPath( p1, p );
