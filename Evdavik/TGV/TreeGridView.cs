@@ -106,14 +106,14 @@ namespace Evdavik.TGV {
         /// group.
         /// </summary>
         protected int ShowGroupLines(int grouprow, bool bShow) {
-            int level = RowGroupLevel(grouprow), todo;
+            int level = RowGroupLevel(grouprow), rowlevel;
             Debug.Assert(level > 0);
             // Rows must follow one another in level order: a child is exactly one level deeper,
             // and the first row at the same level or higher ends the group.
             for(int i = grouprow + 1;i < Rows.Count;i++) {
-                todo = RowGroupLevel(i);
-                if(todo <= level) return i - 1;
-                Debug.Assert(todo == level + 1, "Jump in Level > 1");
+                rowlevel = RowGroupLevel(i);
+                if(rowlevel <= level) return i - 1;
+                Debug.Assert(rowlevel == level + 1, "Jump in Level > 1");
                 DataGridViewRow r = Rows[i];
                 r.Visible = bShow;
                 // A nested group shows its own rows only while it is not collapsed, and the loop
@@ -256,8 +256,8 @@ namespace Evdavik.TGV {
                         System.Drawing.Brush forebrush = null;
                         try {
                             forebrush = GetGroupForegroundBrush(e);
-                            using (Brush backBrush_ = GetGroupBackgroundBrush(e, rowBounds)) {
-                                e.Graphics.FillRectangle(backBrush_, new Rectangle(rowBounds.Location, new Size(rowBounds.Width - 1, rowBounds.Height - 1)));
+                            using (Brush backBrush = GetGroupBackgroundBrush(e, rowBounds)) {
+                                e.Graphics.FillRectangle(backBrush, new Rectangle(rowBounds.Location, new Size(rowBounds.Width - 1, rowBounds.Height - 1)));
                             }
                             OnGroupTitlePaint(e, textArea, forebrush);
                         } finally {
