@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Windows.Forms;
 using System.Drawing;
 using System.Diagnostics;
-using Microsoft.VisualBasic;
 
 using System.Runtime.InteropServices;
 
@@ -62,7 +61,7 @@ namespace DDT
             base.OnDragDrop(drgevent);
             drgevent.Effect = DragDropEffects.None;
             // Holding Shift or Ctrl at release turns the drop into a copy; otherwise it is a move.
-            DragDropEffects action = (DragDropEffects)(Interaction.IIf((Control.ModifierKeys & (Keys.Shift | Keys.Control)) != 0, DragDropEffects.Copy, DragDropEffects.Move));
+            DragDropEffects action = (Control.ModifierKeys & (Keys.Shift | Keys.Control)) != 0 ? DragDropEffects.Copy : DragDropEffects.Move;
             if (this.DropTarget != null)
             {
                 // Before and after drops go to the target's parent, which must itself accept the
@@ -134,12 +133,12 @@ namespace DDT
                         // Y up to 48 means before and above 48 means after.
                         if ((CanDropInside & TargetPoint.Y - TargetNode.Bounds.Top < 3) | (!CanDropInside & TargetPoint.Y <= TargetNode.Bounds.Top + TargetNode.Bounds.Height / 2.0))
                         {
-                            drgevent.Effect = (DragDropEffects)(Interaction.IIf((Control.ModifierKeys & (Keys.Shift | Keys.Control)) != 0, DragDropEffects.Copy, DragDropEffects.Move));
+                            drgevent.Effect = (Control.ModifierKeys & (Keys.Shift | Keys.Control)) != 0 ? DragDropEffects.Copy : DragDropEffects.Move;
                             this.SetDropTarget((IDragDropNode)TargetNode, DragDropTreeView.dropaction.before);
                         }
                         else if ((CanDropInside & TargetNode.Bounds.Bottom - TargetPoint.Y < 3) | (!CanDropInside & TargetPoint.Y > TargetNode.Bounds.Top + TargetNode.Bounds.Height / 2.0))
                         {
-                            drgevent.Effect = (DragDropEffects)(Interaction.IIf((Control.ModifierKeys & (Keys.Shift | Keys.Control)) != 0, DragDropEffects.Copy, DragDropEffects.Move));
+                            drgevent.Effect = (Control.ModifierKeys & (Keys.Shift | Keys.Control)) != 0 ? DragDropEffects.Copy : DragDropEffects.Move;
                             this.SetDropTarget((IDragDropNode)TargetNode, DragDropTreeView.dropaction.after);
                         }
                     }
@@ -148,7 +147,7 @@ namespace DDT
                 // win over the middle.
                 if (this.DropTarget == null & CanDropInside)
                 {
-                    drgevent.Effect = (DragDropEffects)(Interaction.IIf((Control.ModifierKeys & (Keys.Shift | Keys.Control)) != 0, DragDropEffects.Copy, DragDropEffects.Move));
+                    drgevent.Effect = (Control.ModifierKeys & (Keys.Shift | Keys.Control)) != 0 ? DragDropEffects.Copy : DragDropEffects.Move;
                     this.SetDropTarget((IDragDropNode)TargetNode, DragDropTreeView.dropaction.inside);
                 }
             }
