@@ -13,8 +13,8 @@ namespace DDT
     {
 
         protected enum dropaction { none = 0, before = 1, inside = 2, after = 3 }
-        protected dropaction m___dropaction;
-        protected IDragDropNode m___droptarget;
+        protected dropaction m_dropaction;
+        protected IDragDropNode m_droptarget;
         // One drag at a time: the source is shared, so a drop into another tree clears it as well.
         protected static IDragSource m_dragsource;
 
@@ -124,8 +124,8 @@ namespace DDT
                 bool CanDropInside = TargetNode is IDropTarget && ((IDropTarget)TargetNode).CanDrop(drgevent.Data);
                 if (TargetNode is IDropTargetSibling)
                 {
-                    IDropTargetSibling SrcNode = (IDropTargetSibling)TargetNode;
-                    if (SrcNode.HasDragDropParent() && SrcNode.DragDropParent().CanDrop(drgevent.Data))
+                    IDropTargetSibling SiblingNode = (IDropTargetSibling)TargetNode;
+                    if (SiblingNode.HasDragDropParent() && SiblingNode.DragDropParent().CanDrop(drgevent.Data))
                     {
                         // If the node also takes drops inside, only a 3-pixel band at its top or
                         // bottom edge means before or after, and the middle means inside. Without
@@ -241,23 +241,23 @@ namespace DDT
         /// </summary>
         protected void SetDropTarget(IDragDropNode Value, DragDropTreeView.dropaction action)
         {
-            if (m___droptarget != null)
+            if (m_droptarget != null)
             {
-                m___droptarget.DTBackColor = Color.Transparent;
-                m___dropaction = DragDropTreeView.dropaction.none;
-                Invalidate(m___droptarget.DTBounds);
+                m_droptarget.DTBackColor = Color.Transparent;
+                m_dropaction = DragDropTreeView.dropaction.none;
+                Invalidate(m_droptarget.DTBounds);
                 Invalidate();
-                m___droptarget = null;
+                m_droptarget = null;
             }
             if (Value != null)
             {
-                m___droptarget = Value;
+                m_droptarget = Value;
                 if (action == DragDropTreeView.dropaction.inside)
                 {
                     Value.DTBackColor = Color.LightBlue;
                 }
-                m___dropaction = action; Debug.Assert(!(action == DragDropTreeView.dropaction.none));
-                Invalidate(m___droptarget.DTBounds);
+                m_dropaction = action; Debug.Assert(!(action == DragDropTreeView.dropaction.none));
+                Invalidate(m_droptarget.DTBounds);
                 Invalidate();
             }
         }
@@ -309,11 +309,11 @@ namespace DDT
         
         protected dropaction CurrentAction
         {
-            get { return m___dropaction; }
+            get { return m_dropaction; }
         }
         protected IDragDropNode DropTarget
         {
-            get { return m___droptarget; }
+            get { return m_droptarget; }
         }
 
         /// <summary>
