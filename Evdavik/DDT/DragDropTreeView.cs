@@ -276,12 +276,12 @@ namespace DDT
                         // At the prepaint stage the returned flags ask for the later paint
                         // notifications, so the stage-2 call arrives and the line can be drawn
                         // over the finished tree.
-                        case 1:
+                        case NMCUSTOMDRAWINFO.CDDS_PREPAINT:
                             m.Result = new IntPtr(16 | 32);
                             return;
                         // The line is drawn 1 pixel inside the top or bottom edge of the target
                         // bounds, so the 2-pixel pen stays inside the invalidated area.
-                        case 2:
+                        case NMCUSTOMDRAWINFO.CDDS_POSTPAINT:
                             Graphics g = Graphics.FromHdc(nmcustomdraw.hdc);
                             Rectangle r = this.DropTarget.DTBounds;
                             g.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.AntiAlias;
