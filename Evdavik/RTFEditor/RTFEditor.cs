@@ -87,8 +87,6 @@ namespace RTFEditor
                 style |= FontStyle.Underline;
             if (TextBox.SelectionFont != null)
             {
-                string fname = TextBox.SelectionFont.FontFamily.Name;
-                float size = TextBox.SelectionFont.Size;
                 // This constructor keeps the family and size of the current font and replaces only
                 // the style.
                 TextBox.SelectionFont = new Font(TextBox.SelectionFont, style);
