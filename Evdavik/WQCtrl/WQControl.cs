@@ -11,8 +11,6 @@ namespace WQCtrl
 
     using Strings = Microsoft.VisualBasic.Strings;
     using Conversion = Microsoft.VisualBasic.Conversion;
-    using Interaction = Microsoft.VisualBasic.Interaction;
-    using Conversions = Microsoft.VisualBasic.CompilerServices.Conversions;
     using Operators = Microsoft.VisualBasic.CompilerServices.Operators;
     using Evdavik.GlobalRes;
 
@@ -299,7 +297,7 @@ namespace WQCtrl
             // With the weight drop-down visible, the title gives up its width plus 10 px. Example:
             // group box 392, Frage 100 and weight box 92 wide leave 392 - 100 - 102 - 20 = 170 px
             // for the title.
-            int gewichtoffset = Conversions.ToInteger(Interaction.IIf(gewichtbox.Visible, gewichtbox.Width + 10, 0));
+            int gewichtoffset = gewichtbox.Visible ? gewichtbox.Width + 10 : 0;
             // The title never gets narrower than 50 px. The 10000 height only lets MeasureString
             // wrap freely; the real height is taken from the result.
             SizeF bounds = new SizeF(Math.Max(50, GroupBox1.Width - Frage.Width - gewichtoffset - 20), 10000);
