@@ -330,16 +330,16 @@ namespace WQCtrl
                     // Each choice is 20 px high plus 12 px for every whole line width its text
                     // overflows, floored by Int. Example: 500 px of text in a 392 box with offset
                     // 0 gives 500 / 352 = 1.42, so 1 extra line and 32 px.
-                    int tmp = (int)Math.Round(20 + 12 * Conversion.Int(g.MeasureString(c.Input.Text, c.Input.Font).Width / (GroupBox1.Width - 40 - m_leftoffset)));
+                    int height = (int)Math.Round(20 + 12 * Conversion.Int(g.MeasureString(c.Input.Text, c.Input.Font).Width / (GroupBox1.Width - 40 - m_leftoffset)));
                     // The inputs are indented by m_leftoffset, leaving that gap for a choice Label
                     // placed at comment.Left.
-                    c.Input.SetBounds(comment.Left + m_leftoffset, top, comment.Width - m_leftoffset, tmp);
+                    c.Input.SetBounds(comment.Left + m_leftoffset, top, comment.Width - m_leftoffset, height);
                     if (c.Label != null)
                     {
                         c.Label.Location = new Point(comment.Left, top);
                         c.Label.Height = c.Input.Height;
                     }
-                    top += tmp;
+                    top += height;
                 }
 
 
