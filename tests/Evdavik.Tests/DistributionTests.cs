@@ -17,9 +17,9 @@ using Xunit;
 
 namespace Evdavik.Tests
 {
-    public class Part004Tests
+    public class DistributionTests
     {
-        static Part004Tests()
+        static DistributionTests()
         {
             foreach (DistributionFactory f in new DistributionFactory[] { new Fix(), new GleichverteilungInterval(),
                 new Normalverteilung(), new Dreiecksverteilung(), new LogNormalverteilung(), new MetaNormalverteilung(),

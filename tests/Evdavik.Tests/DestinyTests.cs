@@ -10,7 +10,7 @@ using D = Evdavik.Destiny.Destiny;
 
 namespace Evdavik.Tests
 {
-    public class Part003Tests
+    public class DestinyTests
     {
         class Seeded : Generator
         {

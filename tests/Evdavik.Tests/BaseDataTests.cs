@@ -6,7 +6,7 @@ using Xunit;
 
 namespace Evdavik.Tests
 {
-    public class Part001Tests
+    public class BaseDataTests
     {
         public class Anschrift
         {

@@ -18,7 +18,7 @@ using Xunit;
 
 namespace Evdavik.Tests
 {
-    public class Part007Tests
+    public class ControlsTests
     {
         static T Field<T>(object o, string name)
         {

@@ -16,7 +16,7 @@ using Menu = Evdavik.Commands.Menu;
 
 namespace Evdavik.Tests
 {
-    public class Part002Tests
+    public class CommandsTests
     {
         class Page : TreeNode, INavigateTarget, INodeResolver
         {
